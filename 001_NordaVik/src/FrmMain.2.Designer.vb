@@ -1,0 +1,63 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsb_UpdateAllResourceList As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStrip2 As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsb_ReleaseToProjcet As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsb_RuleCheck As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_Compile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_DownLoad As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TsBtnNewFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsBtnLoad As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_SaveFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsBtnSaveAs As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_OpenFileFolder As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TsBtnAddModel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsBtnAddActions As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsBtnAddDev As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsBtnAddCondition As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsBtnAddAction As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_ExportToExcel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents UploadFirmware_btn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStrip5 As System.Windows.Forms.ToolStrip
+    Friend WithEvents tab_Pojermanag As System.Windows.Forms.TabPage
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents SplitContainer5 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer6 As System.Windows.Forms.SplitContainer
+    Friend WithEvents Button10 As System.Windows.Forms.Button
+    Friend WithEvents Button9 As System.Windows.Forms.Button
+    Friend WithEvents Button8 As System.Windows.Forms.Button
+    Friend WithEvents CreateProject_btn As System.Windows.Forms.Button
+    Friend WithEvents mapping_txt As System.Windows.Forms.TextBox
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents EventITable_tbl As FlexCell.Grid
+    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Circulation_btn As System.Windows.Forms.Button
+    Friend WithEvents ManageUser_cbo As System.Windows.Forms.ComboBox
+    Friend WithEvents department_cbo As System.Windows.Forms.ComboBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents UserControl11 As NordaVik.UserControl1
+    Friend WithEvents ricLabel_Grb As System.Windows.Forms.Panel
+    Friend WithEvents dellabel_btn As System.Windows.Forms.Button
+    Friend WithEvents Addlabel_btn As System.Windows.Forms.Button
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents ProjectTitle_lab As System.Windows.Forms.Label
+
+End Class

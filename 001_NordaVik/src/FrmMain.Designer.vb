@@ -1,0 +1,55 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripButton11 As ToolStripButton
+    Friend WithEvents ToolStripButton13 As ToolStripButton
+    Friend WithEvents ToolStripButton12 As ToolStripButton
+    Friend WithEvents ToolStripSeparator20 As ToolStripSeparator
+    Friend WithEvents ToolStripButton14 As ToolStripButton
+    Friend WithEvents ToolStripButton15 As ToolStripButton
+    Friend WithEvents ToolStripButton16 As ToolStripButton
+    Friend WithEvents ToolStripButton19 As ToolStripButton
+    Friend WithEvents ToolStripSeparator22 As ToolStripSeparator
+    Friend WithEvents Tablet_DeleteRow As ToolStripButton
+    Friend WithEvents ToolStripButton3 As ToolStripButton
+    Friend WithEvents ToolStripButton9 As ToolStripButton
+    Friend WithEvents tab_Actions As TabPage
+    Friend WithEvents GrdEvent As FlexCell.Grid
+    Friend WithEvents ToolStrip4 As ToolStrip
+    Friend WithEvents ToolStripTextBox1 As ToolStripTextBox
+    Friend WithEvents ToolStripSplitButton1 As ToolStripSplitButton
+    Friend WithEvents ToolStripMenuItem7 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As ToolStripMenuItem
+    Friend WithEvents ToolStripButton1 As ToolStripButton
+    Friend WithEvents ToolStripSeparator16 As ToolStripSeparator
+    Friend WithEvents CB_roomName As ToolStripComboBox
+    Friend WithEvents Toopbt_Devlist As ToolStripButton
+    Friend WithEvents ProgressBar1 As ProgressBar
+    Friend WithEvents ToolStrip3 As ToolStrip
+    Friend WithEvents tsb_Undo As ToolStripButton
+    Friend WithEvents tsb_Redo As ToolStripButton
+    Friend WithEvents ToolStripSeparator14 As ToolStripSeparator
+    Friend WithEvents tsb_InsertRows As ToolStripButton
+    Friend WithEvents tsb_DeleteRows As ToolStripButton
+    Friend WithEvents tsb_MoveUp As ToolStripButton
+    Friend WithEvents tsb_MoveDown As ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As ToolStripSeparator
+    Friend WithEvents tsb_CellCopy As ToolStripButton
+    Friend WithEvents tsb_CellPaste As ToolStripButton
+    Friend WithEvents tsb_CellCut As ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+    Friend WithEvents tsb_RowsDisable As ToolStripButton
+    Friend WithEvents tsb_RowsEnable As ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As ToolStripSeparator
+    Friend WithEvents tsb_CellNav_Prev As ToolStripButton
+    Friend WithEvents tsb_CellNav_Next As ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Friend WithEvents tsb_IsDisableItemShow As ToolStripButton
+    Friend WithEvents tbn_ExpandAll As ToolStripButton
+    Friend WithEvents tsb_DefaultView As ToolStripButton
+    Friend WithEvents tsb_ShowObject As ToolStripButton
+    Friend WithEvents tsb_ActionGroup As ToolStripButton
+    Friend WithEvents tsb_HideCondictions As ToolStripButton
+    Friend WithEvents tsb_HideAttributesRows As ToolStripButton
+End Class

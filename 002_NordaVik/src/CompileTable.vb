@@ -1,0 +1,8 @@
+Imports FlexCell
+Imports Newtonsoft.Json
+
+Public Class CompileTable
+
+
+
+End Class

@@ -1,0 +1,6 @@
+Imports DevComponents.DotNetBar
+
+Public Class CompositeForm
+
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class FrmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tsb_CellCut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsb_RowsDisable As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_RowsEnable As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsb_ShowObject As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_DefaultView As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_HideCondictions As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_HideAttributesRows As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsb_UpdateAllResourceList As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_ExportToExcel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_SaveFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsb_Compile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_DownLoad As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_SetTreeViewVisableOrNot As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_OpenFileFolder As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_SyncConfigFiles As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents tv_ResourceTree As NordaVik.TreeViewEx
+    Friend WithEvents tsb_Undo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_Redo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TsBtnAddModel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbn_ExpandAll As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_CellNav_Prev As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsb_CellNav_Next As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents RtxOutput As System.Windows.Forms.RichTextBox
+    Friend WithEvents Grid_ErrList As FlexCell.Grid
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents 更新基类ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 更新条件ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 更新RCU模型ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsb_ActionGroup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents 更新外设模型ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lab_EditingFileNale As System.Windows.Forms.Label
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents 导出节点ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 导入节点ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FtpIcon_lab As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents CustomInstaller1 As MySql.Data.MySqlClient.CustomInstaller
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel2 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents CompileSchedule As System.Windows.Forms.ToolStripProgressBar
+End Class
