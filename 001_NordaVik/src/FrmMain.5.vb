@@ -28,42 +28,6 @@ Partial Public Class FrmMain
 
     'Windows 窗体设计器所必需的
 
-    Private Sub ToolStripButton14_Click(sender As Object, e As EventArgs) Handles ToolStripButton14.Click
-        ' Table commands do nothing until a configuration has been opened and the table object
-        ' created.
-        If IsNothing(_TableInteraction) Then Return
-        _TableInteraction.AddSceneLine("", "")
-    End Sub
-
-    Private Sub ToolStripButton16_Click(sender As Object, e As EventArgs) Handles ToolStripButton16.Click
-        If IsNothing(_TableInteraction) Then Return
-        ' Paths are joined by plain concatenation, so the data and model directories must each end
-        ' with a separator.
-        Dim DevmodelDir As String = g_DataDir_Path & g_ModelDir_Path & "485Model\"
-        _TableInteraction.AddToTableDevMode(DevmodelDir)
-    End Sub
-
-    Private Sub Tablet_DeleteRow_Click(sender As Object, e As EventArgs) Handles Tablet_DeleteRow.Click
-        If IsNothing(_TableInteraction) Then Return
-        '获取所选中的Node 
-        _TableInteraction.SelectRowNode()
-    End Sub
-
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
-        If IsNothing(_TableInteraction) Then Return
-        _TableInteraction.LaunchService()
-    End Sub
-
-    Private Sub ToolStripMenuItem16_Click(sender As Object, e As EventArgs)
-        If IsNothing(_TableInteraction) Then Return
-        _TableInteraction.CopySceneActionData()
-    End Sub
-
-    Private Sub ToolStripMenuItem17_Click(sender As Object, e As EventArgs)
-        If IsNothing(_TableInteraction) Then Return
-        _TableInteraction.GlueSceneActionData()
-    End Sub
-
     Private Sub ToolStripButton11_Click(sender As Object, e As EventArgs) Handles ToolStripButton11.Click
         If IsNothing(_TableInteraction) Then Return
 
@@ -80,7 +44,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub ToolStripButton10_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton10_Click(sender As Object, e As EventArgs) Handles ToolStripButton10.Click
         Cursor = Cursors.WaitCursor
         Try
                 If IsNothing(_TableInteraction) Then
@@ -258,7 +222,7 @@ Partial Public Class FrmMain
         End Using
     End Sub
 
-    Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs) Handles ToolStripButton5.Click, ToolStripButton17.Click
         If Releaseflag = True And Not IsNothing(TvwMain.SelectedNode) Then
             Releaseflag = False
             ' The same lock as configuration release keeps firmware release from starting twice.
@@ -327,7 +291,7 @@ Partial Public Class FrmMain
         End If
     End Sub
 
-    Private Sub ToolStripButton18_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton18_Click(sender As Object, e As EventArgs) Handles ToolStripButton18.Click
         Dim sbShow = New StringBuilder()
         sbShow.AppendLine(String.Format("{0}:{1}", Application.ProductName, Application.ProductVersion))
         sbShow.AppendLine("优化了PLC 调光模块 自检功率无法保存数值的问题")
@@ -373,7 +337,7 @@ Partial Public Class FrmMain
         End If
 
     End Sub
-    Private Sub ToolStripButton20_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton20_Click(sender As Object, e As EventArgs) Handles ToolStripButton20.Click
         Dim Updata As New UpdataDevMode()
         Updata.Author = Account
         Updata.ShowDialog()
@@ -399,7 +363,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub ToolStripButton21_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton21_Click(sender As Object, e As EventArgs) Handles ToolStripButton21.Click
         Dim errinfo As String = "" '先声明一个变量用来接收返回的错误信息
         '如果处于不可以发布状态则退出
         If Releaseflag = True And Not IsNothing(TvwMain.SelectedNode) Then
@@ -426,7 +390,7 @@ Partial Public Class FrmMain
         frm.ShowDialog()
     End Sub
 
-    Private Sub ToolStripButton22_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton22_Click(sender As Object, e As EventArgs) Handles ToolStripButton22.Click
         Dim errinfo As String = "" '先声明一个变量用来接收返回的错误信息
         '如果处于不可以发布状态则退出
         If Releaseflag = True And Not IsNothing(TvwMain.SelectedNode) Then
@@ -463,18 +427,5 @@ Partial Public Class FrmMain
         Return EnconDev
     End Function
 
-    'Form 重写 Dispose，以清理组件列表。
-    <System.Diagnostics.DebuggerNonUserCode()>
-    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        Try
-            ' components holds designer-created components and is disposed only on an explicit
-            ' Dispose call.
-            If disposing AndAlso components IsNot Nothing Then
-                components.Dispose()
-            End If
-        Finally
-            MyBase.Dispose(disposing)
-        End Try
-    End Sub
 
 End Class

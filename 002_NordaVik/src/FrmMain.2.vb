@@ -381,7 +381,7 @@ Partial Public Class FrmMain
             _project.ReDim_RoomType(RoomTypes.Count - 1)
             For Each roomTypeItem In RoomTypes
                 CatograyCount = 0
-                Dim roomTypeNode As TreeNode = hotelNode.Nodes.Add(roomTypeItem.bt) '添加房型
+                Dim roomTypeNode As TreeNode = hotelNode.Nodes.Add(roomTypeItem.RoomType) '添加房型
 
                 roomTypeNode.ForeColor = Color.Black
                 roomTypeNode.NodeFont = New Font("宋体", 9, FontStyle.Bold)
@@ -395,7 +395,7 @@ Partial Public Class FrmMain
                 Dim xmlFile = ftpfield & "\" & roomTypeItem.XmlFile
                 Dim fieldFirwait = g_DataDir_Path & g_Firmware_Path
                 strutRoomType.structRoomType_ID = CInt(roomTypeItem.RoomTypeIdx)
-                strutRoomType.structRoomType_Name = roomTypeItem.bt
+                strutRoomType.structRoomType_Name = roomTypeItem.RoomType
                 strutRoomType.structRoomType_XML_Filename = roomTypeItem.XmlFile
                 strutRoomType.structRoomType_Passwread = roomTypeItem.PassWord
                 strutRoomType.structRoomType_CfgCurrVer = roomTypeItem.CfgCurrVer
@@ -506,7 +506,7 @@ Partial Public Class FrmMain
             Dim roomTypeInfo As New RoomType()
             roomTypeInfo.RoomTypeIdx = dr("ROOM_TYPE_OLD_ID").ToString
             roomTypeInfo.HotelID = dr("HOTEL_OLD_ID").ToString
-            roomTypeInfo.bt = dr("ROOM_TYPE_NAME").ToString
+            roomTypeInfo.RoomType = dr("ROOM_TYPE_NAME").ToString
             roomTypeInfo.BinFile = dr("CONFIG_BIN").ToString
             roomTypeInfo.BinFileMd5 = dr("CONFIG_BIN_MD5").ToString
             roomTypeInfo.XmlFile = dr("CONFIG_XML").ToString

@@ -234,6 +234,12 @@ Partial Class FrmMain
         Me.ToolStripButton15 = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripButton16 = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripButton19 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripButton9 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripButton17 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripButton18 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripButton20 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripButton21 = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripButton22 = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripSeparator22 = New System.Windows.Forms.ToolStripSeparator()
         Me.Tablet_DeleteRow = New System.Windows.Forms.ToolStripButton()
         Me.ToolStripButton3 = New System.Windows.Forms.ToolStripButton()
@@ -2390,7 +2396,7 @@ Partial Class FrmMain
         '
         'toopMax
         '
-        Me.toopMax.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripSeparator18, Me.ToolStripButton6, Me.ToolStripButton7, Me.ToolStripButton8, Me.ToolStripSeparator19, Me.T_OpenfileXML, Me.ToolStripButton10, Me.ToolStripButton11, Me.ToolStripButton12, Me.ToolStripButton13, Me.ToolStripSeparator20, Me.ToolStripButton14, Me.ToolStripButton15, Me.ToolStripButton16, Me.ToolStripButton19, Me.ToolStripSeparator22, Me.Tablet_DeleteRow, Me.ToolStripButton3})
+        Me.toopMax.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripSeparator18, Me.ToolStripButton6, Me.ToolStripButton7, Me.ToolStripButton8, Me.ToolStripSeparator19, Me.T_OpenfileXML, Me.ToolStripButton10, Me.ToolStripButton11, Me.ToolStripButton12, Me.ToolStripButton13, Me.ToolStripSeparator20, Me.ToolStripButton14, Me.ToolStripButton15, Me.ToolStripButton16, Me.ToolStripButton19, Me.ToolStripSeparator22, Me.Tablet_DeleteRow, Me.ToolStripButton3, Me.ToolStripButton9, Me.ToolStripButton17, Me.ToolStripButton21, Me.ToolStripButton22, Me.ToolStripButton20, Me.ToolStripButton18})
         Me.toopMax.Location = New System.Drawing.Point(0, 0)
         Me.toopMax.Name = "toopMax"
         Me.toopMax.Size = New System.Drawing.Size(836, 40)
@@ -2547,6 +2553,54 @@ Partial Class FrmMain
         Me.ToolStripButton19.Text = "导出"
         Me.ToolStripButton19.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
         Me.ToolStripButton19.ToolTipText = "将文件导出到Excel表格"
+        '
+        'ToolStripButton9
+        '
+        Me.ToolStripButton9.ForeColor = System.Drawing.Color.Blue
+        Me.ToolStripButton9.Name = "ToolStripButton9"
+        Me.ToolStripButton9.Size = New System.Drawing.Size(36, 37)
+        Me.ToolStripButton9.Text = "发布"
+        Me.ToolStripButton9.ToolTipText = "将逻辑表发布至项目视图中选定的房型"
+        '
+        'ToolStripButton17
+        '
+        Me.ToolStripButton17.ForeColor = System.Drawing.Color.Blue
+        Me.ToolStripButton17.Name = "ToolStripButton17"
+        Me.ToolStripButton17.Size = New System.Drawing.Size(60, 37)
+        Me.ToolStripButton17.Text = "固件发布"
+        Me.ToolStripButton17.ToolTipText = "发布选定房型的固件"
+        '
+        'ToolStripButton18
+        '
+        Me.ToolStripButton18.ForeColor = System.Drawing.Color.Blue
+        Me.ToolStripButton18.Name = "ToolStripButton18"
+        Me.ToolStripButton18.Size = New System.Drawing.Size(60, 37)
+        Me.ToolStripButton18.Text = "版本说明"
+        Me.ToolStripButton18.ToolTipText = "显示本程序的版本说明"
+        '
+        'ToolStripButton20
+        '
+        Me.ToolStripButton20.ForeColor = System.Drawing.Color.Blue
+        Me.ToolStripButton20.Name = "ToolStripButton20"
+        Me.ToolStripButton20.Size = New System.Drawing.Size(60, 37)
+        Me.ToolStripButton20.Text = "更新模型"
+        Me.ToolStripButton20.ToolTipText = "更新设备模型"
+        '
+        'ToolStripButton21
+        '
+        Me.ToolStripButton21.ForeColor = System.Drawing.Color.Blue
+        Me.ToolStripButton21.Name = "ToolStripButton21"
+        Me.ToolStripButton21.Size = New System.Drawing.Size(60, 37)
+        Me.ToolStripButton21.Text = "回路设置"
+        Me.ToolStripButton21.ToolTipText = "设置房型的回路信息"
+        '
+        'ToolStripButton22
+        '
+        Me.ToolStripButton22.ForeColor = System.Drawing.Color.Blue
+        Me.ToolStripButton22.Name = "ToolStripButton22"
+        Me.ToolStripButton22.Size = New System.Drawing.Size(60, 37)
+        Me.ToolStripButton22.Text = "节能属性"
+        Me.ToolStripButton22.ToolTipText = "设置节能属性"
         '
         'ToolStripSeparator22
         '

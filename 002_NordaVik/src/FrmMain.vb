@@ -14,8 +14,6 @@ Partial Public Class FrmMain
     Dim _ConfigInfo As GridModel.DeviceEventModel.ConfigInfoStuct
     Public _project As ProjectInfo
     Private _grdModel As GridModel.DeviceEventModel
-    Private Property Account As String
-    Private Property AccountAuth As AccountAuth
     Private _basicClass As DeviceObjectClasses
     Private _condictions As ConfigActionConcitons
 
@@ -83,6 +81,12 @@ Partial Public Class FrmMain
     Public WithEvents ToolStripButton15 As ToolStripButton
     Public WithEvents ToolStripButton16 As ToolStripButton
     Public WithEvents ToolStripButton19 As ToolStripButton
+    Public WithEvents ToolStripButton9 As ToolStripButton
+    Public WithEvents ToolStripButton17 As ToolStripButton
+    Public WithEvents ToolStripButton18 As ToolStripButton
+    Public WithEvents ToolStripButton20 As ToolStripButton
+    Public WithEvents ToolStripButton21 As ToolStripButton
+    Public WithEvents ToolStripButton22 As ToolStripButton
     Public WithEvents ToolStripSeparator22 As ToolStripSeparator
     Public WithEvents Table_action As Grid
     Public WithEvents Tablet_DeleteRow As ToolStripButton

@@ -42,6 +42,10 @@ Public NotInheritable Class RowNode
         ModelAttribute_XiaoBaoCMD
         ModelAttributes_DeviceExists
         ModelAttribute_DeviceExists
+        ContextualModelActions
+        ContextualModelAction
+        DeviceEventCondition
+        DeviceObjectItem
     End Enum
 
     Public Enum CfgTypeEnum

@@ -60,7 +60,7 @@ Partial Public Class DeviceEventModel
             ' Old rows are matched by name, and a value is kept only if the new definition still
             ' accepts it. Otherwise the row keeps the default from AppendActionMode. Old entries
             ' with no counterpart in the file are dropped, and the new order follows the file.
-            Dim find = oldActions.Find(Function(x) x.ActionType = action.Name)
+            Dim find = oldActions.Find(Function(x) x.Name = action.Name)
             If find IsNot Nothing Then
                 If tag.IsRange(find.DeviceType) Then
                     tag.Value = find.DeviceType
@@ -84,7 +84,7 @@ Partial Public Class DeviceEventModel
         For Each action In dest.Conction
             Dim rowNode = AppendActionCondition(action)
             Dim tag = CType(rowNode.Tag, AttributeRowNodeTag)
-            Dim find = oldActions.Find(Function(x) x.ActionType = action.Name)
+            Dim find = oldActions.Find(Function(x) x.Name = action.Name)
             If find IsNot Nothing Then
                 If tag.IsRange(find.DeviceType) Then
                     tag.Value = find.DeviceType
@@ -158,7 +158,7 @@ Partial Public Class DeviceEventModel
             For Each attributeType In objectType.Attributes
                 Dim rowNode = AppendObjectAttribute(attributeType)
                 Dim tag = CType(rowNode.Tag, AttributeRowNodeTag)
-                Dim find = oldAttributes.Find(Function(x) x.DeviceAttr = attributeType.Name)
+                Dim find = oldAttributes.Find(Function(x) x.Name = attributeType.Name)
                 If find IsNot Nothing Then
                     ' Only values that pass IsRange for the new attribute definition are carried
                     ' over. The alias travels with the value, not on its own.
@@ -190,7 +190,7 @@ Partial Public Class DeviceEventModel
                 ' The matched event's child rows (its conditions and actions) are moved under the
                 ' new event node, so the configuration survives the reload. A new event gets one
                 ' empty condition item.
-                Dim find = oldEvents.Find(Function(x) x.DeviceEvent = eventType.Name)
+                Dim find = oldEvents.Find(Function(x) x.Name = eventType.Name)
                 If find Is Nothing Then
                     childRowNode.AddNode(CreateRowNode(RowNode.RowTypeEnum.DeviceEventConditionItem))
                 Else

@@ -15,12 +15,9 @@ Partial Public Class DeviceEventModel
 #End Region
 
 #Region "事件/代理"
-    Protected Friend Property SkipCellChange As Boolean
-    Public Property BasicClasses As DeviceObjectClasses
 #End Region
 
 #Region "Grid控件"
-    Public Property Grid As Grid
 
 #End Region
 

@@ -1,6 +1,6 @@
 Imports System.Text
 Imports System.Windows.Forms
-Imports NordaVik.Cmd
+Imports Cmd = NordaVik
 Imports DevComponents.DotNetBar
 Imports FlexCell
 Imports System.Drawing

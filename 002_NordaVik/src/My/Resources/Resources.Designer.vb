@@ -119,6 +119,26 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
+        Friend ReadOnly Property _5() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("5", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
+        Friend ReadOnly Property _6() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("6", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
         Friend ReadOnly Property Syncerror() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Syncerror", resourceCulture)
@@ -142,6 +162,16 @@ Namespace My.Resources
         Friend ReadOnly Property SyncTrue() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("SyncTrue", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
+        Friend ReadOnly Property 微信图片_20231124154349() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("微信图片_20231124154349", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
