@@ -69,7 +69,7 @@ Public Class BFrmLogin
 
     Private Function GetAccountAuth(user As String, pwd As String, appid As Integer) As LoginReturn
         'Post
-        Dim res = HttpMothod.PostData("http://203.0.113.10:90/OTApi/Login", $"Uid={Uri.EscapeDataString(user)}&Pwd={Uri.EscapeDataString(pwd)}&appid={_appid}")
+        Dim res = HttpMothod.PostData(My.Settings.LoginApiUrl, $"Uid={Uri.EscapeDataString(user)}&Pwd={Uri.EscapeDataString(pwd)}&appid={_appid}")
 
         If String.IsNullOrWhiteSpace(res) Then
             Throw New Exception($"用户鉴权异常，请联系管理员")

@@ -17,8 +17,8 @@ Public Class MssqlCmdHelper
     ''' </summary>
     ''' <remarks></remarks>
     Sub New()
-        FiledSuffix = "["c
-        FiledPrefix = "]"c
+        FiledSuffix = "]"c
+        FiledPrefix = "["c
     End Sub
 
 #End Region
@@ -154,4 +154,35 @@ Public Class SqliteDataParam
     End Enum
 
 #End Region
+End Class
+
+''' <summary>
+''' 数据库命令行操作辅助类（默认 MySQL，字段名用 ` 包围；Insert 的值以参数传给 DbExecutor）
+''' </summary>
+Public Class DbCmdHelper
+    Public Property FiledPrefix As Char = "`"c
+    Public Property FiledSuffix As Char = "`"c
+    Friend ReadOnly Params As New Dictionary(Of String, String)
+
+    Public Function SearchAll(tableName As String, where As String) As String
+        Dim sql As String = $"SELECT * FROM {FiledPrefix}{tableName}{FiledSuffix}"
+        If Not String.IsNullOrWhiteSpace(where) Then sql &= " WHERE " & where
+        Return sql
+    End Function
+
+    Public Function Insert(tableName As String, values As Dictionary(Of String, String)) As String
+        Dim cols As New List(Of String)
+        Dim names As New List(Of String)
+        For Each kv In values
+            Dim p As String = "@p" & Params.Count
+            Params.Add(p, kv.Value)
+            cols.Add(FiledPrefix & kv.Key & FiledSuffix)
+            names.Add(p)
+        Next
+        Return $"INSERT INTO {FiledPrefix}{tableName}{FiledSuffix} ({String.Join(",", cols)}) VALUES ({String.Join(",", names)})"
+    End Function
+
+    Public Function DbUpdate(dbName As String, tableName As String, setValues As String, where As String) As String
+        Return $"UPDATE {FiledPrefix}{dbName}{FiledSuffix}.{FiledPrefix}{tableName}{FiledSuffix} SET {setValues} WHERE {where}"
+    End Function
 End Class

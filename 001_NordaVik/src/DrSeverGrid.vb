@@ -13,6 +13,18 @@ Public Class DrSeverGrid
     Public G_SceneID As Int32
     Public ColumnAnothername As Dictionary(Of String, String)
     Public InsertColumn As Int32
+    ''' <summary>
+    ''' 表格固定位置：行 1-5 为表头（设备名、功能类型、功能名、回路号、回路名），列 1/3/6 为设备名、场景号、场景属性。
+    ''' </summary>
+    Public Enum Dic_DgridCellIndex
+        _devname = 1
+        _typeval = 2
+        _typename = 3
+        _Devdetatil = 4
+        _Enumitem = 5
+        _Scenen = 3
+        _Callfunction = 6
+    End Enum
     Public Sub New(devlList As Dictionary(Of String, DeviceModel),
                    ActionConfiguration As List(Of TableRowTag),
                    Dgrid As Grid, bname As String, Cname As String)

@@ -1,6 +1,5 @@
 Option Compare Text
 
-Imports System.Net.Sockets.Socket
 Imports System.Threading
 Imports System.Net
 Imports System.Net.Sockets
@@ -625,7 +624,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
         _rBtncount += 1
         ' The first change event is ignored, so panels switch only from the second change onward.
         If _rBtncount > 1 Then
@@ -637,7 +636,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
         If RadioButton2.Checked Then
             Panel1.Visible = False
             Panel2.BringToFront()
@@ -676,7 +675,7 @@ Partial Public Class FrmCSeriesConfig
         Return dataBuff
     End Function
 
-    Private Sub BtnCheckSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnCheckSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnCheckSetting.Click
         ' In VB, True converts to -1, so this is true exactly when network mode is selected.
         If RadioButton1.Checked = -1 Then
             Dim row1 As Integer

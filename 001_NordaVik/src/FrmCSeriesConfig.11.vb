@@ -45,7 +45,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
 
-    Private Sub CheckBoxSet_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBoxSet_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxSet.CheckedChanged
         ' The next state is read from the caption rather than from Checked. The caption must
         ' therefore start as one of strings 82 or 83, or the picker never becomes enabled.
         If Me.CheckBoxSet.Text = $"{LanguageData.StringList(83)}" Then
@@ -114,7 +114,7 @@ Partial Public Class FrmCSeriesConfig
 #End Region
 
 #Region "网络设置"
-    Private Sub Button21_Click(sender As Object, e As EventArgs)
+    Private Sub Button21_Click(sender As Object, e As EventArgs) Handles Button21.Click
         RDSetMAC()
     End Sub
 
@@ -399,7 +399,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub CheckBox33_Click(sender As Object, e As EventArgs)
+    Private Sub CheckBox33_Click(sender As Object, e As EventArgs) Handles CheckBox33.Click
         ' A server address is only accepted on top of DHCP or static IP. The box is unchecked
         ' again before the message so the payload never carries a server block alone.
         If Me.CheckBox31.Checked = False AndAlso Me.CheckBox32.Checked = False Then
@@ -423,7 +423,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub CheckBox33_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox33_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox33.CheckedChanged
         If Me.CheckBox33.Checked Then
             SetServerBtnState(True)
         Else
@@ -569,7 +569,7 @@ Partial Public Class FrmCSeriesConfig
         End Select
     End Sub
 
-    Private Sub BtnSetMQTT_Click(sender As Object, e As EventArgs)
+    Private Sub BtnSetMQTT_Click(sender As Object, e As EventArgs) Handles BtnSetMQTT.Click
         Dim aliProductKeyB As Boolean = Me.CheckBox8.Checked
         Dim aliDevNameB As Boolean = Me.CheckBox9.Checked
         Dim aliDevKeyB As Boolean = Me.CheckBox10.Checked

@@ -8,6 +8,7 @@ Imports NordaVik.FrmCSeriesConfig
 Imports System.Management
 Imports System.IO
 Imports System.IO.Compression
+Imports DotNetProjects.DhcpServer
 
 Partial Public Class FrmCSeriesConfig
 
@@ -227,7 +228,7 @@ Partial Public Class FrmCSeriesConfig
 
     End Sub
 
-    Private Sub CBoMandateEndTime_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CBoMandateEndTime_CheckedChanged(sender As Object, e As EventArgs) Handles CBoMandateEndTime.CheckedChanged
         If CBoMandateEndTime.Checked = True Then
             Dim month = Now.Month.ToString().PadLeft(0)
             ' The end time is set 80 years ahead. Each part is zero-padded to two digits so
@@ -239,7 +240,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub CBoRoomTpRemark_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CBoRoomTpRemark_CheckedChanged(sender As Object, e As EventArgs) Handles CBoRoomTpRemark.CheckedChanged
         If CBoRoomTpRemark.Checked = True And CBoRoomNuRemark.Checked = False Then
 
             Network_cke.Checked = False
@@ -262,7 +263,7 @@ Partial Public Class FrmCSeriesConfig
 
     End Sub
 
-    Private Sub Getfile_btn_Click(sender As Object, e As EventArgs)
+    Private Sub Getfile_btn_Click(sender As Object, e As EventArgs) Handles Getfile_btn.Click
 
         If String.IsNullOrEmpty(ComboBox16.Text) Then
             MsgBox("未选择房型")
@@ -430,7 +431,7 @@ Partial Public Class FrmCSeriesConfig
 
     End Function
 
-    Private Sub CheckBox36_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox36_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox36.CheckedChanged
         If CheckBox36.Checked = True Then
             Button37.Enabled = True
             Button45.Enabled = True
@@ -444,7 +445,7 @@ Partial Public Class FrmCSeriesConfig
     '固件升级 false云 true本地
 
 
-    Private Sub Button37_Click(sender As Object, e As EventArgs)
+    Private Sub Button37_Click(sender As Object, e As EventArgs) Handles Button37.Click
         ' False goes with the .hex firmware path. Button45 sets True for the .dat path.
         _UpgradeType = False
         If (String.IsNullOrEmpty(ComboBox30.Text)) Then
@@ -524,13 +525,13 @@ Partial Public Class FrmCSeriesConfig
 
     End Sub
 
-    Private Sub ComboBox30_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox30_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox30.SelectedIndexChanged
         ' Items come only from DownloadRoonTypeFile keys, so the lookup finds the full local
         ' path for the chosen name.
         ComboBox30.Tag = DownloadRoonTypeFile.Item(ComboBox30.Text)
     End Sub
 
-    Private Sub Button45_Click(sender As Object, e As EventArgs)
+    Private Sub Button45_Click(sender As Object, e As EventArgs) Handles Button45.Click
         _UpgradeType = True
         If (String.IsNullOrEmpty(TextBox63.Text)) Then
             MsgBox("云配置为空")
@@ -546,7 +547,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
 
-    Private Sub CboLocalIPInfo_DropDown(sender As Object, e As EventArgs)
+    Private Sub CboLocalIPInfo_DropDown(sender As Object, e As EventArgs) Handles CboLocalIPInfo.DropDown
         CboLocalIPInfo.Items.Clear()
         CboLocalIPInfo.Items.AddRange(GetLocalIp.ToArray)
     End Sub
@@ -565,7 +566,7 @@ Partial Public Class FrmCSeriesConfig
         Dhcp_table.Column(3).Width = 100
         Dhcp_table.Column(4).Width = 100
     End Sub
-    Private Sub ComboBox31_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox31_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox31.SelectedIndexChanged
 
         ' Defaults are restored first. The direct modes lower the interval to 1, and
         ' threadIsflag is set True only once a search thread is about to start.
@@ -767,8 +768,6 @@ Partial Public Class FrmCSeriesConfig
             Console.WriteLine("======================================")
         End If
     End Sub
-    Private Delegate Sub theSetButton25Enabledshow()
-    Private Delegate Sub theSetDhcp_tableshow(IPadd As String, mac As String)
     Public Sub SetRegistData(Text As String, porttype As Integer)
         If String.IsNullOrEmpty(Text) Then
             Exit Sub
@@ -805,7 +804,7 @@ Partial Public Class FrmCSeriesConfig
         End If
         logqe.Enqueue((strg, c))
     End Sub
-    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
         RichText_Debug.Clear()
         logqe.Clear()
     End Sub
@@ -818,7 +817,7 @@ Partial Public Class FrmCSeriesConfig
         RichText_Debug.SelectionColor = cor
         RichText_Debug.ScrollToCaret()
     End Sub
-    Private Sub ric_DhcpLog_TextChanged(sender As Object, e As EventArgs)
+    Private Sub ric_DhcpLog_TextChanged(sender As Object, e As EventArgs) Handles RichText_Debug.TextChanged
         ' Above 1,555,000 characters, the first 4000 are replaced by "...", a net loss of
         ' 3997. The edit fires TextChanged again, which trims further while still over the
         ' limit.
@@ -828,7 +827,7 @@ Partial Public Class FrmCSeriesConfig
         End If
         RichText_Debug.ScrollToCaret()
     End Sub
-    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
         ' Hiding needs no password; showing requires one.
         If isDhcp Then
             ToolStripButton2.Text = "显示信息"
@@ -848,7 +847,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
         InitDHCPTable()
     End Sub
 

@@ -47,11 +47,11 @@ Partial Class FrmCSeriesConfig
         MyBase.Show()
     End Sub
 
-    Private Sub Button38_Click(sender As Object, e As EventArgs)
+    Private Sub Button38_Click(sender As Object, e As EventArgs) Handles Button38.Click
         TSMSwitchHotel_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub CheckBox37_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox37_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox37.CheckedChanged
         ' Only checking the box prompts. OK keeps it checked and Cancel unchecks it. Unchecking
         ' does not re-enter this branch.
         If CheckBox37.Checked Then
@@ -60,7 +60,7 @@ Partial Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub Button40_Click(sender As Object, e As EventArgs)
+    Private Sub Button40_Click(sender As Object, e As EventArgs) Handles Button40.Click
         ' The dialog is created once and reused, so its handlers are attached only once and its
         ' events never fire twice.
         If IsNothing(formlog) Then
@@ -142,21 +142,21 @@ Partial Class FrmCSeriesConfig
         Return result
     End Function
 
-    Private Sub ComboBox16_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox16_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox16.SelectedIndexChanged
     End Sub
 
-    Private Sub Button41_Click(sender As Object, e As EventArgs)
+    Private Sub Button41_Click(sender As Object, e As EventArgs) Handles Button41.Click
         ' Setting Rows to 1 removes every data row and keeps only row 0. This is why counts
         ' elsewhere use Rows - 1.
         GrdRCUHost.Rows = 1
     End Sub
 
-    Private Sub ToolStripTextBox2_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub ToolStripTextBox2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles ToolStripTextBox2.KeyPress
         ' Only digits and backspace get through typing. Pasted text is not filtered here.
         e.Handled = Not String.Format("0123456789{0}", vbBack).Contains(CStr(e.KeyChar))
     End Sub
 
-    Public Sub ToolStripButton6_Click(sender As Object, e As EventArgs)
+    Public Sub ToolStripButton6_Click(sender As Object, e As EventArgs) Handles ToolStripButton6.Click
         ' The button caption is the running state: "启动" means idle and "停止" means searching.
         If ToolStripButton6.Text = "启动" Then
             ' CInt throws on empty or non-numeric text. The third and fourth boxes allow 0 to 255,

@@ -60,7 +60,7 @@ Partial Public Class FrmCSeriesConfig
     ''' field initializers in declaration order, and moving it above would leave it at 0. Received
     ''' payload is read from offset 15.
     ''' </summary>
-    ReadOnly startIndex As Integer = _dataHeadLength '接收缓冲区数据偏移量 
+    Dim startIndex As Integer = _dataHeadLength '接收缓冲区数据偏移量 
 
     ''' <summary>
     ''' Keys are sequence numbers held as strings. A duplicate key makes Dictionary.Add throw.

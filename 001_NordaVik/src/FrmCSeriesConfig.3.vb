@@ -263,11 +263,11 @@ Partial Public Class FrmCSeriesConfig
         label.Enabled = switchs
         label.Visible = switchs
     End Sub
-    Private Sub ComboBox16_DropDown(sender As Object, e As EventArgs)
+    Private Sub ComboBox16_DropDown(sender As Object, e As EventArgs) Handles ComboBox16.DropDown
         Dim ProjectNumber2 As String = TextBox9.Text
         QueryProjectRoomType(ProjectNumber2)
     End Sub
-    Private Sub ComboBox16_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ComboBox16_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox16.TextChanged
 
         ' The first room-type entry (StringList(201)) keeps the room number list. Picking any
         ' other type empties it so it is refilled for that type.
@@ -309,12 +309,12 @@ Partial Public Class FrmCSeriesConfig
             Console.WriteLine(String.Format("RoomType Error:{0}", ex.Message))
         End Try
     End Sub
-    Private Sub ComboBox17_DropDown(sender As Object, e As EventArgs)
+    Private Sub ComboBox17_DropDown(sender As Object, e As EventArgs) Handles ComboBox17.DropDown
         Dim projectNumber2 As String = TextBox9.Text
         Dim roomType As String = ComboBox16.Text
         QueryProjectRoomNumber(projectNumber2, roomType)
     End Sub
-    Private Sub ComboBox17_TextChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ComboBox17_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox17.TextChanged
         Iptype_txt.Text = ""
         Loadip_txt.Text = ""
         IPMask_txt.Text = ""
@@ -565,7 +565,7 @@ Partial Public Class FrmCSeriesConfig
         serialPortSetting.ShowDialog()
     End Sub
 
-    Private Sub TSMSwitchHotel_Click(sender As Object, e As EventArgs)
+    Private Sub TSMSwitchHotel_Click(sender As Object, e As EventArgs) Handles TSMSwitchHotel.Click
         Dim switchHotel As Boolean
         ' Switching is allowed only when this user is the one saved at the last logout.
         If My.Settings.UserName = _userNames Then
@@ -585,7 +585,7 @@ Partial Public Class FrmCSeriesConfig
         newHotelList.Buttin5click()
 
     End Sub
-    Private Sub 切换用户ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 切换用户ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem.Click
 
 
         If _connectStatus Then
@@ -609,11 +609,11 @@ Partial Public Class FrmCSeriesConfig
         Close()
     End Sub
 
-    Private Sub 退出ToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub 退出ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemExit.Click
         Close()
     End Sub
 
-    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs)
+    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
         FrmAboutDialog.ShowDialog()
     End Sub
     ''' <summary>

@@ -299,6 +299,11 @@ Partial Public Class FrmCSeriesConfig
                 D9CmdReadConfigData1(dataBuff)
                 Exit Sub
             End If
+            If dataBuff(15) = &H2 And dataBuff(16) = &H54 Then
+                RebootPrompt(Label58, BitConverter.ToUInt32(dataBuff, 20), Color.Blue)
+                RebootPrompt(Label56, BitConverter.ToUInt32(dataBuff, 28), Color.Blue)
+                Exit Sub
+            End If
         End If
 
         Dim configVerInfos As Byte() = New Byte(3) {}

@@ -221,7 +221,6 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Delegate Sub delegate_MQTTInfo_Change(txt As String, ByVal Texts As Object)
     Public Sub RefreshMQTTInfo(txt As String, ByVal Texts As Object)
         If Me.InvokeRequired Then
             Dim d As New delegate_MQTTInfo_Change(AddressOf RefreshMQTTInfo)
@@ -237,7 +236,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub Button24_Click(sender As Object, e As EventArgs)
+    Private Sub Button24_Click(sender As Object, e As EventArgs) Handles Button24.Click
         RichTextBox1.Clear()
     End Sub
 
@@ -319,7 +318,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub TabControl2_Click(sender As Object, e As EventArgs)
+    Private Sub TabControl2_Click(sender As Object, e As EventArgs) Handles TabControl2.Click
         Select Case TabControl2.SelectedIndex
             Case 0
                 QueryProjectInfoList()
@@ -340,11 +339,11 @@ Partial Public Class FrmCSeriesConfig
         _SqlServer.Query(gridStr, _ProjectInfoLists, Grid1, "")
     End Sub
 
-    Private Sub Button7_Click(sender As Object, e As EventArgs)
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
         QueryProjectInfoList()
     End Sub
 
-    Private Sub Button10_Click(sender As Object, e As EventArgs)
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
         Dim ProjectNumber As String = TextBox2.Text
         Dim ProjectName As String = TextBox3.Text
         Dim ProjectAddress As String = TextBox19.Text
@@ -354,7 +353,7 @@ Partial Public Class FrmCSeriesConfig
         QueryProjectInfoList()
     End Sub
 
-    Private Sub Button9_Click(sender As Object, e As EventArgs)
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
         Dim tmpPN As String = String.Empty
         Dim tmpPName As String = String.Empty
         Dim tmpPAddress As String = String.Empty
@@ -382,7 +381,7 @@ Partial Public Class FrmCSeriesConfig
         QueryProjectInfoList()
     End Sub
 
-    Private Sub Button8_Click(sender As Object, e As EventArgs)
+    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         Dim delPN As String = TextBox2.Text
         Dim delPName As String = TextBox3.Text
         Dim delPAddress As String = TextBox19.Text
@@ -396,7 +395,7 @@ Partial Public Class FrmCSeriesConfig
         QueryProjectInfoList()
     End Sub
 
-    Private Sub Grid1_Click(Sender As Object, e As EventArgs)
+    Private Sub Grid1_Click(Sender As Object, e As EventArgs) Handles Grid1.Click
         If Grid1.ActiveCell.Row > 0 Then
             TextBox2.Text = Grid1.Cell(Grid1.ActiveCell.Row, 1).Text
             TextBox3.Text = Grid1.Cell(Grid1.ActiveCell.Row, 2).Text
@@ -412,11 +411,11 @@ Partial Public Class FrmCSeriesConfig
         _SqlServer.Query(gridStr, _RoomTypeLists, Grid2, "")
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs)
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         QueryRoomTypeList()
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs)
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         Dim ProjectNumber As String = TextBox14.Text
         Dim RoomType As String = TextBox13.Text
         Dim Remarks As String = TextBox17.Text
@@ -425,7 +424,7 @@ Partial Public Class FrmCSeriesConfig
         QueryRoomTypeList()
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs)
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         Dim tmpPN As String = String.Empty
         Dim tmpRT As String = String.Empty
         Dim tmpRemarks As String = String.Empty
@@ -449,7 +448,7 @@ Partial Public Class FrmCSeriesConfig
         QueryRoomTypeList()
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs)
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim delPN As String = TextBox14.Text
         Dim delRT As String = TextBox13.Text
         Dim delremarks As String = TextBox17.Text
@@ -461,7 +460,7 @@ Partial Public Class FrmCSeriesConfig
         QueryRoomTypeList()
     End Sub
 
-    Private Sub Grid2_Click(Sender As Object, e As EventArgs)
+    Private Sub Grid2_Click(Sender As Object, e As EventArgs) Handles Grid2.Click
         If Grid2.ActiveCell.Row > 0 Then
             TextBox14.Text = Grid2.Cell(Grid2.ActiveCell.Row, 1).Text
             TextBox13.Text = Grid2.Cell(Grid2.ActiveCell.Row, 2).Text
@@ -486,11 +485,11 @@ Partial Public Class FrmCSeriesConfig
         _SqlServer.Query(gridStr, _RoomInfoLists, Grid3, "")
     End Sub
 
-    Private Sub Button11_Click(sender As Object, e As EventArgs)
+    Private Sub Button11_Click(sender As Object, e As EventArgs) Handles Button11.Click
         QueryRoomInfoList()
     End Sub
 
-    Private Sub Button14_Click(sender As Object, e As EventArgs)
+    Private Sub Button14_Click(sender As Object, e As EventArgs) Handles Button14.Click
         Dim ProjectNumber As String = TextBox6.Text
         Dim RoomNumber As String = TextBox18.Text
         Dim RoomType As String = TextBox20.Text
@@ -505,7 +504,7 @@ Partial Public Class FrmCSeriesConfig
         QueryRoomInfoList()
     End Sub
 
-    Private Sub Button13_Click(sender As Object, e As EventArgs)
+    Private Sub Button13_Click(sender As Object, e As EventArgs) Handles Button13.Click
         Dim tmpPN As String = String.Empty
         Dim tmpRN As String = String.Empty
         Dim tmpRT As String = String.Empty
@@ -545,7 +544,7 @@ Partial Public Class FrmCSeriesConfig
         QueryRoomInfoList()
     End Sub
 
-    Private Sub Button12_Click(sender As Object, e As EventArgs)
+    Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
         Dim delPN As String = TextBox6.Text
         Dim delRN As String = TextBox18.Text
         Dim delRT As String = TextBox20.Text
@@ -567,7 +566,7 @@ Partial Public Class FrmCSeriesConfig
         QueryRoomInfoList()
     End Sub
 
-    Private Sub Grid3_Click(Sender As Object, e As EventArgs)
+    Private Sub Grid3_Click(Sender As Object, e As EventArgs) Handles Grid3.Click
         If Grid3.ActiveCell.Row > 0 Then
             TextBox6.Text = Grid3.Cell(Grid3.ActiveCell.Row, 1).Text
             TextBox18.Text = Grid3.Cell(Grid3.ActiveCell.Row, 2).Text

@@ -63,12 +63,12 @@ Partial Public Class FrmCSeriesConfig
     End Function
 
     '  查询设备
-    Private Sub BtnDevQuery_Click(sender As Object, e As EventArgs)
+    Private Sub BtnDevQuery_Click(sender As Object, e As EventArgs) Handles BtnDevQuery.Click
         QueryDevList()
     End Sub
 
     '  添加设备
-    Private Sub BtnDevAdd_Click(sender As Object, e As EventArgs)
+    Private Sub BtnDevAdd_Click(sender As Object, e As EventArgs) Handles BtnDevAdd.Click
 
         Dim projectNumber = ComboBox11.Text
         Dim roomType = ComboBox12.Text
@@ -97,7 +97,7 @@ Partial Public Class FrmCSeriesConfig
     ''' from the edit fields. Every one of the twelve columns must match, so all identical rows are
     ''' updated together. With no row selected, the old values stay empty strings.
     ''' </summary>
-    Private Sub Button16_Click(sender As Object, e As EventArgs)
+    Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
         Dim Mproject = String.Empty '工程
         Dim MroomType = String.Empty '房型
         Dim MconfigVersion = String.Empty '版本
@@ -161,7 +161,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
     '删除所选节点
-    Private Sub Button17_Click(sender As Object, e As EventArgs)
+    Private Sub Button17_Click(sender As Object, e As EventArgs) Handles Button17.Click
         Dim projectNumber = ComboBox11.Text
         Dim roomType = ComboBox12.Text
         Dim configVersion = TextBox11.Text
@@ -197,7 +197,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
     '配置信息事件
-    Private Sub GrdDevList_Click(Sender As Object, e As EventArgs)
+    Private Sub GrdDevList_Click(Sender As Object, e As EventArgs) Handles GrdDevList.Click
         If GrdDevLists.ActiveCell.Row > 0 Then
             ComboBox11.Text = GrdDevLists.Cell(GrdDevLists.ActiveCell.Row, 1).Text
             ComboBox12.Text = GrdDevLists.Cell(GrdDevLists.ActiveCell.Row, 2).Text
@@ -222,25 +222,25 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
     '工程编号下拉事件
-    Private Sub ComboBox11_DropDown(sender As Object, e As EventArgs)
+    Private Sub ComboBox11_DropDown(sender As Object, e As EventArgs) Handles ComboBox11.DropDown
         ' Rebuilt on every drop-down so newly added projects appear.
         ComboBox11.Items.Clear()
         Dim projectCodes As List(Of String) = New List(Of String)
         Dim selectFragment As String = "DISTINCT ProjectNumber"
         Dim dt As DataTable = _SqlServer.Query(selectFragment, _ProjectInfoLists, "")
         For index = 0 To dt.Rows.Count - 1
-            projectCodes.Add(CStr(dt(index)(0)))
+            projectCodes.Add(CStr(dt.Rows(index)(0)))
         Next
         ComboBox11.Items.AddRange(projectCodes.ToArray)
     End Sub
 
     '工程编号改变时触发的事件
-    Private Sub ComboBox11_TextChanged(sender As Object, e As EventArgs)
+    Private Sub ComboBox11_TextChanged(sender As Object, e As EventArgs) Handles ComboBox11.TextChanged
         ' Room types depend on the project, so they are refilled on the next drop-down.
         ComboBox12.Items.Clear()
     End Sub
 
-    Private Sub ComboBox12_DropDown(sender As Object, e As EventArgs)
+    Private Sub ComboBox12_DropDown(sender As Object, e As EventArgs) Handles ComboBox12.DropDown
         If ComboBox11.Text Is Nothing Then
             MsgBox(String.Format("{0}！", LanguageData.StringList(187)))
             Exit Sub
@@ -258,7 +258,7 @@ Partial Public Class FrmCSeriesConfig
         Dim whereFragment As String = String.Format("Where ProjectNumber = '{0}'", EscapeSqlValue(projectCode))
         Dim dt As DataTable = _SqlServer.Query(selectFragment, _RoomTypeLists, whereFragment)
         For index = 0 To dt.Rows.Count - 1
-            roomTypes.Add(CStr(dt(index)(0)))
+            roomTypes.Add(CStr(dt.Rows(index)(0)))
         Next
         ComboBox12.Items.AddRange(roomTypes.ToArray)
 
@@ -266,7 +266,7 @@ Partial Public Class FrmCSeriesConfig
 
 
     '跳转界面
-    Private Sub Button18_Click(sender As Object, e As EventArgs)
+    Private Sub Button18_Click(sender As Object, e As EventArgs) Handles Button18.Click
         _FrmAddDev = New FrmAddDevice
         Dim MsgResult As DialogResult = _FrmAddDev.ShowDialog
         If MsgResult = DialogResult.OK Then
@@ -279,7 +279,7 @@ Partial Public Class FrmCSeriesConfig
 
 #Region "获取主机信息"
 
-    Private Sub GrdRCUHost_Click(Sender As Object, e As EventArgs)
+    Private Sub GrdRCUHost_Click(Sender As Object, e As EventArgs) Handles GrdRCUHost.Click
         Try
             If GrdRCUHost.ActiveCell.Row <= 0 Then Exit Sub
             ' Column 8 must parse as an IP address and column 6 holds the MAC. A parse failure
@@ -316,7 +316,7 @@ Partial Public Class FrmCSeriesConfig
         End Try
     End Sub
 
-    Private Sub GrdRCUHost_CellChange(ByVal Sender As System.Object, ByVal e As FlexCell.Grid.CellChangeEventArgs)
+    Private Sub GrdRCUHost_CellChange(ByVal Sender As System.Object, ByVal e As FlexCell.Grid.CellChangeEventArgs) Handles GrdRCUHost.CellChange
         ' Rows − 1 leaves out the header row.
         LabelCount.Text = String.Format("{0}/{1}", CheckedCount(), GrdRCUHost.Rows - 1)
     End Sub
@@ -358,11 +358,11 @@ Partial Public Class FrmCSeriesConfig
                 ' returned with columns and no rows.
                 For index = 0 To (_hostListData.Keys.Count - 1)
                     dtMatchingInfo.Rows.Add("")
-                    dtMatchingInfo(index)(0) = _hostListData(CType(index, String)).ID
-                    dtMatchingInfo(index)(1) = _hostListData(CType(index, String)).RoomNumber
-                    dtMatchingInfo(index)(2) = _hostListData(CType(index, String)).RoomTypeID
-                    dtMatchingInfo(index)(3) = _hostListData(CType(index, String)).RoomTypeName
-                    dtMatchingInfo(index)(4) = _hostListData(CType(index, String)).MAC
+                    dtMatchingInfo.Rows(index)(0) = _hostListData(CType(index, String)).ID
+                    dtMatchingInfo.Rows(index)(1) = _hostListData(CType(index, String)).RoomNumber
+                    dtMatchingInfo.Rows(index)(2) = _hostListData(CType(index, String)).RoomTypeID
+                    dtMatchingInfo.Rows(index)(3) = _hostListData(CType(index, String)).RoomTypeName
+                    dtMatchingInfo.Rows(index)(4) = _hostListData(CType(index, String)).MAC
                 Next
             End If
         End If
@@ -433,7 +433,7 @@ Partial Public Class FrmCSeriesConfig
         For index = 0 To (_dtMatchingInfo.Rows.Count - 1)
             ' Under Option Compare Text this comparison ignores case, so a MAC in "aa" form
             ' matches "AA". Only the first matching row matters.
-            If _dtMatchingInfo(index)(queryRow) = GrdRCUHost.Cell(GrdRCUHost.ActiveCell.Row, dtRow).Text Then
+            If _dtMatchingInfo.Rows(index)(queryRow) = GrdRCUHost.Cell(GrdRCUHost.ActiveCell.Row, dtRow).Text Then
                 Return True
             End If
         Next
@@ -445,7 +445,7 @@ Partial Public Class FrmCSeriesConfig
     Private Function GetRoomIDIsMatch(ByVal queryRow1 As Integer, ByVal queryRow2 As Integer, ByVal dtRow1 As Integer, ByVal dtRow2 As Integer) As Boolean
         Dim exist As Boolean = False
         For index = 0 To (_dtMatchingInfo.Rows.Count - 1)
-            If _dtMatchingInfo(index)(queryRow1) = GrdRCUHost.Cell(GrdRCUHost.ActiveCell.Row, dtRow1).Text Then
+            If _dtMatchingInfo.Rows(index)(queryRow1) = GrdRCUHost.Cell(GrdRCUHost.ActiveCell.Row, dtRow1).Text Then
                 '  先判断房号是否存在,房号存在先判断地址信息，地址信息匹配则返回真，否则返回假
                 Dim thisrow As String = GrdRCUHost.Cell(GrdRCUHost.ActiveCell.Row, dtRow2).Text
                 ' NUL characters are removed from the grid value before comparing it, but the key
@@ -454,13 +454,13 @@ Partial Public Class FrmCSeriesConfig
                 ' The first row whose key and second column both agree returns True. Rows whose
                 ' key agrees but whose second column differs do not stop the loop, so a later row
                 ' with the same key can still match.
-                If _dtMatchingInfo(index)(queryRow2) = thisrow Then Return True
+                If _dtMatchingInfo.Rows(index)(queryRow2) = thisrow Then Return True
                 '  判断MAC是否匹配
                 If queryRow2 = 4 Then
                     ' Only the MAC check (table column 4) records the cloud value of a
                     ' key-matching row that failed. If no key matched, _macCloud keeps whatever an
                     ' earlier call left there.
-                    _macCloud = CType(_dtMatchingInfo(index)(queryRow2), String)
+                    _macCloud = CType(_dtMatchingInfo.Rows(index)(queryRow2), String)
                 End If
             End If
         Next
@@ -539,7 +539,7 @@ Partial Public Class FrmCSeriesConfig
         Dim selectFragment As String = "DISTINCT ProjectNumber"
         Dim dt As DataTable = _SqlServer.Query(selectFragment, _ProjectInfoLists, "")
         For index = 0 To dt.Rows.Count - 1
-            projectCodes.Add(CStr(dt(index)(0)))
+            projectCodes.Add(CStr(dt.Rows(index)(0)))
         Next
         ' Items are appended without clearing first.
         ComboBox6.Items.AddRange(projectCodes.ToArray)
@@ -551,14 +551,14 @@ Partial Public Class FrmCSeriesConfig
         Dim whereFragment As String = String.Format("Where ProjectNumber = '{0}'", EscapeSqlValue(projectCode))
         Dim dt As DataTable = _SqlServer.Query(selectFragment, _RoomInfoLists, whereFragment)
         For index = 0 To dt.Rows.Count - 1
-            roomTypes.Add(CStr(dt(index)(0)))
+            roomTypes.Add(CStr(dt.Rows(index)(0)))
         Next
         ' Items are appended without clearing first.
         ComboBox4.Items.AddRange(roomTypes.ToArray)
     End Sub
 
     '  设置回显的配置 
-    Private Sub Button6_Click(sender As Object, e As EventArgs)
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
 
     End Sub
 

@@ -267,7 +267,7 @@ Partial Public Class FrmCSeriesConfig
         End Select
     End Function
 
-    Private Sub Button15_Click(sender As Object, e As EventArgs)
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
 
     End Sub
 
@@ -340,11 +340,11 @@ Partial Public Class FrmCSeriesConfig
         packageData.AddRange(data)
         Return packageData.ToArray
     End Function
-    Private Sub BtnMAC_Click(sender As Object, e As EventArgs)
+    Private Sub BtnMAC_Click(sender As Object, e As EventArgs) Handles BtnMAC.Click
         SetMAC()
     End Sub
 
-    Private Sub Button20_Click(sender As Object, e As EventArgs)
+    Private Sub Button20_Click(sender As Object, e As EventArgs) Handles Button20.Click
         SetMAC()
     End Sub
 
@@ -412,11 +412,11 @@ Partial Public Class FrmCSeriesConfig
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
         SystemInfo()
     End Sub
 
-    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox2.CheckedChanged
         NetworkInfo()
     End Sub
 
@@ -425,7 +425,7 @@ Partial Public Class FrmCSeriesConfig
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox3.CheckedChanged
         EquipmentInfo()
     End Sub
     ''' <summary>
@@ -433,7 +433,7 @@ Partial Public Class FrmCSeriesConfig
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub CheckBox4_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox4_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox4.CheckedChanged
         LogicalInfo()
     End Sub
     ''' <summary>
@@ -441,7 +441,7 @@ Partial Public Class FrmCSeriesConfig
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub CheckBox5_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox5_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox5.CheckedChanged
         TemporaryInfo()
     End Sub
     ''' <summary>
@@ -588,7 +588,7 @@ Partial Public Class FrmCSeriesConfig
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub CboLocalIPInfo_TextChanged(sender As Object, e As EventArgs)
+    Private Sub CboLocalIPInfo_TextChanged(sender As Object, e As EventArgs) Handles CboLocalIPInfo.TextChanged
         ' Each address change takes a fresh random local port.
         _localIP = CboLocalIPInfo.Text
         _localPort = GetRandomPort()
@@ -611,7 +611,7 @@ Partial Public Class FrmCSeriesConfig
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub CheckBox6_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox6_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox6.CheckedChanged
         If CheckBox6.Checked Then
             CheckBox6.Text = LanguageData.StringList(38)
         Else
@@ -623,7 +623,7 @@ Partial Public Class FrmCSeriesConfig
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub Button25_Click(sender As Object, e As EventArgs)
+    Private Sub Button25_Click(sender As Object, e As EventArgs) Handles Button25.Click
         ' Broadcast mode sends to 255.255.255.255. Otherwise the query goes to the selected local
         ' address. Both use port 3341.
         If CheckBox6.Checked Then
@@ -663,7 +663,7 @@ Partial Public Class FrmCSeriesConfig
         RichTextBox2.Clear()
     End Sub
 
-    Private Sub Button25_TextChanged(sender As Object, e As EventArgs)
+    Private Sub Button25_TextChanged(sender As Object, e As EventArgs) Handles Button25.TextChanged
         ' The search thread's last text ends in "(0s)". Seeing it here, on the UI thread, stops
         ' the search and restores the idle caption.
         If Button25.Text = $"{LanguageData.StringList(214)}(0s)" Then
@@ -735,7 +735,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub Button27_Click(sender As Object, e As EventArgs)
+    Private Sub Button27_Click(sender As Object, e As EventArgs) Handles Button27.Click
         _UpgradeType = False
         LoadTheFile()
     End Sub

@@ -103,7 +103,7 @@ Partial Public Class FrmCSeriesConfig
 #Region "软件固件设置"
 
     '升级包类型：区分中控
-    Private Sub CBoProjectNumber_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CBoProjectNumber_CheckedChanged(sender As Object, e As EventArgs) Handles CBoProjectNumber.CheckedChanged
         ' WinForms raises CheckedChanged only on a change, so writing back the current value does
         ' not recurse. CBoRoomNuRemark follows this box both ways.
         If CBoProjectNumber.Checked Then
@@ -116,7 +116,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
     '升级包类型：区分房间
-    Private Sub CBoRoomNuRemark_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CBoRoomNuRemark_CheckedChanged(sender As Object, e As EventArgs) Handles CBoRoomNuRemark.CheckedChanged
         ' With "全部" selected both room boxes are forced off first, so the else branch below also
         ' disables Network_cke.
         If ComboBox16.Text.Contains("全部") Then
@@ -137,7 +137,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
     '托管时间设置 全选才启用时间选择
-    Private Sub CBoMandateTimeSet_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CBoMandateTimeSet_CheckedChanged(sender As Object, e As EventArgs) Handles CBoMandateTimeSet.CheckedChanged
         ' The box's text, not Checked, holds the state: StringList(83) switches to 82 and enables
         ' the picker; anything else switches back. This = ignores case under Option Compare Text.
         If CBoMandateTimeSet.Text = String.Format("{0}", LanguageData.StringList(83)) Then
@@ -149,7 +149,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub TextBox9_TextChanged(sender As Object, e As EventArgs)
+    Private Sub TextBox9_TextChanged(sender As Object, e As EventArgs) Handles TextBox9.TextChanged
         CBoProjectNumber.Checked = True
         CBoRoomNuRemark.Checked = True
     End Sub
@@ -227,7 +227,7 @@ Partial Public Class FrmCSeriesConfig
         Return pData.ToArray
     End Function
 
-    Private Sub CheckBox14_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox14_CheckedChanged(sender As Object, e As EventArgs) Handles CBoPort.CheckedChanged
         ' Width 0 hides a column without removing it, so indexes 9 and 19–28 stay valid. While
         ' _isShowCol is False widths are left unchanged.
         If Not _isShowCol Then Exit Sub
@@ -238,7 +238,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub CheckBox16_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox16_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox16.CheckedChanged
         If Not _isShowCol Then Exit Sub
         If CheckBox16.Checked Then
             GrdRCUHost.Column(23).Width = 90
@@ -246,7 +246,7 @@ Partial Public Class FrmCSeriesConfig
             GrdRCUHost.Column(23).Width = 0
         End If
     End Sub
-    Private Sub CheckBox21_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox21_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox21.CheckedChanged
         If Not _isShowCol Then Exit Sub
         If CheckBox21.Checked Then
             GrdRCUHost.Column(21).Width = 90
@@ -254,7 +254,7 @@ Partial Public Class FrmCSeriesConfig
             GrdRCUHost.Column(21).Width = 0
         End If
     End Sub
-    Private Sub CheckBox20_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox20_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox20.CheckedChanged
         If Not _isShowCol Then Exit Sub
         If CheckBox20.Checked Then
             GrdRCUHost.Column(20).Width = 90
@@ -262,7 +262,7 @@ Partial Public Class FrmCSeriesConfig
             GrdRCUHost.Column(20).Width = 0
         End If
     End Sub
-    Private Sub CheckBox19_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox19_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox19.CheckedChanged
         If Not _isShowCol Then Exit Sub
         If CheckBox19.Checked Then
             GrdRCUHost.Column(22).Width = 110
@@ -271,7 +271,7 @@ Partial Public Class FrmCSeriesConfig
         End If
     End Sub
 
-    Private Sub CheckBox25_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox25_CheckedChanged(sender As Object, e As EventArgs) Handles CBoLock.CheckedChanged
         If Not _isShowCol Then Exit Sub
         If CBoLock.Checked Then
             GrdRCUHost.Column(26).Width = 40
@@ -279,7 +279,7 @@ Partial Public Class FrmCSeriesConfig
             GrdRCUHost.Column(26).Width = 0
         End If
     End Sub
-    Private Sub CheckBox23_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox23_CheckedChanged(sender As Object, e As EventArgs) Handles CBoMandateDate.CheckedChanged
         If Not _isShowCol Then Exit Sub
         If CBoMandateDate.Checked Then
             GrdRCUHost.Column(27).Width = 130
@@ -287,7 +287,7 @@ Partial Public Class FrmCSeriesConfig
             GrdRCUHost.Column(27).Width = 0
         End If
     End Sub
-    Private Sub CheckBox22_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox22_CheckedChanged(sender As Object, e As EventArgs) Handles CBoMandateEnd.CheckedChanged
         If Not _isShowCol Then Exit Sub
         If CBoMandateEnd.Checked Then
             GrdRCUHost.Column(28).Width = 130
@@ -295,7 +295,7 @@ Partial Public Class FrmCSeriesConfig
             GrdRCUHost.Column(28).Width = 0
         End If
     End Sub
-    Private Sub CheckBox18_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox18_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox18.CheckedChanged
         If Not _isShowCol Then Exit Sub
         If CheckBox18.Checked Then
             GrdRCUHost.Column(9).Width = 120
@@ -813,7 +813,7 @@ Partial Public Class FrmCSeriesConfig
     End Function
 
     '全选按钮
-    Private Sub CheckBox12_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBox12_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox12.CheckedChanged
         Dim c As Integer
         If CheckBox12.Checked Then
             c = 1
@@ -845,7 +845,7 @@ Partial Public Class FrmCSeriesConfig
         Return ccLst
     End Function
 
-    Private Sub BtnUpdateFile_Click(sender As Object, e As EventArgs)
+    Private Sub BtnUpdateFile_Click(sender As Object, e As EventArgs) Handles BtnUpdateFile.Click
         _UpgradeType = False
         FirmwareUpdate()
     End Sub

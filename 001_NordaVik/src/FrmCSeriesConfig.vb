@@ -515,6 +515,6 @@ Partial Public Class FrmCSeriesConfig
     ''' Queue(Of T) is not thread-safe. Every Enqueue, Dequeue and Count made from more than one
     ''' thread must hold the same lock.
     ''' </summary>
-    Dim logqe As Queue(Of (String, Color))
+    Dim logqe As Queue(Of (dat As String, c As Color))
     Dim formlog As LogInformation
 End Class

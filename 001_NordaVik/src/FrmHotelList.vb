@@ -318,7 +318,7 @@ Public Class FrmHotelList
     Private Sub InitLoadHotelInfo()
         ' This gives one grid row per distinct pair of column 8 (Integer code) and column 7 (name)
         ' in _userData.
-        Dim CodeAndHotelName = From row In _userData Group row By dateGroup = New With {.Code = row.Field(Of Integer)(_userData.Columns(8).ColumnName),
+        Dim CodeAndHotelName = From row In _userData.AsEnumerable() Group row By dateGroup = New With {.Code = row.Field(Of Integer)(_userData.Columns(8).ColumnName),
                                        .Name = row.Field(Of String)(_userData.Columns(7).ColumnName)}
                                Into Group
                                Select New With {.Code = dateGroup.Code, .Name = dateGroup.Name}

@@ -57,6 +57,9 @@ Public Class FrmTest_C12
         Me.Parent = parentControl
         Show()
     End Sub
+    Public Sub ShowForm1(parentControl As Control, ftext As String) Implements IFrmTest.ShowForm1
+        ShowForm(parentControl)
+    End Sub
 
     Public Sub SendData(sendPacket() As Byte)
 

@@ -40,7 +40,7 @@ Public Class FrmTest_C5
     ''' </summary>
     ''' <param name="parentControl">父控件</param>
     ''' <remarks></remarks>
-    Public Sub ShowForm(ByVal parentControl As Control)
+    Public Sub ShowForm(ByVal parentControl As Control) Implements IFrmTest.ShowForm
         Me.FormBorderStyle = FormBorderStyle.None
         Me.TopLevel = False
         Me.Dock = DockStyle.Fill

@@ -253,7 +253,7 @@ Public Class FrmTest_C8
         frmDm.ShowDialog()
     End Sub
 
-    Public Sub ShowForm1(parentControl As Control, ftext As String) Implements IFrmTest.ShowForm
+    Public Sub ShowForm1(parentControl As Control, ftext As String) Implements IFrmTest.ShowForm1
     End Sub
 #End Region
 End Class

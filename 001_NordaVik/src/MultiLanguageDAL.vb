@@ -242,7 +242,7 @@ Public Class MultiLanguageDAL
     Public Sub InitializeByDataTable(dtTable As DataTable)
         StringList.Clear()
         For i As Integer = 0 To dtTable.Rows.Count - 1
-            StringList.Add(dtTable(i)(0).ToString())
+            StringList.Add(dtTable.Rows(i)(0).ToString())
         Next
     End Sub
 

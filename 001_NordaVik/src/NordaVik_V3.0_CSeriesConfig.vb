@@ -150,7 +150,7 @@ Partial Public Class FrmCSeriesConfig
     ''' Grid row 0 is the header, so more than one row means at least one host. Binding a room
     ''' number or setting remarks is refused when more than one host is ticked.
     ''' </summary>
-    Private Sub Button26_Click_1(sender As Object, e As EventArgs)
+    Private Sub Button26_Click_1(sender As Object, e As EventArgs) Handles Button26.Click
         If TextBox9.Text = LanguageData.StringList(18) Then
             MsgBox(String.Format("{0}", LanguageData.StringList(162)))
             Exit Sub

@@ -6,7 +6,7 @@ Imports NordaVik.D7_FromAndControl
 ''' Settings form for the Virtual_Card node. SetFormPattern supplies the device models, Load builds
 ''' both grids, and GetPortTable writes the port rows back to the nodes.
 ''' </summary>
-Public Class PowerSupplyForm
+Public Class PowerSupply
     Implements FromInterface1
     ''' <summary>
     ''' 表示拓扑中已有的所有设备, (key=设备名, value=设备模型)
@@ -29,6 +29,7 @@ Public Class PowerSupplyForm
     ''' </summary>
     Dim IfGridRowdic As Dictionary(Of String, List(Of String))
     Public isxiugai1 As Boolean = False
+    Public G_ActionConfiguration As List(Of TableRowTag)
     ''' <summary>
     ''' SetFormPattern must run before the form loads. Until it does, UniqueDevice and NoCardNode
     ''' are Nothing and this handler throws.
@@ -39,7 +40,7 @@ Public Class PowerSupplyForm
         InitPortTable(NoCardNode)
     End Sub
     '解析必要信息
-    Public Sub ParseDeviceList(ByVal Devicemodel As Dictionary(Of String, DeviceModel))
+    Public Sub ParseDeviceList(ByVal Devicemodel As Dictionary(Of String, DeviceModel), Optional ByVal grid As FlexCell.Grid = Nothing)
         Dic_Devicemodel = Devicemodel
         ParseDevDic = New Dictionary(Of String, Dictionary(Of String, Dictionary(Of String, List(Of (String, String)))))
         For Each itemmodel As DeviceModel In Dic_Devicemodel.Values
@@ -464,6 +465,19 @@ Public Class PowerSupplyForm
     ''' </summary>
     Public Function GetFormData() As Object Implements FromInterface1.GetFormData
         Return Nothing
+    End Function
+
+    Private Sub PowerSupply_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        GetPortTable()
+    End Sub
+
+    ''' <summary>
+    ''' "值:说明" 取冒号前的数值，如 "1:无人至有人" 得 1；不是数值时得 0。
+    ''' </summary>
+    Public Shared Function GetNoCarDataKeyVal(ByVal str As String) As Byte
+        Dim val As Byte = 0
+        Byte.TryParse(str.Split(":"c)(0).Trim, val)
+        Return val
     End Function
 
 End Class

@@ -495,7 +495,7 @@ Public Class RowNodeCompile
         Dim allBuffList As New List(Of Byte)
         allBuffList.AddRange(allBuff)
 
-        For index = 1 To (4 - elem)
+        For index As Integer = 1 To (4 - elem)
             allBuffList.Add(0)
         Next
 

@@ -13,7 +13,7 @@ Public Class SetLoopInformation
     Public g_Oldloopinfo As String = ""
 
 
-    Public DbConnString As String = "Server=db.example;Port=3307;Database=pelretia_rcu_db;Uid=<db-user>;Pwd=<db-password>;charset=utf8;"
+    Public DbConnString As String = My.Settings.DbConnString
 
     Sub New(nReportingScenario As ReportingScenario, roomtypeid As Integer, hotelid As Integer, uploaduser As String)
 
@@ -451,7 +451,7 @@ Public Class SetLoopInformation
 
         If IsLoadServer = 1 Then
             g_Oldloopinfo = ""
-            Dim bufJson = HttpMothod.PostData("https://rcu-cloud.example/api/LoadRoomTypeModalsWithPage", String.Format("roomTypeID={0}", G_roomtypeid))
+            Dim bufJson = HttpMothod.PostData(My.Settings.CloudApiUrl & "/api/LoadRoomTypeModalsWithPage", String.Format("roomTypeID={0}", G_roomtypeid))
             If String.IsNullOrWhiteSpace(bufJson) Then
                 MsgBox("获取服务器回路信息失败！")
                 Exit Sub
@@ -600,7 +600,7 @@ Public Class SetLoopInformation
                     bufUploadList.Add(bufUpload)
                 Next
                 Dim bufJosn As String = Newtonsoft.Json.JsonConvert.SerializeObject(bufUploadList)
-                Dim bufbackJson As String = HttpMothod.PostData2("http://rcu-cloud.example:7000/api/Partner/SaveRoomTypeModal", bufJosn)
+                Dim bufbackJson As String = HttpMothod.PostData2(My.Settings.CloudApiUrl & "/api/Partner/SaveRoomTypeModal", bufJosn)
 
                 If String.IsNullOrWhiteSpace(bufbackJson) OrElse bufbackJson.ToUpper.Contains("False".ToUpper) Then
                     MsgBox("保存失败！")

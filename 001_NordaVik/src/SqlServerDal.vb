@@ -4,7 +4,7 @@ Public Class SqlServerDAL
     Public _sqlConn As SqlConnection = New SqlConnection
     Public _sqlDateAdap As SqlDataAdapter = New SqlDataAdapter
     Public _sqlDataSet As DataSet
-    Public DbConnString As String = "Server=cloud-db.example;Port=3307;Database=app_db;Uid=<db_user>;Pwd=<db_password>;charset=utf8;"
+    Public DbConnString As String = My.Settings.AppDbConnString
     Public _isConn As Boolean
     Public Function SelectTable(sqlstr As String) As Dictionary(Of String, String)
         Dim dic As New Dictionary(Of String, String)

@@ -17,7 +17,6 @@ Partial Public Class TableInteraction
 #End Region
 
 #Region " Var "
-	Public Property hostname As String
 #End Region
 
 
@@ -256,7 +255,7 @@ Partial Public Class TableInteraction
 		Dim ret As New ReportingScenario(_UserName, _HotleID, _RoomTypeID, filename, Version, _grd, Dic_Devicemodel, Dic_ActionConfiguration)
 		Dim ReportSecenarls As List(Of MDevNodeMessage) = ret.getDateDisposeRuning()
 		Dim logserialtext As String = JsonConvert.SerializeObject(ReportSecenarls)
-		Dim url As String = "https://api.example/api/UploadRoomTypeModal"
+		Dim url As String = My.Settings.CloudApiUrl & "/api/UploadRoomTypeModal"
 		' This throws if the response is empty or contains "false" in any case. In that case the
 		' scenario is not returned.
 		GetAccountAuth(url, logserialtext)

@@ -139,7 +139,7 @@ Partial Public Class TableInteraction
         Dim rtD As New Dictionary(Of String, List(Of String))
         Dim hDeviceNames() As String = {"RELAY", "RS485_Curtain".ToUpper, "LIGHT", "CURTAIN", "DRY_CURTAIN", "DIMMING", "TEMP", "DO", "INFRARED_FORWARD", "CLED_FRESHAIR", "CLEDFLOORHEAT", "485FreshAir".ToUpper, "485FloorHeat".ToUpper, "PB_LINE_CONTROL", "PB_LED_DEVICE", "PB_STRIP_DEVICE", "PB_RELAY_DEVICE", "DRY_NoCard".ToUpper, "Dev_ColorTemp".ToUpper, "RKEY".ToUpper,
              "Dev_Energy_Monitor".ToUpper, "BLEMUSIC".ToUpper, "Carbon_Device".ToUpper, "HOPO_Curtain".ToUpper, "Scene_Restore".ToUpper, "Dev_VirtualGlobalSet".ToUpper, "LOCK".ToUpper}
-        For Each str In hDeviceNames
+        For Each str As String In hDeviceNames
             Dim strlist As New List(Of String)
             Select Case str
                 Case "RELAY", "PB_RELAY_DEVICE"

@@ -45,17 +45,17 @@ Public Class pelretiaFtpServer
         End If
     End Sub
 
-    Public Sub FtpfileMain()
+    Public Sub PushBasket()
         IsRuning = True
         ' Runs the polling loop on the calling thread and returns only after IsRuning becomes
         ' False.
         FtpfileThread()
     End Sub
 
-    Public FtpHost As String = "sync-server.example"
-    Public FtpPort As Integer = 50
-    Public FtpUser As String = "sync_user"
-    Public FtpPwd As String = "<FTP_PASSWORD>"
+    Public FtpHost As String = My.Settings.FtpHost
+    Public FtpPort As Integer = My.Settings.FtpPort
+    Public FtpUser As String = My.Settings.FtpUser
+    Public FtpPwd As String = My.Settings.FtpPassword
     ''' <summary>
     ''' Errors are swallowed and no sync state is reported, unlike the sync passes.
     ''' </summary>
@@ -65,7 +65,7 @@ Public Class pelretiaFtpServer
             TelrolixFtp.InitConnectParams(FtpPort, FtpUser, FtpPwd)
             Dim ftp As TelrolixFtp = TelrolixFtp.CreateObject()
             ftp.FtpHost = FtpHost
-            ftp.FtpDownload(dirpath, filename, FtpLocalExists.Resume)
+            ftp.FtpDownload(dirpath, filename, FtpLocalExists.Append)
         Catch ex As Exception
 
         End Try
@@ -291,7 +291,7 @@ Public Class pelretiaFtpServer
             TelrolixFtp.InitConnectParams(FtpPort, FtpUser, FtpPwd)
             Dim ftp As TelrolixFtp = TelrolixFtp.CreateObject()
             ftp.FtpHost = FtpHost
-            Dim b As FtpStatus = ftp.FtpDownload(SyncToLoadFile, True, FtpLocalExists.Resume)
+            Dim b As FtpStatus = ftp.FtpDownload(SyncToLoadFile, True, FtpLocalExists.Append)
             If b = FtpStatus.Success Then
                 Dim f As Boolean = VerifyFileMD5(SyncToLoadFile.Values(0), dic("CONFIG_XML_MD5"))
                 If Not f Then
@@ -335,7 +335,7 @@ Public Class pelretiaFtpServer
         CTelrolixFtp.InitConnectParams(FtpPort, FtpUser, FtpPwd)
         Dim ftp As CTelrolixFtp = CTelrolixFtp.CreateObject()
         ftp.FtpHost = FtpHost
-        Dim b As FtpStatus = ftp.FtpDownload(dirpath, filename, FtpLocalExists.Resume)
+        Dim b As FtpStatus = ftp.FtpDownload(dirpath, filename, FtpLocalExists.Append)
 
 
         If b = FtpStatus.Success Then
@@ -366,7 +366,7 @@ Public Class pelretiaFtpServer
                 RaiseEvent updateIcon(2)
                 Return
             End If
-            Dim b As FtpStatus = ftp.FtpDownload(SyncToLoadFile, False, FtpLocalExists.Resume)
+            Dim b As FtpStatus = ftp.FtpDownload(SyncToLoadFile, False, FtpLocalExists.Append)
             If b = FtpStatus.Success Then
                 For i As Integer = 0 To SyncToLoadFile.Count - 1
                     Dim f As Boolean = VerifyFileMD5(SyncToLoadFile.Values(i), FileMysqlRow(SyncNumber.Item(i))("XLM_MD5"))

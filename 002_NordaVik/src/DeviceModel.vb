@@ -18,6 +18,9 @@ Public Class DeviceModel
     ' 设备型号名称
     <XmlAttribute()> _
     Public Name As String
+    ' 设备模型文件名（不含扩展名），发布时用它查询设备固件
+    <XmlIgnore()> _
+    Public filename As String
 
 
     ' 设备的描述

@@ -12,6 +12,7 @@ Public Class ExecutionCondition
     Public G_grid As FlexCell.Grid
     Public G_ActionConfiguration As List(Of TableRowTag)
     Public G_ModeDevType() As String
+    Public DicDevicemodel As Dictionary(Of String, DeviceModel)
     Dim Dic_2 As Dictionary(Of String, List(Of String))
     ''' <summary>
     ''' 拖拽源-1. 
@@ -138,6 +139,15 @@ Public Class ExecutionCondition
         Return False
     End Function
     ''' <summary>
+    ''' 判断外部数据是否合适-2. 并联到其它场景的行（列6 Tag 含 CallRow）已清除自身设置，空值也合适。
+    ''' </summary>
+    Public Shared Function CheckDataIsOk(datastr As String, ConfigActionConcitons As ConfigActionConcitons, ModeDevType() As String, RowTag As TableRowTag, ActionConfiguration As List(Of TableRowTag), grid As FlexCell.Grid) As Boolean
+        Dim tagText As String = grid.Cell(ActionConfiguration.IndexOf(RowTag) + 7, 6).Tag
+        Dim tagDic = If(String.IsNullOrEmpty(tagText), Nothing, JsonConvert.DeserializeObject(Of Dictionary(Of String, String))(tagText))
+        If String.IsNullOrEmpty(datastr) AndAlso Not IsNothing(tagDic) AndAlso tagDic.ContainsKey("CallRow") Then Return True
+        Return CheckDataIsOk(datastr, ConfigActionConcitons, ModeDevType)
+    End Function
+    ''' <summary>
     ''' [1.调光档位]-设置  [8.调光速度] 行【多行模式】
     ''' </summary>
     Public Sub initTablechushen_Grid()
@@ -187,7 +197,7 @@ Public Class ExecutionCondition
                 For c As Integer = 1 To Me.chushen_Grid.Rows - 1
                     ' In the card-event layout, column 2 holds the parameter name used as the key.
                     ' Other layouts key by device code, converted to the label shown in column 1.
-                    For Each data In Me.G_celltag
+                    For Each data As KeyValuePair(Of String, String) In Me.G_celltag
                         If Me.G_Row = 7 Then
                             If Me.chushen_Grid.Cell(c, 2).Text.Equals(data.Key) Then
                                 Me.chushen_Grid.Cell(c, 3).Text = data.Value

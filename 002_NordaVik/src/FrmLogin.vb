@@ -67,7 +67,7 @@ Public Class FrmLogin
 
 
     Private Function GetAccountAuth(user As String, pwd As String, appid As Integer) As LoginReturn
-        Dim raw = HttpMothod.PostData("http://203.0.113.10:90/OTApi/Login", $"Uid={user}&Pwd={pwd}&appid={_appid}")
+        Dim raw = HttpMothod.PostData(My.Settings.LoginApiUrl, $"Uid={Uri.EscapeDataString(user)}&Pwd={Uri.EscapeDataString(pwd)}&appid={_appid}")
         If String.IsNullOrWhiteSpace(raw) Then Throw New Exception("用户鉴权异常，请联系管理员")
         Dim result As LoginReturn = JsonConvert.DeserializeObject(Of LoginReturn)(raw)
         If result Is Nothing Then Throw New Exception("解析用户权限错误!")

@@ -45,23 +45,23 @@ Partial Public Class FrmMain
 #Region "调用DLL方法"
     ''' <summary>
     ''' Keeps only the drive of the startup folder, so "D:\Apps\Studio" gives "D:\NordaVik". The
-    ''' startup path must contain a backslash, or Substring gets a length of -1 and throws.
+    ''' startup path without a backslash (Mono on Linux) gives "\NordaVik" at the root.
     ''' </summary>
-    Public g_DataDir_Path As String = Application.StartupPath.Substring(0, Application.StartupPath.IndexOf("\")) + "\NordaVik"
+    Public g_DataDir_Path As String = Application.StartupPath.Substring(0, Math.Max(0, Application.StartupPath.IndexOf("\"))) + "\NordaVik"
     Public g_ModelDir_Path As String = "\Data\Model\"
     Public g_ConfigDir_Path As String = "\Data\Config\"
     Public g_Firmware_Path As String = "\Data\Firmware\"
 
-    Public DbConnString As String = "Server=db.example;Port=3307;Database=pelretia_rcu_db;Uid=app_user;Pwd=<password>;charset=utf8;"
-    Public DbConnString2 As String = "Server=db.example;Port=3307;Database=engineering_db;Uid=app_user;Pwd=<password>;charset=utf8;"
+    Public DbConnString As String = My.Settings.DbConnString
+    Public DbConnString2 As String = My.Settings.DbConnString2
     Public g_IsProjectTreeView_Visible = False
     Dim _isHidDisableItem As Boolean = True
 
     Public ricLabelGrb_li As New List(Of Control)
-    Public FtpHost As String = "files.example"
-    Public FtpPort As Integer = 50
-    Public FtpUser As String = "ftp_user"
-    Public FtpPwd As String = "<password>"
+    Public FtpHost As String = My.Settings.FtpHost
+    Public FtpPort As Integer = My.Settings.FtpPort
+    Public FtpUser As String = My.Settings.FtpUser
+    Public FtpPwd As String = My.Settings.FtpPassword
     Public Releaseflag As Boolean = True
 
     Dim _showActionGroup_Mode As Integer = 1

@@ -441,7 +441,7 @@ Partial Public Class FrmMain
             Else
                 ' An existing room keeps its key from the newest row by ID, so republishing does
                 ' not change the key.
-                BleKey = tmpdt(0)(0)
+                BleKey = tmpdt.Rows(0)(0)
             End If
             ' All rows for the room are deleted before the new list goes in, so the table ends up
             ' holding only this list.

@@ -495,7 +495,7 @@ Partial Public Class FrmMain
             If (IsNothing(roominfo) = True) Then Exit Sub
             For a As Integer = 0 To roominfo.Rows.Count - 1
                 ' Items are "ROOM_OLD_ID:ROOM_NUMBER", and the export splits them back on ":".
-                CB_roomName.Items.Add(String.Format("{0}:{1}", roominfo(a).Item(0), roominfo(a).Item(1)))
+                CB_roomName.Items.Add(String.Format("{0}:{1}", roominfo.Rows(a).Item(0), roominfo.Rows(a).Item(1)))
             Next
             myTool.Close()
         End Using

@@ -102,6 +102,7 @@ Partial Public Class FrmMain
 
             Try
                 RcuModel = LoadModelFromXml(mFileName)
+                RcuModel.filename = Path.GetFileNameWithoutExtension(mFileName)
                 '装载主机设备模型
                 If Not LoadBasicClass(RcuModel.Desc.DevBasicClassFilename) Then
                     Exit Sub
@@ -162,7 +163,8 @@ Partial Public Class FrmMain
         If IsNothing(_TableInteraction) Then Exit Sub
 
         '编译表格
-        _TableInteraction.TableCompiletoByte()
+        If String.IsNullOrEmpty(g_Xml_FullName) OrElse Not g_Xml_FullName.EndsWith(".pelretia") Then MsgBox("请先保存逻辑表文件！") : Exit Sub
+        _TableInteraction.TableCompiletoByte(g_Xml_FullName)
     End Sub
 
 #End Region

@@ -32,4 +32,22 @@ Public NotInheritable Class HttpMothod
         Return sr.ReadToEnd()
     End Function
 
+    ''' <summary>
+    ''' 以 JSON 正文（UTF-8）POST，返回整个响应文本。
+    ''' </summary>
+    Public Shared Function PostData2(url As String, data As String) As String
+        ServicePointManager.Expect100Continue = False
+        Dim repData As HttpWebRequest = WebRequest.Create(url)
+        repData.Method = "POST"
+        repData.ContentType = "application/json"
+        Dim byteReq As Byte() = New UTF8Encoding().GetBytes(data)
+        repData.ContentLength = byteReq.Length
+        Using reqStream As Stream = repData.GetRequestStream()
+            reqStream.Write(byteReq, 0, byteReq.Length)
+        End Using
+        Using sr As New StreamReader(repData.GetResponse().GetResponseStream())
+            Return sr.ReadToEnd()
+        End Using
+    End Function
+
 End Class

@@ -10,19 +10,14 @@ End Enum
 
 ' Value = horizontal * 4 + vertical (horizontal: 0 general, 1 left, 2 centre, 3 right; vertical: 1 top, 2 centre, 3 bottom).
 Public Enum AlignmentEnum
-    LeftTop = 5
     LeftCenter = 6
     MiddleLeft = 6
     LeftBottom = 7
-    CenterTop = 9
     CenterCenter = 10
     CenterMiddle = 10
     MiddleCenter = 10
     ExCenter = 10
-    CenterBottom = 11
-    RightTop = 13
     RightCenter = 14
-    RightBottom = 15
     flexAlignLeftTop = 5
     flexAlignLeftCenter = 6
     flexAlignCenterCenter = 10
@@ -82,6 +77,10 @@ End Enum
 
 Public Enum MaskEnum
     None = 0
-    Numeric = 1
     [Integer] = 2
+End Enum
+
+Public Enum MoveToEnum
+    NextRow = 0
+    NextCell = 1
 End Enum

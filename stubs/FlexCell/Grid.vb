@@ -28,26 +28,22 @@ Public Class Grid
 
     Public Class ComboClickEventArgs
         Inherits CellChangeEventArgs
-        Public ReadOnly Property Index As Integer
-        Public Sub New(r As Integer, c As Integer, i As Integer)
+        Public Sub New(r As Integer, c As Integer)
             MyBase.New(r, c)
-            Index = i
         End Sub
     End Class
 
     Public Class SetCellTextEventArgs
         Inherits CellChangeEventArgs
-        Public ReadOnly Property Text As String
-        Public Sub New(r As Integer, c As Integer, t As String)
+        Public Sub New(r As Integer, c As Integer)
             MyBase.New(r, c)
-            Text = t
         End Sub
     End Class
 
     Public Class OwnerDrawCellEventArgs
         Inherits CellChangeEventArgs
         Public ReadOnly Property Graphics As Graphics
-        Public ReadOnly Property Bounds As Rectangle
+        Public ReadOnly Property Bounds As RectangleF
         Public Property Handled As Boolean
         Public Sub New(r As Integer, c As Integer, g As Graphics, b As Rectangle)
             MyBase.New(r, c)
@@ -57,12 +53,8 @@ Public Class Grid
 
     Public Class LeaveCellEventArgs
         Inherits CellChangeEventArgs
-        Public ReadOnly Property NewRow As Integer
-        Public ReadOnly Property NewCol As Integer
-        Public Property Cancel As Boolean
-        Public Sub New(r As Integer, c As Integer, nr As Integer, nc As Integer)
+        Public Sub New(r As Integer, c As Integer)
             MyBase.New(r, c)
-            NewRow = nr : NewCol = nc
         End Sub
     End Class
 
@@ -70,10 +62,8 @@ Public Class Grid
         Inherits EventArgs
         Public ReadOnly Property FirstRow As Integer
         Public ReadOnly Property FirstCol As Integer
-        Public ReadOnly Property LastRow As Integer
-        Public ReadOnly Property LastCol As Integer
         Public Sub New(s As Rectangle)
-            FirstRow = s.Top : FirstCol = s.Left : LastRow = s.Bottom - 1 : LastCol = s.Right - 1
+            FirstRow = s.Top : FirstCol = s.Left
         End Sub
     End Class
 #End Region
@@ -98,20 +88,26 @@ Public Class Grid
     Private _autoRedraw As Boolean = True
     Private _defaultFont As Font
     Private _defaultRowHeight As Short = 20
-    Private ReadOnly _vsb As New VScrollBar With {.Visible = False}
-    Private ReadOnly _hsb As New HScrollBar With {.Visible = False}
+    Private ReadOnly _vsb As New VScrollBar With {.Visible = False, .TabStop = False}
+    Private ReadOnly _hsb As New HScrollBar With {.Visible = False, .TabStop = False}
     Private ReadOnly _tb As New TextBox With {.Visible = False, .BorderStyle = System.Windows.Forms.BorderStyle.None}
     Private _editor As Control
     Private _editRow, _editCol As Integer
     Private _dragging As Boolean
     Private _resizeCol As Integer = -1
+    Private _dirty As Boolean
     Private _cx(), _cw(), _ry(), _rh() As Integer
 
     Public Property GridColor As Color = Color.FromArgb(192, 192, 192)
     Public Property BackColorBkg As Color = SystemColors.AppWorkspace
     Public Property BackColorFixed As Color = SystemColors.Control
-    Public Property BackColorSel As Color = Color.FromArgb(198, 222, 247)
+    Private ReadOnly _selColor As Color = Color.FromArgb(198, 222, 247)
     Public Property BackColorActiveCellSel As Color = Color.Empty
+    Public Property BackColor1 As Color = Color.Empty
+    Public Property BackColor2 As Color = Color.Empty
+    Public Property ForeColorComment As Color = Color.Black
+    Public Property HideGridLines As Boolean
+    Public Property EnterKeyMoveTo As MoveToEnum = MoveToEnum.NextRow
     Public Property BorderColor As Color = SystemColors.ControlDark
     Public Shadows Property BorderStyle As BorderStyleEnum = BorderStyleEnum.FixedSingle
     Public Property CheckedImage As Image
@@ -132,11 +128,11 @@ Public Class Grid
     Public Property FrozenCols As Integer
     Public ReadOnly Property Images As ImageCollection
     Public ReadOnly Property MouseRow As Integer
-    Public ReadOnly Property MouseCol As Integer
 
     Public Sub New()
         Images = New ImageCollection(Me)
         SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or ControlStyles.Selectable, True)
+        SetStyle(ControlStyles.ContainerControl, False)
         BackColor = SystemColors.Window
         Controls.Add(_vsb) : Controls.Add(_hsb) : Controls.Add(_tb)
         AddHandler _vsb.ValueChanged, Sub() SetScroll(_vsb.Value, _hpos)
@@ -258,7 +254,7 @@ Public Class Grid
             cb = New GridComboBox(Me)
             _combos(c) = cb
             Controls.Add(cb)
-            AddHandler cb.SelectionChangeCommitted, Sub() If _editor Is cb Then RaiseEvent ComboClick(Me, New ComboClickEventArgs(_editRow, _editCol, cb.SelectedIndex)) : EndEdit(True)
+            AddHandler cb.SelectionChangeCommitted, Sub() If _editor Is cb Then RaiseEvent ComboClick(Me, New ComboClickEventArgs(_editRow, _editCol)) : EndEdit(True)
             AddHandler cb.DropDownClosed, Sub() If _editor Is cb AndAlso cb.DropDownStyle = ComboBoxStyle.DropDownList Then BeginInvoke(New Action(Sub() EndEdit(True)))
             AddHandler cb.KeyDown, AddressOf Editor_KeyDown
             AddHandler cb.Leave, Sub() If _editor Is cb Then EndEdit(True)
@@ -307,7 +303,7 @@ Public Class Grid
     End Sub
 
     Friend Sub Redraw()
-        If _autoRedraw Then UpdateScrollBars() : Invalidate()
+        If _autoRedraw Then _dirty = True : Invalidate()
     End Sub
 
     Public Sub AddItem(itemString As String, Optional redraw As Boolean = True)
@@ -341,6 +337,7 @@ Public Class Grid
             Next
         Next
         ShiftMerges(False, c, count)
+        If _actCol >= c AndAlso _actCol > 0 Then _actCol += count : _sel.Offset(count, 0)
         Redraw()
     End Sub
 
@@ -350,6 +347,7 @@ Public Class Grid
         If count <= 0 Then Return
         _rows.RemoveRange(r, count)
         If _rows.Count = 0 Then _rows.Add(NewRow())
+        If _actRow >= r + count Then _actRow -= count : _sel.Offset(0, -count) Else If _actRow >= r Then _actRow = r
         ShiftMerges(True, r, -count)
         ClampActive()
         Redraw()
@@ -427,8 +425,14 @@ Public Class Grid
         Redraw()
     End Sub
 
-    Public WriteOnly Property DataSource As Object
+    Private _dataSource As Object
+
+    Public Property DataSource As Object
+        Get
+            Return _dataSource
+        End Get
         Set(value As Object)
+            _dataSource = value
             Dim dt = TryCast(value, DataTable)
             If dt Is Nothing Then Return
             AutoRedraw = False
@@ -470,9 +474,7 @@ Public Class Grid
         Dim clampC = Function(x As Integer) Math.Max(If(Cols > 1, 1, 0), Math.Min(x, Cols - 1))
         r1 = clampR(r1) : r2 = clampR(r2) : c1 = clampC(c1) : c2 = clampC(c2)
         If moveActive AndAlso (r1 <> _actRow OrElse c1 <> _actCol) Then
-            Dim le As New LeaveCellEventArgs(_actRow, _actCol, r1, c1)
-            RaiseEvent LeaveCell(Me, le)
-            If le.Cancel Then Return
+            RaiseEvent LeaveCell(Me, New LeaveCellEventArgs(_actRow, _actCol))
             _actRow = r1 : _actCol = c1 : _anchor = New Point(c1, r1)
         End If
         Dim s = SelArea(r1, c1, r2, c2)
@@ -539,32 +541,34 @@ Public Class Grid
         Return res
     End Function
 
+    Friend Function CellBounds(r As Integer, c As Integer) As Rectangle
+        CalcLayout()
+        Return AreaBounds(MergeAt(r, c))
+    End Function
+
     Private Sub UpdateScrollBars()
         If Rows = 0 OrElse Cols = 0 Then Return
-        Dim scrollRows = 0, scrollCols = 0
-        For r = 1 + FrozenRows To Rows - 1
-            If RowHeight(r) > 0 Then scrollRows += 1
+        Dim totalH = 0, totalW = 0, lastR = 0, lastC = 0
+        For r = 0 To Rows - 1
+            totalH += RowHeight(r) : If RowHeight(r) > 0 Then lastR = r
         Next
-        For c = 1 + FrozenCols To Cols - 1
-            If ColWidth(c) > 0 Then scrollCols += 1
+        For c = 0 To Cols - 1
+            totalW += ColWidth(c) : If ColWidth(c) > 0 Then lastC = c
         Next
-        Dim totalH = 0, totalW = 0
-        For r = 0 To Rows - 1 : totalH += RowHeight(r) : Next
-        For c = 0 To Cols - 1 : totalW += ColWidth(c) : Next
         Dim needV = (ScrollBars And ScrollBarsEnum.Vertical) <> 0 AndAlso totalH > ClientSize.Height
         Dim needH = (ScrollBars And ScrollBarsEnum.Horizontal) <> 0 AndAlso totalW > ClientSize.Width - If(needV, _vsb.Width, 0)
         If needH AndAlso Not needV Then needV = (ScrollBars And ScrollBarsEnum.Vertical) <> 0 AndAlso totalH > ClientSize.Height - _hsb.Height
         _vsb.SetBounds(ClientSize.Width - _vsb.Width, 0, _vsb.Width, ClientSize.Height - If(needH, _hsb.Height, 0))
         _hsb.SetBounds(0, ClientSize.Height - _hsb.Height, ClientSize.Width - If(needV, _vsb.Width, 0), _hsb.Height)
         _vsb.Visible = needV : _hsb.Visible = needH
-        Dim page = Math.Max(1, (ClientSize.Height - If(needH, _hsb.Height, 0)) \ Math.Max(1, CInt(_defaultRowHeight)) - 1 - FrozenRows)
-        _vsb.LargeChange = page : _vsb.Maximum = Math.Max(0, scrollRows - 1)
-        _hsb.LargeChange = 1 : _hsb.Maximum = Math.Max(0, scrollCols - 1)
-        If Not needV Then _vpos = 0
-        If Not needH Then _hpos = 0
-        _vpos = Math.Min(_vpos, Math.Max(0, scrollRows - page)) : _hpos = Math.Min(_hpos, _hsb.Maximum)
-        If _vsb.Value <> _vpos Then _vsb.Value = Math.Min(_vpos, _vsb.Maximum)
-        If _hsb.Value <> _hpos Then _hsb.Value = Math.Min(_hpos, _hsb.Maximum)
+        Dim maxV = If(needV, ScrollPosFor(lastR, 1 + FrozenRows, 0, AddressOf RowHeight, AreaSize.Height), 0)
+        Dim maxH = If(needH, ScrollPosFor(lastC, 1 + FrozenCols, 0, AddressOf ColWidth, AreaSize.Width), 0)
+        _vpos = Math.Min(_vpos, maxV) : _hpos = Math.Min(_hpos, maxH)
+        _vsb.LargeChange = Math.Max(1, AreaSize.Height \ Math.Max(1, CInt(_defaultRowHeight)) - 1 - FrozenRows)
+        _vsb.Maximum = maxV + _vsb.LargeChange - 1
+        _hsb.LargeChange = 1 : _hsb.Maximum = maxH
+        If _vsb.Value <> _vpos Then _vsb.Value = _vpos
+        If _hsb.Value <> _hpos Then _hsb.Value = _hpos
     End Sub
 
     Private Sub SetScroll(v As Integer, h As Integer)
@@ -576,33 +580,33 @@ Public Class Grid
 
     Private Sub EnsureVisible(r As Integer, c As Integer)
         If Not _autoRedraw Then Return
-        Dim idx = Function(i As Integer, fixedCount As Integer, size As Func(Of Integer, Integer))
-                      Dim k = 0
-                      For j = fixedCount To i - 1
-                          If size(j) > 0 Then k += 1
-                      Next
-                      Return k
-                  End Function
-        If r > FrozenRows Then
-            Dim k = idx(r, 1 + FrozenRows, AddressOf RowHeight)
-            If k < _vpos Then _vpos = k
-            CalcLayout()
-            While _vpos < k AndAlso (_ry(r) < 0 OrElse _ry(r) + _rh(r) > AreaSize.Height)
-                _vpos += 1 : CalcLayout()
-            End While
-        End If
-        If c > FrozenCols Then
-            Dim k = idx(c, 1 + FrozenCols, AddressOf ColWidth)
-            If k < _hpos Then _hpos = k
-            CalcLayout()
-            While _hpos < k AndAlso (_cx(c) < 0 OrElse _cx(c) + _cw(c) > AreaSize.Width)
-                _hpos += 1 : CalcLayout()
-            End While
-        End If
+        _vpos = ScrollPosFor(r, 1 + FrozenRows, _vpos, AddressOf RowHeight, AreaSize.Height)
+        _hpos = ScrollPosFor(c, 1 + FrozenCols, _hpos, AddressOf ColWidth, AreaSize.Width)
     End Sub
+
+    ' The scroll position (count of hidden scrollable items) that shows item i, changing pos as little as possible.
+    Private Function ScrollPosFor(i As Integer, fixedCount As Integer, pos As Integer, size As Func(Of Integer, Integer), limit As Integer) As Integer
+        If i < fixedCount OrElse size(i) <= 0 Then Return pos
+        Dim k = 0, room = limit
+        For j = 0 To fixedCount - 1
+            room -= size(j)
+        Next
+        For j = fixedCount To i - 1
+            If size(j) > 0 Then k += 1
+        Next
+        If k <= pos Then Return k
+        Dim used = size(i), first = k
+        For j = i - 1 To fixedCount Step -1
+            If size(j) <= 0 Then Continue For
+            If used + size(j) > room Then Exit For
+            used += size(j) : first -= 1
+        Next
+        Return Math.Max(pos, first)
+    End Function
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         If Rows = 0 OrElse Cols = 0 Then Return
+        If _dirty Then _dirty = False : UpdateScrollBars()
         CalcLayout()
         Dim g = e.Graphics
         g.Clear(BackColorBkg)
@@ -635,12 +639,13 @@ Public Class Grid
     Private Sub DrawCell(g As Graphics, r As Integer, c As Integer, b As Rectangle)
         Dim d = Data(r, c)
         Dim fixedCell = r < 1 OrElse c < 1
-        Dim back = If(fixedCell, If(d.BackColor.IsEmpty, BackColorFixed, d.BackColor), If(d.BackColor.IsEmpty, BackColor, d.BackColor))
+        Dim rowBack = If(r Mod 2 = 1, BackColor1, BackColor2)
+        Dim back = If(fixedCell, If(d.BackColor.IsEmpty, BackColorFixed, d.BackColor), If(d.BackColor.IsEmpty, If(rowBack.IsEmpty, BackColor, rowBack), d.BackColor))
         If Not fixedCell AndAlso _sel.Contains(c, r) Then
             If r = _actRow AndAlso c = _actCol Then
                 If Not BackColorActiveCellSel.IsEmpty AndAlso _sel.Width * _sel.Height > 1 Then back = BackColorActiveCellSel
             Else
-                back = BackColorSel
+                back = _selColor
             End If
         End If
         Using br As New SolidBrush(back)
@@ -680,10 +685,12 @@ Public Class Grid
                 DrawText(g, text, d, r, c, textRect)
             End If
         End If
-        Using p As New Pen(If(fixedCell, SystemColors.ControlDark, GridColor))
-            g.DrawLine(p, b.Right - 1, b.Top, b.Right - 1, b.Bottom - 1)
-            g.DrawLine(p, b.Left, b.Bottom - 1, b.Right - 1, b.Bottom - 1)
-        End Using
+        If Not HideGridLines Then
+            Using p As New Pen(If(fixedCell, SystemColors.ControlDark, GridColor))
+                g.DrawLine(p, b.Right - 1, b.Top, b.Right - 1, b.Bottom - 1)
+                g.DrawLine(p, b.Left, b.Bottom - 1, b.Right - 1, b.Bottom - 1)
+            End Using
+        End If
         If d.Border(0) <> 0 Then g.DrawLine(Pens.Black, b.Left, b.Top, b.Left, b.Bottom - 1)
         If d.Border(1) <> 0 Then g.DrawLine(Pens.Black, b.Left, b.Top, b.Right - 1, b.Top)
         If d.Border(2) <> 0 Then g.DrawLine(Pens.Black, b.Right - 1, b.Top, b.Right - 1, b.Bottom - 1)
@@ -789,7 +796,7 @@ Public Class Grid
 
     Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
         Dim rc = HitRC(e.X, e.Y)
-        _MouseRow = rc.Y : _MouseCol = rc.X
+        _MouseRow = rc.Y
         If _resizeCol >= 0 AndAlso e.Button = MouseButtons.Left Then
             _cols(_resizeCol).Width = Math.Max(0, e.X - _cx(_resizeCol))
             Redraw()
@@ -807,7 +814,7 @@ Public Class Grid
 
     Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
         MyBase.OnMouseWheel(e)
-        If _vsb.Visible Then SetScroll(Math.Max(0, Math.Min(_vsb.Maximum - _vsb.LargeChange + 1, _vpos - Math.Sign(e.Delta) * MouseWheelSpeed)), _hpos)
+        If _vsb.Visible Then SetScroll(Math.Max(0, _vpos - Math.Sign(e.Delta) * MouseWheelSpeed), _hpos)
     End Sub
 
     Protected Overrides Sub OnDoubleClick(e As EventArgs)
@@ -836,9 +843,11 @@ Public Class Grid
         Dim r = _actRow, c = _actCol
         Select Case e.KeyCode
             Case Keys.Up : r = step1(r, -1, Rows, AddressOf RowHeight)
-            Case Keys.Down, Keys.Enter : r = step1(r, 1, Rows, AddressOf RowHeight)
+            Case Keys.Down : r = step1(r, 1, Rows, AddressOf RowHeight)
             Case Keys.Left : c = step1(c, -1, Cols, AddressOf ColWidth)
             Case Keys.Right, Keys.Tab : c = step1(c, 1, Cols, AddressOf ColWidth)
+            Case Keys.Enter
+                If EnterKeyMoveTo = MoveToEnum.NextCell Then c = step1(c, 1, Cols, AddressOf ColWidth) Else r = step1(r, 1, Rows, AddressOf RowHeight)
             Case Keys.F2
                 BeginEdit(r, c, Nothing) : Return
             Case Keys.Space
@@ -908,6 +917,8 @@ Public Class Grid
         If _editor Is Nothing Then Return
         Dim ed = _editor
         _editor = Nothing
+        Dim list = TryCast(ed, GridComboBox)
+        If list IsNot Nothing AndAlso list.DropDownStyle = ComboBoxStyle.DropDownList AndAlso list.SelectedIndex < 0 Then commit = False
         Dim text = ed.Text
         Dim hadFocus = ed.ContainsFocus
         ed.Visible = False
@@ -920,7 +931,7 @@ Public Class Grid
     Private Sub UserSetText(r As Integer, c As Integer, text As String)
         If Data(r, c).Text = text Then Return
         SetText(r, c, text, False)
-        RaiseEvent SetCellText(Me, New SetCellTextEventArgs(r, c, text))
+        RaiseEvent SetCellText(Me, New SetCellTextEventArgs(r, c))
         RaiseEvent CellChanging(Me, New CellChangingEventArgs(r, c))
         RaiseEvent CellChange(Me, New CellChangeEventArgs(r, c))
     End Sub
@@ -936,9 +947,7 @@ Public Class Grid
     Private Sub Editor_KeyPress(sender As Object, e As KeyPressEventArgs)
         Dim m = Data(_editRow, _editCol).Mask
         If m = MaskEnum.None Then m = _cols(_editCol).Mask
-        If m = MaskEnum.None OrElse Char.IsControl(e.KeyChar) OrElse Char.IsDigit(e.KeyChar) OrElse e.KeyChar = "-"c Then Return
-        If m = MaskEnum.Numeric AndAlso e.KeyChar = "."c Then Return
-        e.Handled = True
+        If m = MaskEnum.Integer AndAlso Not (Char.IsControl(e.KeyChar) OrElse Char.IsDigit(e.KeyChar) OrElse e.KeyChar = "-"c) Then e.Handled = True
     End Sub
 #End Region
 
@@ -1028,7 +1037,7 @@ Public Class Grid
             table.Add(row)
         Next
         Dim doc As New XDocument(New XDeclaration("1.0", "utf-8", Nothing), New XProcessingInstruction("mso-application", "progid=""Excel.Sheet"""),
-            New XElement(ss + "Workbook", New XAttribute(XNamespace.Xmlns + "ss", ss.NamespaceName), New XElement(ss + "Worksheet", New XAttribute(ss + "Name", "Sheet1"), table)))
+            New XElement(ss + "Workbook", New XAttribute("xmlns", ss.NamespaceName), New XAttribute(XNamespace.Xmlns + "ss", ss.NamespaceName), New XElement(ss + "Worksheet", New XAttribute(ss + "Name", "Sheet1"), table)))
         doc.Save(fileName)
     End Sub
 #End Region

@@ -194,6 +194,12 @@ Public Class Cell
         End Set
     End Property
 
+    Public ReadOnly Property Bounds As Rectangle
+        Get
+            Return _g.CellBounds(Row, Col)
+        End Get
+    End Property
+
     Public Sub SetImage(key As String)
         D.ImageKey = key : _g.Redraw()
     End Sub
@@ -212,6 +218,7 @@ Public Class Range
 
     Friend Sub New(g As Grid, r1 As Integer, c1 As Integer, r2 As Integer, c2 As Integer)
         _g = g
+        r2 = Math.Min(r2, g.Rows - 1) : c2 = Math.Min(c2, g.Cols - 1)
         Dim a = g.ExpandToMerges(New Rectangle(Math.Min(c1, c2), Math.Min(r1, r2), Math.Abs(c2 - c1) + 1, Math.Abs(r2 - r1) + 1))
         FirstRow = a.Top : LastRow = a.Bottom - 1 : FirstCol = a.Left : LastCol = a.Right - 1
     End Sub
@@ -281,10 +288,7 @@ Public Class Range
         End Set
     End Property
 
-    Public Property MergeCells As Boolean
-        Get
-            Return _g.Merges.Any(Function(m) m.Left = FirstCol AndAlso m.Top = FirstRow AndAlso m.Right = LastCol + 1 AndAlso m.Bottom = LastRow + 1)
-        End Get
+    Public WriteOnly Property MergeCells As Boolean
         Set(value As Boolean)
             If value Then Merge() Else _g.Unmerge(Area)
         End Set
@@ -485,12 +489,6 @@ Public Class ImageCollection
             Dim img As Image = Nothing
             _items.TryGetValue(If(key, ""), img)
             Return img
-        End Get
-    End Property
-
-    Public ReadOnly Property Count As Integer
-        Get
-            Return _items.Count
         End Get
     End Property
 End Class

@@ -26,7 +26,7 @@ Public Class CTelrolixFtp
             SyncLock InitLock
                 Thread.MemoryBarrier()
                 If _object Is Nothing Then
-                    _object = New CTelrolixFtp("files.example", FtpPort, FtpUser, FtpPwd)
+                    _object = New CTelrolixFtp(My.Settings.FtpHost, FtpPort, FtpUser, FtpPwd)
                 End If
             End SyncLock
         End If
@@ -37,7 +37,7 @@ Public Class CTelrolixFtp
     Dim _ftpPwd As String
     Dim _ftpPort As Integer
     Dim _ftpHost As String
-    Dim Default_FTP_Host As String = "files.example"
+    Dim Default_FTP_Host As String = My.Settings.FtpHost
 
     Private Sub New(host As String, port As Integer, user As String, pwd As String)
         Me._ftpHost = host

@@ -5,12 +5,12 @@ Namespace EnumExtend
 ''' <summary>
 ''' 枚举扩展
 ''' </summary>
-Public Class EnumExtender
+Public Module EnumExtender
 
     ''' <summary>
     ''' 获取枚举对应描述值
     ''' </summary>
-    Public Shared Function GetEnumDescription(enumValue As [Enum]) As String
+    <Runtime.CompilerServices.Extension> Public Function GetEnumDescription(enumValue As [Enum]) As String
         ' The member is looked up by name, so enumValue must be a single defined member. For
         ' combined flags or an undefined number, ToString is not a field name, GetField returns
         ' Nothing and the next line throws.
@@ -26,7 +26,7 @@ Public Class EnumExtender
     ''' <summary>
     ''' 获取枚举类的所有 描述
     ''' </summary>
-    Public Shared Function GetEnumAllDesc(enumType As [Type]) As String()
+    Public Function GetEnumAllDesc(enumType As [Type]) As String()
         ' Public shared fields of an enum are exactly its members, so the instance value__ field
         ' is left out.
         Dim fieldInfos() As FieldInfo = enumType.GetFields(BindingFlags.[Static] Or BindingFlags.[Public])
@@ -42,5 +42,5 @@ Public Class EnumExtender
         Return lst.ToArray
     End Function
 
-End Class
+End Module
 End Namespace

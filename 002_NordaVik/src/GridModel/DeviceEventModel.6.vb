@@ -789,7 +789,7 @@ L_DO_NEXT_ROW:
     Public Sub CopyRows()
         Dim cc As FlexCell.Grid = _grd
 
-        Dim clipboardSB As Text.StringBuilder = New Text.StringBuilder
+        Dim clipboardSB As StringBuilder = New StringBuilder
         ' Copies only the text of the selected rectangle, tab-separated, with CRLF after each row
         ' including the last. No node structure is copied.
         For i As Integer = cc.Selection.FirstRow To cc.Selection.LastRow

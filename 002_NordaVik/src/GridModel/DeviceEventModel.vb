@@ -21,12 +21,12 @@ Namespace GridModel
 
         Public _rsmObject As RowNodeCompile
 
-        Public _rsm_rootNode As rsmTreeNode
+        Public _rsm_rootNode As New rsmTreeNode
 
-        Public _rsm_node_objectGroups As rsmTreeNode
-        Public _rsm_node_actionGroups As rsmTreeNode
-        Public _rsm_node_contextualGroups As rsmTreeNode
-        Public _rsm_node_xiaobao As rsmTreeNode
+        Public _rsm_node_objectGroups As New rsmTreeNode
+        Public _rsm_node_actionGroups As New rsmTreeNode
+        Public _rsm_node_contextualGroups As New rsmTreeNode
+        Public _rsm_node_xiaobao As New rsmTreeNode
 
         Public _rsm_KeyPair_objectGroups As Dictionary(Of Integer, RowNode)
         Public _rsm_KeyPair_actionGroups As Dictionary(Of Integer, RowNode)
@@ -80,8 +80,8 @@ Namespace GridModel
         Private _gIsLoading As Boolean
         Public _ConfigInfo As ConfigInfoStuct
         Private _isCellLeave_push As Boolean
-        Public stCellNav_Prev As Stack
-        Public stCellNav_Next As Stack
+        Public stCellNav_Prev As New Stack
+        Public stCellNav_Next As New Stack
         Private _ruleCheckGobleErrList As Dictionary(Of Integer, RuleCheckErrList)
         Private _errIconKey As String()
         Private tmpErrorCellBackColor As Boolean
