@@ -194,7 +194,7 @@ Partial Public Class FrmCSeriesConfig
             _connectStatus = False
             ' The socket is shut down and closed before the receive thread is aborted, and
             ' only while _connectStatus is set.
-            _socket.Shutdown(SocketShutdown.Both)
+            If _socket.Connected Then _socket.Shutdown(SocketShutdown.Both)
             _socket.Close()
 
             _receiveThread.Abort()

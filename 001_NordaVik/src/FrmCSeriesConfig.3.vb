@@ -593,7 +593,7 @@ Partial Public Class FrmCSeriesConfig
             ' The flag is cleared first so later sends see no network connection and go to the
             ' serial port.
             _connectStatus = False
-            _socket.Shutdown(SocketShutdown.Both)
+            If _socket.Connected Then _socket.Shutdown(SocketShutdown.Both)
             _socket.Close()
             _receiveThread.Abort()
 

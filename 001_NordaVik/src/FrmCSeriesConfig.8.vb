@@ -601,7 +601,7 @@ Partial Public Class FrmCSeriesConfig
             _connectStatus = False
             _isReceiving = False
             _isNetWork = False
-            _socket.Shutdown(SocketShutdown.Both)
+            If _socket.Connected Then _socket.Shutdown(SocketShutdown.Both)
             _socket.Close()
         End If
         UpdataConnectStatus()

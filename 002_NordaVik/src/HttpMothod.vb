@@ -28,8 +28,9 @@ Public NotInheritable Class HttpMothod
         reqStream.Write(byteReq, 0, byteReq.Length)
         reqStream.Close()
         '获得响应流
-        Dim sr As StreamReader = New StreamReader(repData.GetResponse().GetResponseStream())
-        Return sr.ReadToEnd()
+        Using sr As New StreamReader(repData.GetResponse().GetResponseStream())
+            Return sr.ReadToEnd()
+        End Using
     End Function
 
     ''' <summary>

@@ -16,6 +16,8 @@ Module Program
         Handlers("/api/LoadRoomTypeModalsWithPage") = AddressOf LoadRoomTypeModals
         Handlers("/api/Partner/SaveRoomTypeModal") = AddressOf SaveRoomTypeModal
         Handlers("/api/UploadRoomTypeModal") = AddressOf UploadRoomTypeModal
+        Handlers("/api/Partner/LoadEnergySaving") = AddressOf LoadEnergySaving
+        Handlers("/api/Partner/SaveEnergySaving") = AddressOf SaveEnergySaving
         Handlers("/api/GetHotelList") = AddressOf GetHotelList
         Handlers("/api/GetHostList") = AddressOf GetHostList
         Handlers("/api/GetRoomTypeList") = AddressOf GetRoomTypeList
@@ -91,6 +93,16 @@ Module Program
         Return Items(list).Where(Function(o) Enumerable.Range(0, pairs.Length \ 2).All(Function(i) Field(o, pairs(2 * i)) = pairs(2 * i + 1)))
     End Function
 
+    ' The room type with this ID; one the data file lacks is added.
+    Private Function RoomType(id As String) As JObject
+        Dim rt = TryCast(Find("roomTypes", "ID", id).FirstOrDefault(), JObject)
+        If rt Is Nothing Then
+            rt = New JObject From {{"ID", id}, {"HotelID", ""}, {"Code", ""}, {"Name", ""}}
+            Items("roomTypes").Add(rt)
+        End If
+        Return rt
+    End Function
+
     Private Sub Save()
         File.WriteAllText(DataPath, "// Data of the NordaVikServer stand-in: hotels, room types with their circuits (Modals), hosts, room network settings." & vbLf & Data.ToString())
     End Sub
@@ -113,15 +125,10 @@ Module Program
     ' JSON list of SaveRoomTypeModal -> replaces the circuits of each roomTypeID named in it.
     Private Function SaveRoomTypeModal(p As NameValueCollection, json As JToken) As Object
         For Each grp In CType(json, JArray).Children(Of JObject)().GroupBy(Function(m) Field(m, "roomTypeID"))
-            Dim rt = TryCast(Find("roomTypes", "ID", grp.Key).FirstOrDefault(), JObject)
-            If rt Is Nothing Then
-                rt = New JObject From {{"ID", grp.Key}, {"Code", ""}, {"Name", ""}, {"HotelID", ""}}
-                Items("roomTypes").Add(rt)
-            End If
             For Each m In grp
                 m("TypeName") = Field(m, "type")
             Next
-            rt("Modals") = New JArray(grp)
+            RoomType(grp.Key)("Modals") = New JArray(grp)
         Next
         Save()
         Return Result(True, "保存成功")
@@ -132,6 +139,18 @@ Module Program
         Items("reports").Add(New JObject From {{"Time", Date.Now.ToString("yyyy-MM-dd HH:mm:ss")}, {"Data", json}})
         Save()
         Return Result(True, "上传成功")
+    End Function
+
+    ' roomTypeID -> {IsSuccess, Result}: the energy-saving settings last saved for the room type, or null.
+    Private Function LoadEnergySaving(p As NameValueCollection, json As JToken) As Object
+        Return Result(True, Find("roomTypes", "ID", p("roomTypeID")).FirstOrDefault()?("EnergySaving"))
+    End Function
+
+    ' JSON object (roomTypeID, delay, offLoops, ...) -> kept as the room type's energy-saving settings.
+    Private Function SaveEnergySaving(p As NameValueCollection, json As JToken) As Object
+        RoomType(p("roomTypeID"))("EnergySaving") = json
+        Save()
+        Return Result(True, "保存成功")
     End Function
 
     ' [code] -> BackstageHotelListResultBLL

@@ -101,7 +101,8 @@ CREATE TABLE tbl_model_file_data (
   Directory VARCHAR(255),
   XML_FileName VARCHAR(255),
   XLM_MD5 VARCHAR(64),
-  Available INT
+  Available INT,
+  Author VARCHAR(64)
 );
 
 DROP TABLE IF EXISTS tbl_room_ble_devlist;

@@ -1,0 +1,93 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test helper: runs a job on one long-lived UI thread, as the program runs, and answers the
+''' modal dialogs and message boxes it opens.
+''' </summary>
+Public Module Ui
+    ''' <summary>Texts of the message boxes shown during the last Run.</summary>
+    Public ReadOnly Messages As New List(Of String)
+    Private _host As Control
+
+    ''' <summary>
+    ''' Runs job on the UI thread. answer gets each modal form other than a message box and
+    ''' returns the result that closes it (None leaves it open, e.g. after it clicked a button).
+    ''' Message boxes are recorded and closed with messageResult.
+    ''' </summary>
+    Public Sub Run(job As Action, Optional answer As Func(Of Form, DialogResult) = Nothing, Optional messageResult As DialogResult = DialogResult.OK)
+        Host.Invoke(Sub()
+                        Messages.Clear()
+                        Dim busy As Boolean
+                        Using t As New Windows.Forms.Timer With {.Interval = 100}
+                            AddHandler t.Tick, Sub()
+                                                   If busy Then Return
+                                                   busy = True
+                                                   Try
+                                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                           If Not f.Modal OrElse Not f.Visible Then Continue For
+                                                           If f.GetType().Name = "MessageBoxForm" Then
+                                                               Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                                               f.DialogResult = messageResult
+                                                           ElseIf answer IsNot Nothing Then
+                                                               Dim r = answer(f)
+                                                               If r <> DialogResult.None Then f.DialogResult = r
+                                                           Else
+                                                               f.DialogResult = DialogResult.Cancel
+                                                           End If
+                                                       Next
+                                                   Finally
+                                                       busy = False
+                                                   End Try
+                                               End Sub
+                            t.Start()
+                            job()
+                            t.Stop()
+                        End Using
+                    End Sub)
+    End Sub
+
+    ''' <summary>Clicks the named button or menu item of a form the way a user does.</summary>
+    Public Sub Click(owner As Object, name As String)
+        Dim item = Member(owner, name)
+        If TypeOf item Is ToolStripItem Then
+            DirectCast(item, ToolStripItem).PerformClick()
+        Else
+            DirectCast(item, Button).PerformClick()
+        End If
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Reads a field or property of the program's objects, public or not.</summary>
+    Public Function Member(owner As Object, name As String) As Object
+        Dim flags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+        Dim t As Type = If(TypeOf owner Is Type, DirectCast(owner, Type), owner.GetType())
+        Dim target = If(TypeOf owner Is Type, Nothing, owner)
+        Do While t IsNot Nothing
+            Dim p = t.GetProperty(name, flags Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(target)
+            Dim f = t.GetField(name, flags Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(target)
+            t = t.BaseType
+        Loop
+        Throw New MissingMemberException(name)
+    End Function
+
+    Private ReadOnly Property Host As Control
+        Get
+            If _host Is Nothing Then
+                Dim ready As New ManualResetEvent(False)
+                Dim th As New Thread(Sub()
+                                         _host = New Control()
+                                         _host.CreateControl()
+                                         ready.Set()
+                                         Application.Run()
+                                     End Sub)
+                th.IsBackground = True
+                th.SetApartmentState(ApartmentState.STA)
+                th.Start()
+                ready.WaitOne()
+            End If
+            Return _host
+        End Get
+    End Property
+End Module
