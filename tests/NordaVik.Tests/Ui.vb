@@ -17,27 +17,26 @@ Public Module Ui
     Public Sub Run(job As Action, Optional answer As Func(Of Form, DialogResult) = Nothing, Optional messageResult As DialogResult = DialogResult.OK)
         Host.Invoke(Sub()
                         Messages.Clear()
-                        Dim busy As Boolean
+                        Dim answering As New HashSet(Of Form)
                         Using t As New Windows.Forms.Timer With {.Interval = 100}
                             AddHandler t.Tick, Sub()
-                                                   If busy Then Return
-                                                   busy = True
-                                                   Try
-                                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                                           If Not f.Modal OrElse Not f.Visible Then Continue For
-                                                           If f.GetType().Name = "MessageBoxForm" Then
-                                                               Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                                               f.DialogResult = messageResult
-                                                           ElseIf answer IsNot Nothing Then
+                                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                       If Not f.Modal OrElse Not f.Visible OrElse answering.Contains(f) Then Continue For
+                                                       If f.GetType().Name = "MessageBoxForm" Then
+                                                           Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                                           f.DialogResult = messageResult
+                                                       ElseIf answer IsNot Nothing Then
+                                                           answering.Add(f)
+                                                           Try
                                                                Dim r = answer(f)
                                                                If r <> DialogResult.None Then f.DialogResult = r
-                                                           Else
-                                                               f.DialogResult = DialogResult.Cancel
-                                                           End If
-                                                       Next
-                                                   Finally
-                                                       busy = False
-                                                   End Try
+                                                           Finally
+                                                               answering.Remove(f)
+                                                           End Try
+                                                       Else
+                                                           f.DialogResult = DialogResult.Cancel
+                                                       End If
+                                                   Next
                                                End Sub
                             t.Start()
                             job()
@@ -54,6 +53,17 @@ Public Module Ui
         Else
             DirectCast(item, Button).PerformClick()
         End If
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks a grid cell with the mouse as a user does: down, up, click.</summary>
+    Public Sub ClickCell(grid As FlexCell.Grid, row As Integer, col As Integer, Optional clicks As Integer = 1)
+        Dim b As Rectangle = grid.Cell(row, col).Bounds
+        Dim e As New MouseEventArgs(MouseButtons.Left, clicks, b.X + b.Width \ 2, b.Y + b.Height \ 2, 0)
+        For Each name In If(clicks = 2, {"OnMouseDown", "OnMouseUp", "OnClick", "OnMouseClick", "OnDoubleClick", "OnMouseDoubleClick"}, {"OnMouseDown", "OnMouseUp", "OnClick", "OnMouseClick"})
+            Dim m = GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+            m.Invoke(grid, {If(name = "OnClick" OrElse name = "OnDoubleClick", CObj(EventArgs.Empty), e)})
+        Next
         Application.DoEvents()
     End Sub
 
