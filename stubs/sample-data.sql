@@ -30,7 +30,11 @@ INSERT INTO tbl_firmware_upload_logs (AppType, FileName, MD5Val, Ver, Luncher_Ve
 INSERT INTO tbl_rcu_model_list (RCU_Model_Name) VALUES ('C5'), ('C8'), ('C12');
 
 INSERT INTO tbl_model_file_data (Directory, XML_FileName, XLM_MD5, Available) VALUES
-  ('\\Data\\Model\\Sample', 'readme.txt', '60BCE8E9A960B2F82566F512AC0CF0FC', 1);
+  ('\\Data\\Model\\Sample', 'readme.txt', '60BCE8E9A960B2F82566F512AC0CF0FC', 1),
+  ('\\Data\\Model\\RCUModel', 'RCU-01.xml', '04CF1813E925508ECF3AA5B6C4A3A13A', 1),
+  ('\\Data\\Model\\BaseModel', 'BaseClass.xml', '85B53557489BD4CAAB8F6118129DC766', 1),
+  ('\\Data\\Model\\BaseModel', 'Condition.xml', 'F1F63E6D0D79FBA8649BBDE8E8A4E0FA', 1),
+  ('\\Data\\Model\\485Model', 'Relay485.xml', '3E3D382A9E2D6FB917A54D2FC33D0F6D', 1);
 
 INSERT INTO tbl_dictionaryequipmentnames (Type, Name) VALUES
   ('Relay', 'Main light'), ('Relay', 'Bedside light'), ('Curtain', 'Curtain');

@@ -38,6 +38,7 @@ mkdir -p "$ftphome/Data/Config" "$ftphome/Data/Firmware" "$ftphome/Data/Model/Sa
 printf ':00000001FF\n' > "$ftphome/Data/Firmware/C1F_A_L2_42_1_M.hex"
 printf ':00000001FF\n' > "$ftphome/Data/Firmware/C1F_A_L4_42_1_M.hex"
 printf 'NordaVik sample model file\n' > "$ftphome/Data/Model/Sample/readme.txt"
+cp -r "$top/002_NordaVik/src/Data/Model/." "$ftphome/Data/Model/"
 chown -R nordavik:nordavik "$ftphome"
 cert=/etc/ssl/nordavik-ftp.pem
 if [ ! -f "$cert" ]; then

@@ -49,9 +49,9 @@ Public Class DrSeverGrid
                 .Encoding = New System.Text.UTF8Encoding(False)
             End With
 
-            ' Needs a backslash in the path; without one Substring throws and the Catch reports
-            ' failure.
-            Dim bpath = tmppath.Substring(0, tmppath.LastIndexOf("\"))
+            ' Needs a backslash (or, under Mono, a slash) in the path; without one Substring throws
+            ' and the Catch reports failure.
+            Dim bpath = tmppath.Substring(0, tmppath.LastIndexOfAny({"\"c, "/"c}))
             Call IO.Directory.CreateDirectory(bpath)
             Using xw As XmlWriter = XmlWriter.Create(tmppath, xws)
                 Call xw.WriteStartDocument()

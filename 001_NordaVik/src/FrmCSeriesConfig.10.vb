@@ -71,6 +71,7 @@ Partial Public Class FrmCSeriesConfig
                         _endPort = CInt(hostPort)
                         ' Config transfer uses command B5 and firmware uses B2. If no reply
                         ' arrives within 500 ms, the Else branch below retries with command 0A.
+                        _isUpdateReply = False
                         If _UpgradeType Then
                             ConfigIssuedCmd(hostIp, hostPort)
                         Else
@@ -126,6 +127,7 @@ Partial Public Class FrmCSeriesConfig
                                 End If
                             End If
                         Else
+                            _isUpdateReply = False
                             UpdateACmd(hostIp, hostPort)
                             WaitReplyUpdate(200)
                             If _isUpdateReply Then
@@ -288,6 +290,7 @@ Partial Public Class FrmCSeriesConfig
 
     Private Sub CheckCmd(ByVal remoteip As IPAddress, ByVal port As Integer)
         Dim remoteEP As New IPEndPoint(remoteip, port)
+        _isCheckReply = False
         Dim cmd As Byte = &HB3
         Dim data(0) As Byte
         ' The check and reset commands go to the host command port (_endPort), not the TFTP port,
@@ -300,6 +303,7 @@ Partial Public Class FrmCSeriesConfig
 
     Private Sub ResetCmd(ByVal remoteip As IPAddress, ByVal port As Integer)
         Dim remoteEP As New IPEndPoint(remoteip, port)
+        _isResetReply = False
         Dim cmd As Byte = &HB4
         Dim data(0) As Byte
         data(0) = 1
@@ -334,9 +338,8 @@ Partial Public Class FrmCSeriesConfig
     Public Sub WaitReplyUpdate(ByVal TimeOut As Integer)
         Dim elapsed As Integer
         Dim startTick As Integer = My.Computer.Clock.TickCount
-        _isUpdateReply = False
-        ' The flag is cleared first so only a reply during this wait ends it early. Otherwise the
-        ' wait runs until elapsed exceeds TimeOut, overshooting by up to one sleep step.
+        ' The sender clears the flag before sending, so only a reply to that send ends it early.
+        ' Otherwise the wait runs until elapsed exceeds TimeOut, overshooting by up to one sleep step.
         Do While Not _isUpdateReply AndAlso Not (elapsed > TimeOut)
             Thread.Sleep(20)
             elapsed = My.Computer.Clock.TickCount - startTick
@@ -347,7 +350,6 @@ Partial Public Class FrmCSeriesConfig
     Public Sub WaitReplyWrite(ByVal TimeOut As Integer)
         Dim elapsed As Integer
         Dim startTick As Integer = My.Computer.Clock.TickCount
-        _isUpdateWRQReply = False
         Do While Not _isUpdateWRQReply AndAlso Not (elapsed > TimeOut)
             Thread.Sleep(20)
             elapsed = My.Computer.Clock.TickCount - startTick
@@ -358,7 +360,6 @@ Partial Public Class FrmCSeriesConfig
     Public Sub WaitReplySendPacket(ByVal TimeOut As Integer)
         Dim elapsed As Integer
         Dim startTick As Integer = My.Computer.Clock.TickCount
-        _isTftpSendReply = False
         Do While Not _isTftpSendReply AndAlso Not (elapsed > TimeOut)
             Thread.Sleep(10)
             elapsed = My.Computer.Clock.TickCount - startTick
@@ -369,7 +370,6 @@ Partial Public Class FrmCSeriesConfig
     Public Sub WaitReplyCheckPacket(ByVal TimeOut As Integer)
         Dim elapsed As Integer
         Dim startTick As Integer = My.Computer.Clock.TickCount
-        _isCheckReply = False
         Do While Not _isCheckReply AndAlso Not (elapsed > TimeOut)
             Thread.Sleep(100)
             elapsed = My.Computer.Clock.TickCount - startTick
@@ -380,7 +380,6 @@ Partial Public Class FrmCSeriesConfig
     Public Sub WaitReplyResetPacket(ByVal TimeOut As Integer)
         Dim elapsed As Integer
         Dim startTick As Integer = My.Computer.Clock.TickCount
-        _isResetReply = False
         Do While Not _isResetReply AndAlso Not (elapsed > TimeOut)
             Thread.Sleep(50)
             elapsed = My.Computer.Clock.TickCount - startTick
@@ -389,6 +388,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
     Private Sub TftpSendWRQ(ByVal commSockets As CommSocketBLL, ByVal remoteEP As IPEndPoint)
+        _isUpdateWRQReply = False
         Dim sendData() As Byte = TftpStartSend()
         SendSocketData(commSockets, sendData, remoteEP)
         Console.WriteLine(String.Format("Tftp开始发送写请求_数据命令：{0}", ByteToString(sendData)))
@@ -430,6 +430,7 @@ Partial Public Class FrmCSeriesConfig
             Else
                 packet = FillOnePackage(_ParseData, i, blockCount)
             End If
+            _isTftpSendReply = False
             SendSocketData(csb, packet, ud.ReomteEP)
             GrdRCUHost.Cell(ud.Index, 2).Text = String.Format("{0}/{1}", i, blockCount)
             Console.WriteLine(String.Format("{0}:开始发送第{1}包({2}):{3}", Now.ToString("yyyy-MM-dd HH:mm:ss.fff"), i, packet.Length, ByteToString(packet)))

@@ -126,7 +126,7 @@ Partial Public Class FrmCSeriesConfig
             Dim _command As Byte = &H31 '研发设置MAC指令
             Dim _data As Byte() = FillMACIssuedData(_MACAddress)
             ' _IsOK is reset after sending, so a later cancelled dialog does not send again.
-            Dim _packet As Byte() = FillPacket(_command, _MACAddress)
+            Dim _packet As Byte() = FillPacket(_command, _data)
             SendPacket(_packet)
             System.Console.WriteLine($"研发设置MAC：{ByteToString(_packet)}")
             _IsOK = False

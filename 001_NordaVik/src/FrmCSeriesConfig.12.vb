@@ -48,7 +48,7 @@ Partial Public Class FrmCSeriesConfig
                         If GrdBatchData.Cell(index, 1).Text = "1" Then
 
                             '向主机控制器上报 设备IP
-                            _RemoteIP = IPAddress.Parse(GrdBatchData.Cell(index, 4).Text)
+                            _RemoteIP = IPAddress.Parse(GrdRCUHost.Cell(index, 8).Text)
 
                             Dim room = GrdBatchData.Cell(index, 2).Text
                             Dim ip = GrdBatchData.Cell(index, 4).Text
@@ -606,7 +606,7 @@ Partial Public Class FrmCSeriesConfig
             Else
                 SendIntervalTime = 1
 
-                CboLocalIPInfo.Text = "192.168.1.10"
+                CboLocalIPInfo.Text = My.Settings.DirectConnectIP
 
                 ' With a DHCP server already running, the handler returns here, so neither the
                 ' search thread nor _connectStatus is touched again.
@@ -679,7 +679,7 @@ Partial Public Class FrmCSeriesConfig
             End If
             SendIntervalTime = 1
 
-            CboLocalIPInfo.Text = "192.168.1.10"
+            CboLocalIPInfo.Text = My.Settings.DirectConnectIP
 
             threadIsflag = True
 

@@ -267,7 +267,7 @@ Partial Public Class FrmCSeriesConfig
         Dim ProjectNumber2 As String = TextBox9.Text
         QueryProjectRoomType(ProjectNumber2)
     End Sub
-    Private Sub ComboBox16_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox16.TextChanged
+    Private Sub ComboBox16_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox16.TextChanged, ComboBox16.SelectedIndexChanged
 
         ' The first room-type entry (StringList(201)) keeps the room number list. Picking any
         ' other type empties it so it is refilled for that type.
@@ -314,7 +314,7 @@ Partial Public Class FrmCSeriesConfig
         Dim roomType As String = ComboBox16.Text
         QueryProjectRoomNumber(projectNumber2, roomType)
     End Sub
-    Private Sub ComboBox17_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox17.TextChanged
+    Private Sub ComboBox17_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComboBox17.TextChanged, ComboBox17.SelectedIndexChanged
         Iptype_txt.Text = ""
         Loadip_txt.Text = ""
         IPMask_txt.Text = ""

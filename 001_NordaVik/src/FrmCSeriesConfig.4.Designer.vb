@@ -1033,7 +1033,7 @@ Partial Class FrmCSeriesConfig
         Me.MenuStrip1.Size = New System.Drawing.Size(1326, 25)
         Me.MenuStrip1.TabIndex = 2
         Me.MenuStrip1.Text = "MenuStrip1"
-        Me.MenuStrip1.Visible = False
+        Me.MenuStrip1.Visible = True
         '
         'ToolStripMenuItem1
         '
@@ -1077,7 +1077,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
         Me.ToolStripMenuItem3.Size = New System.Drawing.Size(44, 21)
         Me.ToolStripMenuItem3.Text = "关于"
-        Me.ToolStripMenuItem3.Visible = False
+        Me.ToolStripMenuItem3.Visible = True
         '
         'Button38
         '

@@ -118,7 +118,7 @@ Partial Public Class FrmCSeriesConfig
                     swVersion = Encoding.UTF8.GetString(swVersionData)
                     swVersion = swVersion.Replace(vbNullChar, "")
                 End If
-                Dim dev_Ip As String = ep.Address.ToString + ":" + ep.Port
+                Dim dev_Ip As String = ep.Address.ToString & ":" & ep.Port
                 If (_newupgrade.ContainsKey(dev_Ip)) Then
                     Dim textNum As Integer = _newupgrade(dev_Ip)
                     UpgradeSuccessColor(textNum, swVersion)
@@ -172,7 +172,7 @@ Partial Public Class FrmCSeriesConfig
 
     ''升级后软件版本查询
     Private Sub DealCmdCheckUpdate(ByVal dataBuff As Byte(), ByVal ep As IPEndPoint)
-        Dim dev_Ip As String = ep.Address.ToString + ":" + ep.Port
+        Dim dev_Ip As String = ep.Address.ToString & ":" & ep.Port
         If (_newupgrade.ContainsKey(dev_Ip) = False) Then
             MsgBox($"未找到对应节点{dev_Ip}")
             Exit Sub

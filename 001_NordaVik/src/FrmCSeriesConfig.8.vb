@@ -597,7 +597,7 @@ Partial Public Class FrmCSeriesConfig
 
     Public Sub ConnNetWork()
         ' Only an open socket is torn down. The flags are cleared before Shutdown and Close.
-        If _connectStatus Then
+        If _connectStatus AndAlso _socket IsNot Nothing Then
             _connectStatus = False
             _isReceiving = False
             _isNetWork = False
@@ -687,7 +687,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
     Private Sub ThreadSearchHosts()
         Dim timeNum As Integer = 1
-        Dim bindIP As IPAddress = IPAddress.Parse("192.168.1.10")
+        Dim bindIP As IPAddress = IPAddress.Parse(My.Settings.DirectConnectIP)
         Dim localEndPoint As New IPEndPoint(bindIP, 21891)
         gsocket = New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
         gsocket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.Broadcast, 1)

@@ -13,6 +13,7 @@ Partial Public Class FrmMain
 
 #Region "登录用户"
     Public Property Pawss As String
+    Public CSeriesConfigobj As Object
 #End Region
 
     Public Function Getdevmodefirmware(ByVal sqlstr As String) As Dictionary(Of String, String)

@@ -96,7 +96,7 @@ Public Class FrmSerialportSetting
             .Parity = Parity.None
             .RtsEnable = True
             ' A threshold of 1 raises DataReceived as soon as a single byte arrives.
-            .ReceivedBytesThreshold = 1
+            ' (1 is the default; not set, as Mono's ReceivedBytesThreshold throws NotImplementedException)
         End With
     End Sub
 End Class

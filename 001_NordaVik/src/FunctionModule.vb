@@ -26,6 +26,24 @@ Public Module FunctionModule
     Public _localPort As Integer
     Public _setResult As String
 
+    '登录数据：_userData 的列同 SqlServerDAL.GetUserInfo，_loginData 每项为一家酒店的一项权限
+    Public Sub SetLoginData(account As String, auth As AccountAuth)
+        _userNames = account
+        _loginData.Clear()
+        _userData = New DataTable
+        For Each c In {"Id", "Uid", "Pwd", "CreateTime", "AuthorityId", "AuthorityName", "HotelId", "Name", "Code", "GroupId", "Name1"}
+            _userData.Columns.Add(c, If(c = "Code", GetType(Integer), GetType(String)))
+        Next
+        For Each g In auth.HotelData
+            For Each h In g.Hotels
+                For Each a In h.Auth
+                    _loginData.Add(_loginData.Count, New UserInfoListDAL With {.HotelGroupsName = g.HotelGroupsName, .Code = h.Code, .HotelName = h.HotelName, .AuthorityId = a.AuthorityId, .AuthotypeId = a.AuthotypeId})
+                    _userData.Rows.Add(Nothing, account, Nothing, Nothing, a.AuthorityId, a.AuthorityName, h.HotelId, h.HotelName, h.Code, g.HotelGroupsId, g.HotelGroupsName)
+                Next
+            Next
+        Next
+    End Sub
+
     Public Function ByteToString(data As Byte()) As String
         If data Is Nothing Then Return String.Empty
         Return BitConverter.ToString(data).Replace("-", " ")

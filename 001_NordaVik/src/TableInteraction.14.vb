@@ -497,7 +497,7 @@ Partial Public Class TableInteraction
         ' Any save failure is caught and reported only as False.
         Try
             Dim sever As DrSeverGrid = New DrSeverGrid(Dic_Devicemodel, Dic_ActionConfiguration, _grd, BasicClassFilename, ConditionFileName)
-            sever.Save(g_XmlPath)
+            If Not sever.Save(g_XmlPath) Then Return False
             Return True
         Catch ex As Exception
             Return False

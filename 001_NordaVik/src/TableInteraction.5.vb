@@ -96,9 +96,10 @@ Partial Public Class TableInteraction
                     End If
                 Next
 
-                _grd.Range(_grd.ActiveCell.Row, firstcol, firstrow + 1, lastcol).Locked = False
-                _grd.Range(_grd.ActiveCell.Row, firstcol, firstrow + 1, lastcol).Merge()
-                _grd.Range(_grd.ActiveCell.Row, firstcol, firstrow + 1, lastcol).Locked = True
+                _grd.Cell(_grd.ActiveCell.Row, 1).Text = _grd.Cell(firstrow + 1, 1).Text
+                _grd.Range(_grd.ActiveCell.Row, firstcol, lastrow + 1, lastcol).Locked = False
+                _grd.Range(_grd.ActiveCell.Row, firstcol, lastrow + 1, lastcol).Merge()
+                _grd.Range(_grd.ActiveCell.Row, firstcol, lastrow + 1, lastcol).Locked = True
 
                 For Each r In lock_rowlist
                     _grd.Row(r).Locked = True

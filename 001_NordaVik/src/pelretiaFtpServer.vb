@@ -131,11 +131,11 @@ Public Class pelretiaFtpServer
         Dim FilePath_li As New List(Of String)
         Dim DirPath_li As New List(Of String)
         If Directory.Exists(dirpath) Then
-            Dim files() As String = Directory.GetFiles(dirpath)
+            Dim files() As String = Directory.GetFiles(dirpath).Select(Function(p) p.Replace("\/", "\").Replace("/", "\")).ToArray()
             If files.Length > 0 Then
                 FilePath_li.AddRange(files)
             End If
-            Dim dirlist() As String = Directory.GetDirectories(dirpath)
+            Dim dirlist() As String = Directory.GetDirectories(dirpath).Select(Function(p) p.Replace("\/", "\").Replace("/", "\")).ToArray()
             DirPath_li.AddRange(dirlist)
             For Each d As String In dirlist
                 FilePath_li.AddRange(Enumerationdirectory(d))

@@ -143,7 +143,7 @@ Public Class CreateProject
             InspectionData.Add("EventType", layer_cbo.Tag)
             InspectionData.Add("HotelID", Me.Holte_cbo.Text) ' 项目名称
             InspectionData.Add("RoomTypeId", Room_cbo.Text) ' 户型
-            InspectionData.Add("RoomID", RoomID_cbo.Tag)
+            InspectionData.Add("RoomID", RoomID_cbo.Text)
 
 
             InspectionData.Add("EventDesc", Me.Title_txt.Text)

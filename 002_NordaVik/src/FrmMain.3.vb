@@ -521,7 +521,13 @@ Partial Public Class FrmMain
         '通过wmi查询win32_NetworkAdapterConfiguration获取该连接下的所有MAC地址
         objMOS = New ManagementObjectSearcher("select * from win32_NetworkAdapterConfiguration")
         '查询结果集赋值
-        objMOC = objMOS.Get()
+        Try
+            objMOC = objMOS.Get()
+        Catch ex As NotImplementedException
+            ' Mono has no WMI: the last adapter that is up and not loopback, in WMI's "00:1A:2B:..." form.
+            Dim nic = Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces().LastOrDefault(Function(n) n.OperationalStatus = Net.NetworkInformation.OperationalStatus.Up AndAlso n.NetworkInterfaceType <> Net.NetworkInformation.NetworkInterfaceType.Loopback)
+            Return If(nic Is Nothing, "", String.Join(":", nic.GetPhysicalAddress().GetAddressBytes().Select(Function(b) b.ToString("X2"))))
+        End Try
         ' Returns the MAC of the last IP-enabled adapter enumerated, or "" when there is none.
         For Each mo As ManagementObject In objMOC
             If CBool(mo("IPEnabled")) Then

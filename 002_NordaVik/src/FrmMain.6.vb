@@ -56,6 +56,11 @@ Partial Public Class FrmMain
         If (TabControl1.SelectedIndex = 4) Then
             Setdepartment_cbo()
         End If
+        If TabControl1.SelectedTab Is tab_RCU_Communications AndAlso CSeriesConfigobj Is Nothing Then
+            SetLoginData(Account, AccountAuth)
+            CSeriesConfigobj = New FrmCSeriesConfig(_pelretiaSync)
+            CSeriesConfigobj.ShowForm(tab_RCU_Communications)
+        End If
     End Sub
     Public Sub Userconfiginit()
         PUserName_lab.Text = Account
@@ -383,6 +388,18 @@ Partial Public Class FrmMain
         If (ComboBox1.Text.Length) < 1 Then MsgBox("任务类别为空！") : Exit Sub
         If (department_cbo.Text.Length < 1) Then MsgBox("部门为空！") : Exit Sub
         If (ManageUser_cbo.Text.Length < 1) Then MsgBox("处理人为空！") : Exit Sub
+        Dim task = FileMysqlRow.Find(Function(d) d.Item("ID") = EventITable_tbl.Cell(EventITable_tbl.ActiveCell.Row, 0).Text)
+        If task Is Nothing Then Exit Sub
+        InsertIntoEvenLog({task}.ToList(), DateTime.Parse(task.Item("DateTime")).ToString("yyyy-MM-dd HH:mm:ss"), ComboBox1.Tag, ComboBox1.Tag)
+        Using db As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, DbConnString2)
+            db.Open()
+            db.CmdHelper.Params.Add("@s", ComboBox1.Tag)
+            db.CmdHelper.Params.Add("@d", department_cbo.Text)
+            db.CmdHelper.Params.Add("@h", ManageUser_cbo.Text)
+            db.CmdHelper.Params.Add("@id", task.Item("ID"))
+            db.ExecuteDataTable("UPDATE `tbl_event_lists` SET `CurrentStatus`=@s,`Process_Department`=@d,`Process_Handler`=@h WHERE `ID`=@id", True)
+        End Using
+        Button10.PerformClick()
     End Sub
     Private Sub ComboBox1_SelectedValueChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedValueChanged
         If (ComboBox1.Tag = ComboBox1.SelectedIndex + 1) = 6 Then
@@ -404,7 +421,10 @@ Partial Public Class FrmMain
         ricLabelGrb_li.Insert(ricLabelGrb_li.Count - 2, newlab)
     End Sub
     Private Sub Addlabel_btn_Click(sender As Object, e As EventArgs) Handles Addlabel_btn.Click
-
+        Dim txt As String = InputBox("请输入标签", "添加标签")
+        If txt.Length < 1 Then Exit Sub
+        CreatorSqlLabel(txt, Color.Black)
+        SortLab()
     End Sub
 
     ''' <summary>

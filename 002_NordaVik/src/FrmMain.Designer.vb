@@ -1521,7 +1521,7 @@ Partial Class FrmMain
         Me.TabControl2.SelectedIndex = 0
         Me.TabControl2.Size = New System.Drawing.Size(830, 817)
         Me.TabControl2.TabIndex = 0
-        Me.TabControl2.Visible = False
+        Me.TabControl2.Visible = True
         '
         'TabPage8
         '
@@ -2462,7 +2462,7 @@ Partial Class FrmMain
         '
         'ToolStripButton10
         '
-        Me.ToolStripButton10.Enabled = False
+        Me.ToolStripButton10.Enabled = True
         Me.ToolStripButton10.Image = CType(resources.GetObject("ToolStripButton10.Image"), System.Drawing.Image)
         Me.ToolStripButton10.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ToolStripButton10.Name = "ToolStripButton10"
@@ -2473,7 +2473,7 @@ Partial Class FrmMain
         '
         'ToolStripButton11
         '
-        Me.ToolStripButton11.Enabled = False
+        Me.ToolStripButton11.Enabled = True
         Me.ToolStripButton11.Image = CType(resources.GetObject("ToolStripButton11.Image"), System.Drawing.Image)
         Me.ToolStripButton11.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ToolStripButton11.Name = "ToolStripButton11"
@@ -2484,7 +2484,7 @@ Partial Class FrmMain
         '
         'ToolStripButton12
         '
-        Me.ToolStripButton12.Enabled = False
+        Me.ToolStripButton12.Enabled = True
         Me.ToolStripButton12.Image = CType(resources.GetObject("ToolStripButton12.Image"), System.Drawing.Image)
         Me.ToolStripButton12.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ToolStripButton12.Name = "ToolStripButton12"
@@ -2495,7 +2495,7 @@ Partial Class FrmMain
         '
         'ToolStripButton13
         '
-        Me.ToolStripButton13.Enabled = False
+        Me.ToolStripButton13.Enabled = True
         Me.ToolStripButton13.Image = CType(resources.GetObject("ToolStripButton13.Image"), System.Drawing.Image)
         Me.ToolStripButton13.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ToolStripButton13.Name = "ToolStripButton13"
@@ -2521,7 +2521,7 @@ Partial Class FrmMain
         '
         'ToolStripButton15
         '
-        Me.ToolStripButton15.Enabled = False
+        Me.ToolStripButton15.Enabled = True
         Me.ToolStripButton15.ForeColor = System.Drawing.Color.Blue
         Me.ToolStripButton15.Image = CType(resources.GetObject("ToolStripButton15.Image"), System.Drawing.Image)
         Me.ToolStripButton15.ImageTransparentColor = System.Drawing.Color.Magenta

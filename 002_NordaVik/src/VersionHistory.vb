@@ -13,6 +13,8 @@ Public Class VersionHistory
         ColumnName.Add("Author", "作者")
         ColumnName.Add("Remark", "备注")
         ColumnName.Add("ConfigApp_Ver", "软件版本")
+        ' The designer hides the three row buttons and nothing else showed them.
+        DownFile_btn.Visible = True : OpenFile.Visible = True : ReleaseFile.Visible = True
         FillTable()
     End Sub
 

@@ -324,7 +324,7 @@ Public Class Grid
             _rows.Insert(r, NewRow())
         Next
         ShiftMerges(True, r, count)
-        If _actRow >= r AndAlso _actRow > 0 Then _actRow += count : _sel.Offset(0, count)
+        If _actRow > r AndAlso _actRow > 0 Then _actRow += count : _sel.Offset(0, count)
         Redraw()
     End Sub
 
@@ -757,6 +757,7 @@ Public Class Grid
     End Function
 
     Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+        MyBase.OnMouseDown(e)
         EndEdit(True)
         If Not Focused Then Focus()
         Dim rc = HitRC(e.X, e.Y)
@@ -791,7 +792,6 @@ Public Class Grid
                 SetActive(r, c, r, c)
             End If
         End If
-        MyBase.OnMouseDown(e)
     End Sub
 
     Protected Overrides Sub OnMouseMove(e As MouseEventArgs)

@@ -481,7 +481,7 @@ Public Class ImageCollection
     End Sub
 
     Public Sub Add(img As Image, key As String)
-        _items(key) = img : _g.Redraw()
+        _items(key) = New Bitmap(img) : _g.Redraw()
     End Sub
 
     Default Public ReadOnly Property Item(key As String) As Image

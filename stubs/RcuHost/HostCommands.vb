@@ -295,4 +295,52 @@ Module HostCommands
         UpOk = False
         UpMd5 = Nothing
     End Sub
+
+    ' In DHCP mode (register 0x30 byte 0 = 1) the host asks for an address every 2 s until a DHCP server leases one.
+    Sub DhcpClient()
+        Dim mac = Unhex(G("macPrefix")).Concat(Reg(&H14)).ToArray(), xid = BitConverter.GetBytes(Environment.TickCount)
+        Dim c As New UdpClient With {.EnableBroadcast = True}
+        c.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
+        c.Client.Bind(New IPEndPoint(IPAddress.Any, 68))
+        c.Client.ReceiveTimeout = 2000
+        Dim offer As Byte() = Nothing
+        Do
+            Dim p As New List(Of Byte)(New Byte(235) {}) From {99, 130, 83, 99, 53, 1, If(offer Is Nothing, 1, 3)}
+            p(0) = 1 : p(1) = 1 : p(2) = 6 : p(10) = &H80
+            p.RemoveRange(4, 4) : p.InsertRange(4, xid)
+            p.RemoveRange(28, 6) : p.InsertRange(28, mac)
+            If offer IsNot Nothing Then p.AddRange(New Byte() {50, 4}.Concat(offer.Skip(16).Take(4)).Concat(New Byte() {54, 4}).Concat(DhcpOption(offer, 54)))
+            p.Add(255)
+            c.Send(p.ToArray(), p.Count, New IPEndPoint(IPAddress.Broadcast, 67))
+            Try
+                Dim r As Byte()
+                Do
+                    r = c.Receive(New IPEndPoint(IPAddress.Any, 0))
+                Loop Until r.Length > 240 AndAlso r(0) = 2 AndAlso r.Skip(4).Take(4).SequenceEqual(xid)
+                Dim type = DhcpOption(r, 53).FirstOrDefault()
+                If type = 2 AndAlso offer Is Nothing Then offer = r : Continue Do
+                If type = 5 Then
+                    SyncLock Lk
+                        St("dhcp") = New IPAddress(r.Skip(16).Take(4).ToArray()).ToString()
+                        SaveState()
+                    End SyncLock
+                    Console.WriteLine($"DHCP lease {G("dhcp")}")
+                    Exit Do
+                End If
+            Catch ex As SocketException
+            End Try
+            offer = Nothing
+            Thread.Sleep(2000)
+        Loop
+        c.Close()
+    End Sub
+
+    Function DhcpOption(r As Byte(), code As Byte) As Byte()
+        Dim i = 240
+        Do While i + 1 < r.Length AndAlso r(i) <> 255
+            If r(i) = code Then Return r.Skip(i + 2).Take(r(i + 1)).ToArray()
+            i += If(r(i) = 0, 1, 2 + r(i + 1))
+        Loop
+        Return {}
+    End Function
 End Module

@@ -1,4 +1,4 @@
-' Stand-in for an RCU room-control host, written for NordaVik from the tool's frames: UDP commands (default 127.0.0.1:3341), TFTP upload (UDP 69) and the same frames on a serial tty.
+' Stand-in for an RCU room-control host, written for NordaVik from the tool's frames: UDP commands (default 127.0.0.1:3341, and broadcasts to that port), TFTP upload (UDP 69) and the same frames on a serial tty.
 Module RcuHost
     Dim HostIP As IPAddress = IPAddress.Parse("127.0.0.1")
     Dim HostPort As Integer = 3341, TftpPort As Integer = 69
@@ -23,8 +23,13 @@ Module RcuHost
         LoadState(HostIP)
         Udp = New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
         Udp.Bind(New IPEndPoint(HostIP, HostPort))
-        Start(AddressOf UdpLoop)
+        Dim bc As New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
+        bc.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
+        bc.Bind(New IPEndPoint(IPAddress.Broadcast, HostPort))
+        Start(Sub() UdpLoop(Udp))
+        Start(Sub() UdpLoop(bc))
         If TftpPort > 0 Then Start(AddressOf TftpLoop)
+        If Reg(&H30)(0) = 1 Then Start(AddressOf DhcpClient)
         If serial IsNot Nothing Then
             Tty = New FileStream(serial, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, 1)
             Start(AddressOf SerialLoop)
@@ -38,13 +43,13 @@ Module RcuHost
         t.Start()
     End Sub
 
-    Sub UdpLoop()
+    Sub UdpLoop(s As Socket)
         Dim buf(4095) As Byte
         Do
             Dim ep As EndPoint = New IPEndPoint(IPAddress.Any, 0)
             Dim n As Integer
             Try
-                n = Udp.ReceiveFrom(buf, ep)
+                n = s.ReceiveFrom(buf, ep)
             Catch ex As SocketException
                 Continue Do
             End Try

@@ -388,7 +388,7 @@ Partial Public Class DeviceEventModel
         End With
         Try
             '创建目标目录
-            Directory.CreateDirectory(OuputFullName.Substring(0, OuputFullName.LastIndexOf("\")))
+            Directory.CreateDirectory(Path.GetDirectoryName(OuputFullName))
             Using xw As XmlWriter = XmlWriter.Create(OuputFullName, settings)
                 xw.WriteStartDocument()
                 xw.WriteStartElement("RcuConfig")

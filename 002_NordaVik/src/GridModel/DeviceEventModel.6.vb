@@ -1058,6 +1058,7 @@ L_DO_NEXT_ROW:
     Private Sub AddImageToGrid()
 
         ' 创建错误检测列表控件
+        _errIconKey = {"OK", "Warning", "Error"}
         Try
             Dim tmpbitmap As System.Drawing.Bitmap
             tmpbitmap = New Bitmap(Me.GetType.Assembly.GetManifestResourceStream("NordaVik.OK.bmp"))

@@ -87,7 +87,7 @@ Namespace GridModel
         Private tmpErrorCellBackColor As Boolean
         Private _grdErrlst_mouseMove_event_lastRow As Integer
         Private _errCellList As Dictionary(Of Integer, ErrCellSturc)
-        Public _gIsEnableGobleRuleCheck As Boolean
+        Public _gIsEnableGobleRuleCheck As Boolean = True
         Private gTimeLast As DateTime
 
         Private Declare Function DrawIconEx Lib "user32" (ByVal hDC As IntPtr, ByVal xLeft As Integer, ByVal yTop As Integer, ByVal hIcon As IntPtr, ByVal cxWidth As Integer, ByVal cyWidth As Integer, ByVal istepIfAniCur As Integer, ByVal hbrFlickerFreeDraw As Integer, ByVal diFlags As Integer) As Integer

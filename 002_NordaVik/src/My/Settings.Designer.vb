@@ -317,6 +317,18 @@ Namespace My
                 Me("FtpPassword") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("127.0.0.1")>  _
+        Public Property DirectConnectIP() As String
+            Get
+                Return CType(Me("DirectConnectIP"),String)
+            End Get
+            Set
+                Me("DirectConnectIP") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
