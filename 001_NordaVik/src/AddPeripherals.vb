@@ -151,8 +151,9 @@ Public Class AddPeripherals
     ''' </summary>
     Private Sub AddPeripherals_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Me.DialogResult <> DialogResult.OK OrElse isDone OrElse IsNothing(Resultmodel) Then Return
-        Dim name As String = TextBox1.Text.Trim
-        If Not isEdit AndAlso (String.IsNullOrEmpty(name) OrElse g_Devicemodel.ContainsKey(name)) Then
+        Dim addr = Resultmodel.Config.SelectMany(Function(g) g.Attributes).FirstOrDefault(Function(a) a.Name.Equals("拨码地址"))
+        Dim name As String = $"{TextBox1.Text.Trim}{vbLf}设备端口:{Resultmodel.Desc.DevInterface}{vbLf}设备地址:{addr?.Value}"
+        If Not isEdit AndAlso (String.IsNullOrEmpty(TextBox1.Text.Trim) OrElse g_Devicemodel.ContainsKey(name)) Then
             MsgBox("设备名称为空或已存在！")
             e.Cancel = True
             Me.DialogResult = DialogResult.None

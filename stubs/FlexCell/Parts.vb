@@ -63,7 +63,7 @@ Public Class Cell
 
     Public Property Tag As String
         Get
-            Return D.Tag
+            Return If(D.Tag, "")
         End Get
         Set(value As String)
             D.Tag = value

@@ -1,0 +1,483 @@
+Public Class LogicTableTests
+    Implements IDisposable
+
+    Private Const ModelDir As String = "/NordaVik/Data/Model/"
+    Private Const FtpRoot As String = "/srv/nordavik-ftp"
+    Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=pelretia_rcu_db;Uid=nordavik;Pwd=nordavik;charset=utf8;"
+    ' The logic table's switch marks are Chr(-24116) and Chr(-23592): they need a Chinese culture (ANSI code page 936).
+    Private ReadOnly _culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
+    ' "添加设备" lists the peripheral models in the folder 设备类别 beside the executable.
+    Private ReadOnly _devDir As String = Path.Combine(Application.StartupPath, "设备类别")
+    Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "logic-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly _files As New List(Of String)
+    Private Shared ReadOnly Handled As New HashSet(Of Form)
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("zh-CN")
+        Directory.CreateDirectory(_dir)
+        WriteModels()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Thread.CurrentThread.CurrentCulture = _culture
+        For Each f In _files
+            File.Delete(f)
+        Next
+        If Directory.Exists(_devDir) AndAlso Not Directory.EnumerateFileSystemEntries(_devDir).Any() Then Directory.Delete(_devDir)
+        Directory.Delete(_dir, True)
+    End Sub
+
+#Region "models and helpers"
+    Private Shared Function Node(name As String, face As String, type As String, cls As String, ParamArray loops() As String) As DeviceChildNodeClass
+        Dim c As New DeviceChildNodeClass With {.Name = name, .Interface = face, .DEV_TYPE_DATA = type, .PROTOCOL_VER = "1"}
+        For i = 0 To loops.Length - 1
+            c.Nodes.Add(New DeviceChildNode With {.Name = loops(i), .DefaultAliasName = loops(i), .Interface = face, .LoopAddr = CStr(i + 1), .DefaultClass = cls, .Description = ",,,,,"})
+        Next
+        Return c
+    End Function
+
+    Private Shared Function Group(name As String, ParamArray attrs() As String) As DeviceModelConfigGroup
+        Dim g As New DeviceModelConfigGroup With {.Name = name, .CFG_Type = "Default"}
+        For i = 0 To attrs.Length - 1 Step 2
+            g.Attributes.Add(New DeviceChildNodeAttribute With {.Name = attrs(i), .DataDefault = attrs(i + 1), .Value = attrs(i + 1)})
+        Next
+        Return g
+    End Function
+
+    Private Sub Save(Of T)(file As String, model As T)
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        NordaVik.XmlSerializer.SerializeToXml(file, model)
+        _files.Add(file)
+    End Sub
+
+    ' Host LogicRCU: relays 灯1/灯2 (columns), input 按键1 (row), services, RS485 port, no-card ports; base classes,
+    ' conditions; peripherals LogicPanel (keys 键1/键2 with backlights, energy-saving type 54) and LogicDoor.
+    Private Sub WriteModels()
+        Dim host As New DeviceModel With {.Name = "LogicRCU"}
+        With host.Desc
+            .Name = "LogicRCU" : .DevInterface = "" : .DevTypeData = "1" : .ProtocolVer = "1" : .DevDataModelVer = "1"
+            .DevBasicClassFilename = "LogicBase.xml" : .DevCondictionFilename = "LogicCond.xml"
+        End With
+        host.Config.AddRange({Group("RELAY设备组信息", "DeviceType", "1", "DeviceAddr", "0"), Group("DI设备组信息", "DeviceType", "2", "DeviceAddr", "0"),
+                              Group("HOSTSERVICE设备组信息", "DeviceType", "3", "DeviceAddr", "0"), Group("设备存在", "拨码地址", "0")})
+        host.Nodes.AddRange({Node("RELAY", "DO", "1", "", "灯1", "灯2"), Node("DI", "DI", "2", "DRY", "按键1"), Node("HOSTSERVICE", "SERVICE", "3", "", "入住服务", "勿扰服务"),
+                             Node("RS485", "RS485Active", "4", "", "RS485_1"), Node("Virtual_Card", "Virtual", "5", "", "端口1")})
+        Dim base As New DeviceObjectClasses()
+        For Each n In {"DRY", "KEY", "SERVICE"}
+            Dim t As New DeviceObjectType With {.Name = n}
+            t.Events.Add(New DeviceChildNodeEvent With {.Name = "按下", .DataValue = "1"})
+            t.Events.Add(New DeviceChildNodeEvent With {.Name = "松开", .DataValue = "2"})
+            base.DeviceClass.Add(t)
+        Next
+        Dim relay As New DeviceObjectType With {.Name = "RELAY"}
+        relay.Methods.Add(New DeviceChildNodeMethod With {.Name = "开关"})
+        relay.Methods(0).Params.Add(New DeviceChildNodeMethodParam With {.Name = "状态", .DataType = "List", .DataRange = "1 开,2 关", .DataDefault = "1 开"})
+        base.DeviceClass.Add(relay)
+        Dim panel As New DeviceModel With {.Name = "LogicPanel"}
+        panel.Desc.Name = "LogicPanel" : panel.Desc.DevInterface = "RS485Active" : panel.Desc.DevTypeData = "54"
+        panel.Config.Add(Group("设备存在", "拨码地址", "3", "波特率", "4 9600", "重发次数", "3", "重发时间", "100"))
+        panel.Nodes.AddRange({Node("DI", "DI", "10", "KEY", "键1", "键2"), Node("DO", "DO", "10", "", "背光1", "背光2")})
+        Dim door As New DeviceModel With {.Name = "LogicDoor"}
+        door.Desc.Name = "LogicDoor" : door.Desc.DevInterface = "RS485Active" : door.Desc.DevTypeData = "12"
+        door.Config.Add(Group("设备存在", "拨码地址", "5", "波特率", "4 9600", "重发次数", "3", "重发时间", "100"))
+        door.Nodes.Add(New DeviceChildNodeClass With {.Name = "门磁", .Interface = "DI", .DEV_TYPE_DATA = "12", .PROTOCOL_VER = "1"})
+        Save(ModelDir & "RCUModel/LogicRCU.xml", host)
+        Save(ModelDir & "BaseModel/LogicBase.xml", base)
+        Save(ModelDir & "BaseModel/LogicCond.xml", Conditions())
+        Save(Path.Combine(_devDir, "LogicPanel.xml"), panel)
+        Save(Path.Combine(_devDir, "LogicDoor.xml"), door)
+    End Sub
+
+    Private Shared Function Conditions() As ConfigActionConcitons
+        Dim cond As New ConfigActionConcitons()
+        cond.ExeMode.Add(New Conction With {.Name = "执行方式", .DataRange = "1 并行,2 串行"})
+        cond.Conction.Add(New Conction With {.Name = " 1 动作输出使能", .DataDefault = "1:输出", .Desc = "0:不输出,1:输出"})
+        cond.Conction.Add(New Conction With {.Name = "22 判断锁定状态", .DataDefault = "0:不判断", .Desc = "0:不判断,1:锁定,2:正常"})
+        Return cond
+    End Function
+
+    Private Shared Function PickFile(f As Form, file As String) As DialogResult
+        Dim dlg = Ui.Member(f, "owner")
+        DirectCast(Ui.Member(dlg, "fileNameComboBox"), ComboBox).Text = file
+        DirectCast(Ui.Member(dlg, "openSaveButton"), Button).PerformClick()
+        Return DialogResult.None
+    End Function
+
+    ' Answers a dialog once; the steps run from its own message loop, so message boxes they open are answered as well.
+    Private Shared Function Once(f As Form, steps As Action) As DialogResult
+        If Handled.Add(f) Then f.BeginInvoke(steps)
+        Return DialogResult.None
+    End Function
+
+    Private Shared Function Query(sql As String) As DataTable
+        Using db As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, Conn)
+            db.Open()
+            Return db.ExecuteDataTable(sql, True)
+        End Using
+    End Function
+
+    ' Signs in, picks the hotel and room type in the tree, and starts a new logic table on the host model LogicRCU.
+    Private Shared Function NewTable(group As String, hotel As String, roomType As String) As FrmMain
+        Dim main = Session.Login()
+        Session.PickHotel(main, group, hotel)
+        Ui.Run(Sub()
+                   Dim tree = DirectCast(Ui.Member(main, "TvwMain"), TreeView)
+                   tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = roomType)
+                   Ui.Click(main, "T_OpenfileXML")
+               End Sub, Function(f) PickFile(f, ModelDir & "RCUModel/LogicRCU.xml"))
+        Return main
+    End Function
+
+    Private Shared Function Grid(main As FrmMain) As FlexCell.Grid
+        Return DirectCast(Ui.Member(main, "Table_action"), FlexCell.Grid)
+    End Function
+
+    Private Shared Function Table(main As FrmMain) As TableInteraction
+        Return DirectCast(Ui.Member(main, "_TableInteraction"), TableInteraction)
+    End Function
+
+    Private Shared Function Column(g As FlexCell.Grid, r As Integer, c As Integer) As String()
+        Return Enumerable.Range(r, g.Rows - r).Select(Function(i) g.Cell(i, c).Text).ToArray()
+    End Function
+
+    ' Picks an item of a cell's drop-down list the way a user does: click the cell, choose, click elsewhere.
+    Private Shared Sub Choose(g As FlexCell.Grid, r As Integer, c As Integer, item As String)
+        Ui.ClickCell(g, r, c)
+        g.ComboBox(0).SelectedItem = item
+        Ui.ClickCell(g, r, 5)
+    End Sub
+
+    Private Shared Sub AddDevice(main As FrmMain, model As String, name As String)
+        Ui.Run(Sub() Ui.Click(main, "ToolStripButton16"),
+               Function(f)
+                   DirectCast(Ui.Member(f, "ComboBox1"), ComboBox).SelectedItem = model
+                   DirectCast(Ui.Member(f, "TextBox1"), TextBox).Text = name
+                   Ui.Click(Ui.Member(f, "normalDevForm"), "Button1")
+                   Return DialogResult.None
+               End Function)
+    End Sub
+
+    ' The payloads of the .dat's frames (CC C0, length, CRC, number, count, payload).
+    Private Shared Function Frames(dat As String) As List(Of Byte())
+        Dim b = File.ReadAllBytes(dat)
+        Dim list As New List(Of Byte())
+        Dim i = 0
+        Do While i + 10 <= b.Length AndAlso b(i) = &HCC AndAlso b(i + 1) = &HC0
+            Dim len = BitConverter.ToInt16(b, i + 2)
+            Assert.Equal(BitConverter.ToInt16(b, i + 6), CShort(list.Count + 1))
+            list.Add(b.Skip(i + 10).Take(len - 10).ToArray())
+            i += len
+        Loop
+        Assert.True(b.Length - i <= 4)
+        Return list
+    End Function
+
+    Private Shared Function Contains(data As Byte(), part As Byte()) As Boolean
+        Return Enumerable.Range(0, data.Length - part.Length + 1).Any(Function(i) data.Skip(i).Take(part.Length).SequenceEqual(part))
+    End Function
+#End Region
+
+    <Fact>
+    Public Sub NewTableTakesScenesDevicesCopiedActionsAndDeletes()
+        Dim main = NewTable("DemoGroup", "DemoHotel", "Standard")
+        Dim g = Grid(main)
+        Try
+            Dim fresh = Column(g, 7, 5)
+            Dim afterScene As String() = Nothing, afterDelete As String() = Nothing, hidden As Boolean = False, shown As Boolean = False
+            Ui.Run(Sub()
+                       Ui.ClickCell(g, 7, 5)
+                       Ui.Click(main, "ToolStripButton14")
+                       afterScene = Column(g, 7, 3)
+                       Ui.ClickCell(g, 8, 5)
+                       Ui.Click(main, "Tablet_DeleteRow")
+                       afterDelete = Column(g, 7, 5)
+                   End Sub)
+            AddDevice(main, "LogicPanel", "面板1")
+            Dim backlight = Enumerable.Range(8, g.Cols - 8).First(Function(c) g.Cell(5, c).Text = "背光1")
+            Ui.Run(Sub()
+                       hidden = Not g.Column(backlight).Visible
+                       Ui.Click(main, "ToolStripButton3")
+                       shown = g.Column(backlight).Visible
+                       Ui.ClickCell(g, 8, 5)
+                       Ui.Click(main, "ToolStripMenuItem16")
+                       Ui.ClickCell(g, 7, 5)
+                       Ui.Click(main, "ToolStripMenuItem17")
+                   End Sub)
+            Dim pasted = Column(g, 7, 5)
+            Ui.Run(Sub()
+                       Ui.ClickCell(g, 9, 1)
+                       Ui.Click(main, "Tablet_DeleteRow")
+                   End Sub)
+            Assert.Equal({"按键1"}, fresh)
+            Assert.Equal({"1", "2"}, afterScene)
+            Assert.Equal({"按键1"}, afterDelete)
+            Assert.True(hidden AndAlso shown)
+            Assert.Equal({"按键1", "键1(复制)", "键1", "键2"}, pasted)
+            Assert.Equal({"按键1", "键1(复制)"}, Column(g, 7, 5))
+            Assert.DoesNotContain("面板1", Enumerable.Range(8, g.Cols - 8).Select(Function(c) g.Cell(1, c).Text.Split(ChrW(10))(0)))
+        Finally
+            Session.Close(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CellEditorsWriteWhatTheyReturnIntoTheTable()
+        Dim main = NewTable("DemoGroup", "DemoHotel", "Standard")
+        Dim g = Grid(main)
+        Try
+            AddDevice(main, "LogicDoor", "门磁1")
+            ' 高级 action (ActionParameter), 执行条件 (double-click col 6), 服务属性 (drop-down of col 7), 设备列表 (5,1), 取电设置 (1,1).
+            Ui.Run(Sub()
+                       Choose(g, 7, 8, "高级")
+                       Ui.ClickCell(g, 7, 6, 2)
+                       Ui.ClickCell(g, 7, 7)
+                       Ui.ClickCell(g, 5, 1, 2)
+                       Ui.ClickCell(g, 1, 1, 2)
+                   End Sub,
+                   Function(f) Once(f, Sub()
+                                           Select Case f.GetType().Name
+                                               Case "ExecutionCondition"
+                                                   DirectCast(Ui.Member(f, "Table_Grid1"), FlexCell.Grid).Cell(1, 2).Text = "1:输出"
+                                                   Ui.Click(f, "Button1")
+                                               Case "ServiceAttribute"
+                                                   Ui.Click(f, "Button2")
+                                                   DirectCast(Ui.Member(f, "Table_Grid1"), FlexCell.Grid).Cell(1, 4).Text = "2:勿扰服务"
+                                                   DirectCast(Ui.Member(f, "Table_Grid1"), FlexCell.Grid).Cell(1, 2).Text = "秒"
+                                                   Ui.Click(f, "Button1")
+                                               Case "ActionParameter"
+                                                   Ui.Click(f, "Button2")
+                                                   Ui.Click(f, "Button1")
+                                               Case "DeviceListFrom"
+                                                   DirectCast(Ui.Member(f, "Table_Grid1"), FlexCell.Grid).Cell(1, 1).Text = "后门"
+                                                   Ui.Click(f, "Button2")
+                                               Case "PowerSupply"
+                                                   DirectCast(Ui.Member(f, "PortTable"), FlexCell.Grid).Cell(1, 1).Text = "门口"
+                                                   f.Close()
+                                           End Select
+                                       End Sub))
+            Dim row = Table(main).Dic_ActionConfiguration(0).G_DicRow
+            Assert.Equal({"1,1,1152921504606846977", "2,1,0,2,", "√"}, {g.Cell(7, 6).Text, g.Cell(7, 7).Text, g.Cell(7, 8).Text})
+            Assert.Equal({"1,1,1152921504606846977", "0,2,1,开关,0*秒*1 开"}, {row(6), row(8)})
+            Assert.Equal({"按键1", "勿扰服务"}, Column(g, 7, 5))
+            Assert.StartsWith("后门" & vbLf, g.Cell(5, 1).Text)
+            Assert.Equal("门口,,,,,", Table(main).Dic_Devicemodel("LogicRCU").Nodes.Single(Function(n) n.Name = "Virtual_Card").Nodes(0).Description)
+        Finally
+            Session.Close(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SavedTableReopensAndCompilesToADatOfItsCells()
+        Dim file = Path.Combine(_dir, "room.pelretia")
+        Dim main = NewTable("DemoGroup", "DemoHotel", "Standard")
+        Dim g = Grid(main)
+        Try
+            Ui.Run(Sub() Choose(g, 7, 8, Chr(-24116)))
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton15"),
+                   Function(f)
+                       Ui.Click(f, "Button2")
+                       DirectCast(Ui.Member(f, "Table_Grid1"), FlexCell.Grid).Cell(1, 4).Text = "1:入住服务"
+                       Ui.Click(f, "Button1")
+                       Return DialogResult.None
+                   End Function)
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton11"), Function(f) PickFile(f, file))
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton13"), Function(f) PickFile(f, Path.Combine(_dir, "room.xls")))
+            ' A new table, then "打开" the saved file over it, answering "No" to saving the new one.
+            Ui.Run(Sub() Ui.Click(main, "T_OpenfileXML"), Function(f) PickFile(f, ModelDir & "RCUModel/LogicRCU.xml"), DialogResult.No)
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton10"), Function(f) PickFile(f, file), DialogResult.No)
+            Dim reopened = {g.Cell(7, 8).Text, g.Cell(8, 1).Text, g.Cell(8, 5).Text}
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton7"))
+            Assert.Equal("编译完成：" & file.Replace(".pelretia", ".dat"), Ui.Messages.Single())
+            Assert.Equal({Chr(-24116).ToString(), "HOSTSERVICE", "入住服务"}, reopened)
+            Assert.Contains("按键1", IO.File.ReadAllText(Path.Combine(_dir, "room.xls")))
+            Dim dat = Frames(file.Replace(".pelretia", ".dat"))
+            ' Config frame: version 1, author, ..., hotel name at 44; relay 1 of the host (type 1, address 0) switched on (1), no delay, unit 1.
+            Assert.Equal(1, dat(0)(0))
+            Assert.Equal("admin", Text.Encoding.ASCII.GetString(dat(0), 1, 5))
+            Assert.Equal("DemoHotel", Text.Encoding.ASCII.GetString(dat(0), 44, 9))
+            Assert.Contains(dat, Function(f) Contains(f, {1, 0, 1, 0, 1, 0, 0, 1}))
+        Finally
+            Session.Close(main)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReleaseReachesFtpDatabaseAndCloudThenFirmwareAndNotes()
+        Dim started = Now.AddSeconds(-1)
+        Dim before = Query("SELECT CFG_CURR_VER FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)(0)
+        Dim folder = "/Data/Config/TestGroup/1002-TestHotel/"
+        Dim main = NewTable("TestGroup", "TestHotel", "Single")
+        Dim notes As String = Nothing
+        Try
+            Ui.Run(Sub() Choose(Grid(main), 7, 8, Chr(-24116)))
+            For Each button In {"ToolStripButton9", "ToolStripButton17"}
+                Ui.Run(Sub() Ui.Click(main, button),
+                       Function(f)
+                           DirectCast(Ui.Member(f, "CheckBox2"), CheckBox).Checked = True
+                           DirectCast(Ui.Member(f, "Firmware_box"), ComboBox).SelectedItem = "C1F_A_L2_42_1_M.hex"
+                           DirectCast(Ui.Member(f, "ReleaseNotes_txt"), TextBox).Text = "logic table"
+                           DirectCast(Ui.Member(f, "ReleasePassword_txt"), TextBox).Text = "release123"
+                           Ui.Click(f, "Confirm_btn")
+                           Return DialogResult.None
+                       End Function)
+            Next
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton18"))
+            notes = Ui.Messages.Single()
+            Dim released = Directory.GetFiles(FtpRoot & folder, $"{before + 1}_Config-1002-TestHotel-Single-*.dat").Single()
+            Dim name = Path.GetFileName(released).Replace(".dat", ".pelretia")
+            Dim row = Query("SELECT * FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)
+            Assert.Equal({CStr(before + 1), name, main.GetStringMd5(released), "C1F_A_L2_42_1_M.hex"}, {CStr(row("CFG_CURR_VER")), CStr(row("CONFIG_XML")), CStr(row("CONFIG_BIN_MD5")), CStr(row("App_Cfg_For_L2"))})
+            Assert.True(File.Exists(FtpRoot & folder & name))
+            Assert.Contains(Frames(released), Function(f) Contains(f, {1, 0, 1, 0, 1, 0, 0, 1}))
+            Assert.Equal("logic table", Query($"SELECT Remark FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003 AND XML_FileName = '{name}'").Rows(0)(0))
+            Dim server = File.ReadAllText("/run/nordavik/server/data.json")
+            Dim report = Newtonsoft.Json.Linq.JObject.Parse(server.Substring(server.IndexOf("{"c)))("reports").Last
+            Assert.True(report.Value(Of Date)("Time") >= started)
+            Assert.Equal({"灯1", "灯2"}, report("Data").Where(Function(m) m("RoomType")("ID").ToString() = "2003").Select(Function(m) m("Name").ToString()).ToArray())
+            Assert.StartsWith("NordaVik:", notes)
+        Finally
+            Session.Close(main)
+            Query("UPDATE tbl_room_type_list SET CFG_CURR_VER = 0, Cfg_Type = NULL, CONFIG_XML = NULL, CONFIG_XML_MD5 = NULL, CONFIG_BIN = NULL, CONFIG_BIN_MD5 = NULL, " &
+                  "ConfigUploadDateTime = NULL, DESCRIPTION = NULL, App_Cfg_For_L2 = '', App_Cfg_For_L2_MD5 = '', App_Cfg_For_L4 = '', App_Cfg_For_L4_MD5 = '' WHERE ROOM_TYPE_OLD_ID = 2003")
+            Query("DELETE FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003")
+            Query("DELETE FROM tbl_configured_devlist WHERE RoomTypeID = '2003'")
+            For Each f In Directory.GetFiles(FtpRoot & folder, "*_Config-1002-TestHotel-Single-*").Concat(Directory.GetFiles("/NordaVik" & folder, "*_Config-1002-TestHotel-Single-*"))
+                File.Delete(f)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CircuitsModelsAndEnergySavingReachCloudFtpAndDatabase()
+        Dim cloud = "http://127.0.0.1:8090/api/"
+        Dim saved = Newtonsoft.Json.Linq.JObject.Parse(HttpMothod.PostData(cloud & "LoadRoomTypeModalsWithPage", "roomTypeID=2001"))("rows")
+        Dim model = Path.Combine(_dir, "LogicUploadTest.xml")
+        File.WriteAllText(model, "<DeviceModeInfo Name=""LogicUploadTest"" />")
+        Dim main = NewTable("DemoGroup", "DemoHotel", "Standard")
+        Dim modelMessages As String = Nothing, circuits As String() = Nothing
+        Try
+            AddDevice(main, "LogicPanel", "面板1")
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton20"), Function(f) Once(f, Sub()
+                                                                                         DirectCast(Ui.Member(f, "TxtModelFile"), TextBox).Text = model
+                                                                                         Ui.Click(f, "BtnUpload")
+                                                                                         f.Close()
+                                                                                     End Sub))
+            modelMessages = String.Join("/", Ui.Messages)
+            ' 回路设置: load the table's circuits and the cloud's, add one, delete the first; then again, uploading.
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton21"),
+                   Function(f)
+                       If TypeOf f Is AddLoopInfo Then
+                           DirectCast(Ui.Member(f, "TextBox1"), TextBox).Text = "001000009"
+                           DirectCast(Ui.Member(f, "TextBox2"), TextBox).Text = "新回路"
+                           Ui.Click(f, "Button1")
+                           Return DialogResult.None
+                       End If
+                       Return Once(f, Sub()
+                                          Dim g = DirectCast(Ui.Member(f, "Grid1"), FlexCell.Grid)
+                                          Ui.Click(f, "ToolStripButton7")
+                                          Ui.Click(f, "ToolStripButton1")
+                                          Ui.Click(f, "ToolStripButton4")
+                                          Ui.ClickCell(g, 1, 4)
+                                          Ui.Click(f, "ToolStripButton5")
+                                          circuits = Column(g, 1, 3)
+                                          f.Close()
+                                      End Sub)
+                   End Function)
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton21"),
+                   Function(f)
+                       If TypeOf f Is SetLoopInformation Then
+                           Return Once(f, Sub()
+                                              Ui.Click(f, "ToolStripButton7")
+                                              Ui.Click(f, "ToolStripButton1")
+                                              Ui.Click(f, "ToolStripButton6")
+                                              f.Close()
+                                          End Sub)
+                       End If
+                       f.Controls.OfType(Of TextBox).Single().Text = "<publish-password>"
+                       f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                       Return DialogResult.None
+                   End Function, DialogResult.Yes)
+            Assert.Equal("保存成功！", Ui.Messages.Last())
+            ' 节能属性: the first circuit is switched off when the room is empty.
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton22"), Function(f) Once(f, Sub()
+                                                                                         DirectCast(Ui.Member(f, "Grid1"), FlexCell.Grid).Cell(1, 1).Text = "1"
+                                                                                         Ui.Click(f, "ToolStripButton2")
+                                                                                         f.Close()
+                                                                                     End Sub))
+            Assert.Equal("保存成功！", Ui.Messages.Single())
+            Assert.Equal("模型更新完成", modelMessages)
+            Assert.True(File.Exists(FtpRoot & "/Data/Model/485Model/LogicUploadTest.xml"))
+            Assert.Equal({main.GetStringMd5(model), "admin"}, Query("SELECT XLM_MD5, Author FROM tbl_model_file_data WHERE XML_FileName = 'LogicUploadTest.xml'").Rows(0).ItemArray.Select(Function(v) CStr(v)).ToArray())
+            Assert.Contains("001000009", circuits)
+            Assert.DoesNotContain("001000001", circuits)
+            Dim rows = Newtonsoft.Json.Linq.JObject.Parse(HttpMothod.PostData(cloud & "LoadRoomTypeModalsWithPage", "roomTypeID=2001"))("rows")
+            Assert.Equal({"001000001 灯1", "001000002 灯2"}, rows.Select(Function(m) m("modalAddress").ToString() & " " & m("name").ToString()).ToArray())
+            Assert.Equal(1, Query("SELECT * FROM tbl_loopupdata_log WHERE RoomTypeID = '2001' AND UploadUser = 'admin'").Rows.Count)
+            Dim energy = Newtonsoft.Json.Linq.JObject.Parse(HttpMothod.PostData(cloud & "Partner/LoadEnergySaving", "roomTypeID=2001"))("Result")
+            Assert.Equal({"300", "001000001"}, {energy("delay").ToString(), String.Join(",", energy("offLoops"))})
+        Finally
+            Session.Close(main)
+            For Each m In saved
+                m("roomTypeID") = "2001"
+                m("type") = m("TypeName")
+            Next
+            HttpMothod.PostData2(cloud & "Partner/SaveRoomTypeModal", saved.ToString())
+            Query("DELETE FROM tbl_loopupdata_log WHERE RoomTypeID = '2001'")
+            Query("DELETE FROM tbl_model_file_data WHERE XML_FileName = 'LogicUploadTest.xml'")
+            File.Delete(FtpRoot & "/Data/Model/485Model/LogicUploadTest.xml")
+            File.Delete(ModelDir & "485Model/LogicUploadTest.xml")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExecutionConditionRefusesMalformedOrUnknownConditions()
+        Dim cond = Conditions()
+        Dim keys = {"1 按下", "2 松开"}
+        Dim locked = CStr(2UL << 59)
+        Assert.True(ExecutionCondition.CheckDataIsOk("1,1," & locked, cond, keys))
+        Assert.False(ExecutionCondition.CheckDataIsOk("", cond, keys))
+        Assert.False(ExecutionCondition.CheckDataIsOk("1,1", cond, keys))
+        Assert.False(ExecutionCondition.CheckDataIsOk("1,x," & locked, cond, keys))
+        Assert.False(ExecutionCondition.CheckDataIsOk("1,1," & locked, Nothing, keys))
+        Assert.False(ExecutionCondition.CheckDataIsOk("1,1," & locked, cond, {}))
+        Assert.False(ExecutionCondition.CheckDataIsOk("1,3," & locked, cond, keys))
+        Assert.False(ExecutionCondition.CheckDataIsOk("5,1," & locked, cond, keys))
+        Assert.False(ExecutionCondition.CheckDataIsOk("1,1," & CStr(3UL << 59), cond, keys))
+        ' An empty condition is accepted only on a row that follows another scene (CallRow in its tag).
+        Dim accepted As New List(Of Boolean)
+        Ui.Run(Sub()
+                   Dim g As New FlexCell.Grid With {.Rows = 9, .Cols = 8}
+                   Dim rows = {New TableRowTag(), New TableRowTag()}.ToList()
+                   g.Cell(8, 6).Tag = "{""CallRow"":""1""}"
+                   accepted.Add(ExecutionCondition.CheckDataIsOk("", cond, keys, rows(0), rows, g))
+                   accepted.Add(ExecutionCondition.CheckDataIsOk("", cond, keys, rows(1), rows, g))
+               End Sub)
+        Assert.Equal({False, True}, accepted)
+    End Sub
+
+    <Fact>
+    Public Sub ReleaseWithAWrongPasswordUploadsAndRecordsNothing()
+        Dim main = NewTable("TestGroup", "TestHotel", "Single")
+        Try
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton9"),
+                   Function(f)
+                       DirectCast(Ui.Member(f, "CheckBox2"), CheckBox).Checked = True
+                       DirectCast(Ui.Member(f, "Firmware_box"), ComboBox).SelectedItem = "C1F_A_L2_42_1_M.hex"
+                       DirectCast(Ui.Member(f, "ReleaseNotes_txt"), TextBox).Text = "logic table"
+                       DirectCast(Ui.Member(f, "ReleasePassword_txt"), TextBox).Text = "wrong"
+                       Ui.Click(f, "Confirm_btn")
+                       Return DialogResult.None
+                   End Function)
+            Assert.Equal("发布密码错误", Ui.Messages.Last())
+            Assert.Empty(Directory.GetFiles(FtpRoot & "/Data/Config/TestGroup/1002-TestHotel/", "*_Config-1002-TestHotel-Single-*"))
+            Assert.Equal(0, Query("SELECT * FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003").Rows.Count)
+            Assert.Equal(0, Query("SELECT CFG_CURR_VER FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)(0))
+        Finally
+            Session.Close(main)
+            Query("DELETE FROM tbl_configured_devlist WHERE RoomTypeID = '2003'")
+            For Each f In Directory.GetFiles("/NordaVik/Data/Config/TestGroup/1002-TestHotel/", "*_Config-1002-TestHotel-Single-*")
+                File.Delete(f)
+            Next
+        End Try
+    End Sub
+End Class
