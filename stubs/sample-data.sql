@@ -34,7 +34,10 @@ INSERT INTO tbl_model_file_data (Directory, XML_FileName, XLM_MD5, Available) VA
   ('\\Data\\Model\\RCUModel', 'RCU-01.xml', '04CF1813E925508ECF3AA5B6C4A3A13A', 1),
   ('\\Data\\Model\\BaseModel', 'BaseClass.xml', '85B53557489BD4CAAB8F6118129DC766', 1),
   ('\\Data\\Model\\BaseModel', 'Condition.xml', 'F1F63E6D0D79FBA8649BBDE8E8A4E0FA', 1),
-  ('\\Data\\Model\\485Model', 'Relay485.xml', '3E3D382A9E2D6FB917A54D2FC33D0F6D', 1);
+  ('\\Data\\Model\\485Model', 'Relay485.xml', '3E3D382A9E2D6FB917A54D2FC33D0F6D', 1),
+  ('\\Data\\Model\\RCUModel', 'LogicRCU.xml', '8E45404781F99F8D6BF3CE552BF08ADD', 1),
+  ('\\Data\\Model\\BaseModel', 'LogicBase.xml', '3734C5912F73486127374A3C102084D5', 1),
+  ('\\Data\\Model\\BaseModel', 'LogicCond.xml', 'F5119154D1D2C8B8781606273D6761B2', 1);
 
 INSERT INTO tbl_dictionaryequipmentnames (Type, Name) VALUES
   ('Relay', 'Main light'), ('Relay', 'Bedside light'), ('Curtain', 'Curtain');

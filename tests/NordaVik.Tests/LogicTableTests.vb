@@ -6,94 +6,34 @@ Public Class LogicTableTests
     Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=pelretia_rcu_db;Uid=nordavik;Pwd=nordavik;charset=utf8;"
     ' The logic table's switch marks are Chr(-24116) and Chr(-23592): they need a Chinese culture (ANSI code page 936).
     Private ReadOnly _culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
-    ' "添加设备" lists the peripheral models in the folder 设备类别 beside the executable.
-    Private ReadOnly _devDir As String = Path.Combine(Application.StartupPath, "设备类别")
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "logic-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _files As New List(Of String)
+    ' "添加设备" lists the models in 设备类别 beside the executable; under test that is the test host's folder, so the shipped ones are copied there.
+    Private ReadOnly _devDir As String = Path.Combine(Application.StartupPath, "设备类别")
+    Private ReadOnly _devFiles As String() = Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "设备类别"), "*.xml")
     Private Shared ReadOnly Handled As New HashSet(Of Form)
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("zh-CN")
         Directory.CreateDirectory(_dir)
-        WriteModels()
+        Directory.CreateDirectory(_devDir)
+        For Each f In _devFiles
+            File.Copy(f, Path.Combine(_devDir, Path.GetFileName(f)), True)
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Thread.CurrentThread.CurrentCulture = _culture
-        For Each f In _files
-            File.Delete(f)
-        Next
-        If Directory.Exists(_devDir) AndAlso Not Directory.EnumerateFileSystemEntries(_devDir).Any() Then Directory.Delete(_devDir)
         Directory.Delete(_dir, True)
+        For Each f In _devFiles
+            File.Delete(Path.Combine(_devDir, Path.GetFileName(f)))
+        Next
+        If Not Directory.EnumerateFileSystemEntries(_devDir).Any() Then Directory.Delete(_devDir)
     End Sub
 
 #Region "models and helpers"
-    Private Shared Function Node(name As String, face As String, type As String, cls As String, ParamArray loops() As String) As DeviceChildNodeClass
-        Dim c As New DeviceChildNodeClass With {.Name = name, .Interface = face, .DEV_TYPE_DATA = type, .PROTOCOL_VER = "1"}
-        For i = 0 To loops.Length - 1
-            c.Nodes.Add(New DeviceChildNode With {.Name = loops(i), .DefaultAliasName = loops(i), .Interface = face, .LoopAddr = CStr(i + 1), .DefaultClass = cls, .Description = ",,,,,"})
-        Next
-        Return c
-    End Function
-
-    Private Shared Function Group(name As String, ParamArray attrs() As String) As DeviceModelConfigGroup
-        Dim g As New DeviceModelConfigGroup With {.Name = name, .CFG_Type = "Default"}
-        For i = 0 To attrs.Length - 1 Step 2
-            g.Attributes.Add(New DeviceChildNodeAttribute With {.Name = attrs(i), .DataDefault = attrs(i + 1), .Value = attrs(i + 1)})
-        Next
-        Return g
-    End Function
-
-    Private Sub Save(Of T)(file As String, model As T)
-        Directory.CreateDirectory(Path.GetDirectoryName(file))
-        NordaVik.XmlSerializer.SerializeToXml(file, model)
-        _files.Add(file)
-    End Sub
-
-    ' Host LogicRCU: relays 灯1/灯2 (columns), input 按键1 (row), services, RS485 port, no-card ports; base classes,
-    ' conditions; peripherals LogicPanel (keys 键1/键2 with backlights, energy-saving type 54) and LogicDoor.
-    Private Sub WriteModels()
-        Dim host As New DeviceModel With {.Name = "LogicRCU"}
-        With host.Desc
-            .Name = "LogicRCU" : .DevInterface = "" : .DevTypeData = "1" : .ProtocolVer = "1" : .DevDataModelVer = "1"
-            .DevBasicClassFilename = "LogicBase.xml" : .DevCondictionFilename = "LogicCond.xml"
-        End With
-        host.Config.AddRange({Group("RELAY设备组信息", "DeviceType", "1", "DeviceAddr", "0"), Group("DI设备组信息", "DeviceType", "2", "DeviceAddr", "0"),
-                              Group("HOSTSERVICE设备组信息", "DeviceType", "3", "DeviceAddr", "0"), Group("设备存在", "拨码地址", "0")})
-        host.Nodes.AddRange({Node("RELAY", "DO", "1", "", "灯1", "灯2"), Node("DI", "DI", "2", "DRY", "按键1"), Node("HOSTSERVICE", "SERVICE", "3", "", "入住服务", "勿扰服务"),
-                             Node("RS485", "RS485Active", "4", "", "RS485_1"), Node("Virtual_Card", "Virtual", "5", "", "端口1")})
-        Dim base As New DeviceObjectClasses()
-        For Each n In {"DRY", "KEY", "SERVICE"}
-            Dim t As New DeviceObjectType With {.Name = n}
-            t.Events.Add(New DeviceChildNodeEvent With {.Name = "按下", .DataValue = "1"})
-            t.Events.Add(New DeviceChildNodeEvent With {.Name = "松开", .DataValue = "2"})
-            base.DeviceClass.Add(t)
-        Next
-        Dim relay As New DeviceObjectType With {.Name = "RELAY"}
-        relay.Methods.Add(New DeviceChildNodeMethod With {.Name = "开关"})
-        relay.Methods(0).Params.Add(New DeviceChildNodeMethodParam With {.Name = "状态", .DataType = "List", .DataRange = "1 开,2 关", .DataDefault = "1 开"})
-        base.DeviceClass.Add(relay)
-        Dim panel As New DeviceModel With {.Name = "LogicPanel"}
-        panel.Desc.Name = "LogicPanel" : panel.Desc.DevInterface = "RS485Active" : panel.Desc.DevTypeData = "54"
-        panel.Config.Add(Group("设备存在", "拨码地址", "3", "波特率", "4 9600", "重发次数", "3", "重发时间", "100"))
-        panel.Nodes.AddRange({Node("DI", "DI", "10", "KEY", "键1", "键2"), Node("DO", "DO", "10", "", "背光1", "背光2")})
-        Dim door As New DeviceModel With {.Name = "LogicDoor"}
-        door.Desc.Name = "LogicDoor" : door.Desc.DevInterface = "RS485Active" : door.Desc.DevTypeData = "12"
-        door.Config.Add(Group("设备存在", "拨码地址", "5", "波特率", "4 9600", "重发次数", "3", "重发时间", "100"))
-        door.Nodes.Add(New DeviceChildNodeClass With {.Name = "门磁", .Interface = "DI", .DEV_TYPE_DATA = "12", .PROTOCOL_VER = "1"})
-        Save(ModelDir & "RCUModel/LogicRCU.xml", host)
-        Save(ModelDir & "BaseModel/LogicBase.xml", base)
-        Save(ModelDir & "BaseModel/LogicCond.xml", Conditions())
-        Save(Path.Combine(_devDir, "LogicPanel.xml"), panel)
-        Save(Path.Combine(_devDir, "LogicDoor.xml"), door)
-    End Sub
-
+    ' The conditions named by the shipped host model LogicRCU (Data\Model, synced from FTP at start-up).
     Private Shared Function Conditions() As ConfigActionConcitons
-        Dim cond As New ConfigActionConcitons()
-        cond.ExeMode.Add(New Conction With {.Name = "执行方式", .DataRange = "1 并行,2 串行"})
-        cond.Conction.Add(New Conction With {.Name = " 1 动作输出使能", .DataDefault = "1:输出", .Desc = "0:不输出,1:输出"})
-        cond.Conction.Add(New Conction With {.Name = "22 判断锁定状态", .DataDefault = "0:不判断", .Desc = "0:不判断,1:锁定,2:正常"})
-        Return cond
+        Return NordaVik.XmlSerializer.DeserializeFormXml(Of ConfigActionConcitons)(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Model", "BaseModel", "LogicCond.xml"))
     End Function
 
     Private Shared Function PickFile(f As Form, file As String) As DialogResult
@@ -116,9 +56,13 @@ Public Class LogicTableTests
         End Using
     End Function
 
-    ' Signs in, picks the hotel and room type in the tree, and starts a new logic table on the host model LogicRCU.
+    ' Signs in, waits for the start-up model sync, picks the hotel and room type in the tree, and starts a new logic table on the host model LogicRCU.
     Private Shared Function NewTable(group As String, hotel As String, roomType As String) As FrmMain
         Dim main = Session.Login()
+        Dim until = Now.AddSeconds(60)
+        Do Until {"RCUModel/LogicRCU.xml", "BaseModel/LogicBase.xml", "BaseModel/LogicCond.xml"}.All(Function(f) File.Exists(ModelDir & f)) OrElse Now > until
+            Thread.Sleep(200)
+        Loop
         Session.PickHotel(main, group, hotel)
         Ui.Run(Sub()
                    Dim tree = DirectCast(Ui.Member(main, "TvwMain"), TreeView)
@@ -469,7 +413,7 @@ Public Class LogicTableTests
                        Return DialogResult.None
                    End Function)
             Assert.Equal("发布密码错误", Ui.Messages.Last())
-            Assert.Empty(Directory.GetFiles(FtpRoot & "/Data/Config/TestGroup/1002-TestHotel/", "*_Config-1002-TestHotel-Single-*"))
+            Assert.False(Directory.Exists(FtpRoot & "/Data/Config/TestGroup/1002-TestHotel/") AndAlso Directory.GetFiles(FtpRoot & "/Data/Config/TestGroup/1002-TestHotel/", "*_Config-1002-TestHotel-Single-*").Any())
             Assert.Equal(0, Query("SELECT * FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003").Rows.Count)
             Assert.Equal(0, Query("SELECT CFG_CURR_VER FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)(0))
         Finally
