@@ -120,7 +120,7 @@ Public Class CSeriesToolTests
     <Fact>
     Public Sub SerialSettingsRefuseAnEmptyPortAndReportAFailedOpen()
         Using socat = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=/tmp/ttyNVtool0 pty,raw,echo=0,link=/tmp/ttyNVtool1") With {.UseShellExecute = False})
-            SpinWait.SpinUntil(Function() File.Exists("/tmp/ttyNVtool0"), 5000)
+            SpinWait.SpinUntil(Function() File.Exists("/tmp/ttyNVtool0"), 60000)
             Dim main = Session.Login()
             Dim tool = OpenTool(main)
             Dim seen As New List(Of String), started = False

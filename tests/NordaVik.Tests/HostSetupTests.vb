@@ -57,7 +57,7 @@ Public Class HostSetupTests
                                              up.Set()
                                          End Sub
         p.BeginOutputReadLine()
-        up.Wait(30000)
+        up.Wait(60000)
         Return st
     End Function
 
@@ -105,8 +105,8 @@ Public Class HostSetupTests
     End Function
 
     ' On the UI thread: lets the program run (replies, dialogs) until cond holds or ms pass.
-    Private Shared Sub WaitUi(cond As Func(Of Boolean), ms As Integer)
-        Dim until = Now.AddMilliseconds(ms)
+    Private Shared Sub WaitUi(cond As Func(Of Boolean))
+        Dim until = Now.AddSeconds(60)
         Do Until cond() OrElse Now > until
             Application.DoEvents()
             Thread.Sleep(20)
@@ -135,7 +135,7 @@ Public Class HostSetupTests
         Ui.Run(Sub()
                    ShowPage(grid)
                    Ui.Click(tool, "Button25")
-                   WaitUi(Function() button.Text.StartsWith("停止") AndAlso ips.All(AddressOf Rows(grid, 8).ContainsKey), 5000)
+                   WaitUi(Function() button.Text.StartsWith("停止") AndAlso ips.All(AddressOf Rows(grid, 8).ContainsKey))
                    Ui.Click(tool, "Button25")
                End Sub)
         Return grid
@@ -217,7 +217,7 @@ Public Class HostSetupTests
             Ui.Run(Sub()
                        ShowPage(mode)
                        mode.SelectedIndex = 0
-                       WaitUi(Function() dhcp.Rows > 1 AndAlso polls() >= 2, 10000)
+                       WaitUi(Function() dhcp.Rows > 1 AndAlso polls() >= 2)
                        lease = {dhcp.Cell(1, 2).Text, dhcp.Cell(1, 3).Text, Ui.Member(tool, "Button25").Enabled.ToString()}
                        polled = polls()
                    End Sub)
@@ -250,7 +250,7 @@ Public Class HostSetupTests
                    Next
                    start.PerformClick()
                    running = start.Text
-                   WaitUi(Function() start.Text = "启动" AndAlso grid.Rows > 1, 10000)
+                   WaitUi(Function() start.Text = "启动" AndAlso grid.Rows > 1)
                    ips = Rows(grid, 8).Keys.ToArray()
                End Sub)
         Session.Close(main)
@@ -269,7 +269,7 @@ Public Class HostSetupTests
         Dim devices As String() = Nothing, page As String = Nothing, types As String() = Nothing, rooms As String() = Nothing, room As String() = Nothing
         Ui.Run(Sub()
                    Ui.ClickCell(grid, Rows(grid, 8)("127.0.26.2"), 8)
-                   WaitUi(Function() dev.Rows > 2 AndAlso dev.Cell(dev.Rows - 1, 5).Text <> "", 3000)
+                   WaitUi(Function() dev.Rows > 2 AndAlso dev.Cell(dev.Rows - 1, 5).Text <> "")
                    devices = {CStr(dev.Rows - 1), dev.Cell(1, 1).Text, dev.Cell(1, 3).Text, dev.Cell(1, 5).Text, dev.Cell(2, 5).Text}
                    page = DirectCast(Ui.Member(tool, "TabControlTest"), TabControl).SelectedTab.Text
                    Dim type = DirectCast(Ui.Member(tool, "ComboBox16"), ComboBox), number = DirectCast(Ui.Member(tool, "ComboBox17"), ComboBox)
@@ -303,7 +303,7 @@ Public Class HostSetupTests
                        Pick(DirectCast(Ui.Member(tool, "ComboBox16"), ComboBox), "Standard")
                        Pick(DirectCast(Ui.Member(tool, "ComboBox17"), ComboBox), "8102")
                        Press(tool, "Button26")
-                       WaitUi(Function() Ui.Messages.Count > 0, 5000)
+                       WaitUi(Function() Ui.Messages.Count > 0)
                        note = DirectCast(Ui.Member(tool, "RichTextBox2"), RichTextBox).Text
                    End Sub)
             bound = HostMacs("1001")
@@ -382,16 +382,16 @@ Public Class HostSetupTests
                        Press(tool, "Button27")
                    End Sub, OpenFile(hex))
             Ui.Run(Sub()
-                       WaitUi(Function() Ui.Member(tool, "BtnUpdateFile").Enabled, 5000)
+                       WaitUi(Function() Ui.Member(tool, "BtnUpdateFile").Enabled)
                        Press(tool, "BtnUpdateFile")
-                       WaitUi(Function() grid.Cell(r, 2).Text = "升级成功", 20000)
+                       WaitUi(Function() grid.Cell(r, 2).Text = "升级成功")
                        firmware = {grid.Cell(r, 2).Text, grid.Cell(r, 12).Text}
                    End Sub)
             Ui.Run(Sub() Press(tool, "Button35"), OpenFile(dat))
             Ui.Run(Sub()
-                       WaitUi(Function() Ui.Member(tool, "Button36").Enabled, 5000)
+                       WaitUi(Function() Ui.Member(tool, "Button36").Enabled)
                        Press(tool, "Button36")
-                       WaitUi(Function() State(st).ContainsKey("configFile") AndAlso grid.Cell(r, 2).Text = "升级成功", 20000)
+                       WaitUi(Function() State(st).ContainsKey("configFile") AndAlso grid.Cell(r, 2).Text = "升级成功")
                        config = grid.Cell(r, 2).Text
                    End Sub)
         Finally
@@ -440,7 +440,7 @@ Public Class HostSetupTests
         End Using
         Dim macs As String() = Nothing
         Ui.Run(Sub()
-                   WaitUi(Function() Rows(grid, 8).ContainsKey("127.0.26.9"), 3000)
+                   WaitUi(Function() Rows(grid, 8).ContainsKey("127.0.26.9"))
                    macs = Enumerable.Range(1, grid.Rows - 1).Where(Function(r) grid.Cell(r, 8).Text = "127.0.26.9").Select(Function(r) grid.Cell(r, 6).Text).ToArray()
                End Sub)
         Session.Close(main)

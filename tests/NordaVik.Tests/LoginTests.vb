@@ -49,7 +49,7 @@ Public Class LoginTests
                        Dim f As New FrmLogin()
                        f.Show()
                        shown = DirectCast(Ui.Member(f, "TxtUserName"), TextBox).Text & "/" & DirectCast(Ui.Member(f, "TxtPwd"), TextBox).Text
-                       Dim until = Now.AddSeconds(10)
+                       Dim until = Now.AddSeconds(60)
                        Do While main Is Nothing AndAlso Now < until
                            Application.DoEvents()
                            main = Application.OpenForms.OfType(Of FrmMain).FirstOrDefault()

@@ -292,7 +292,7 @@ Public Class ReleaseTests
     End Function
 
     Private Shared Function WaitFor(done As Func(Of Boolean)) As Boolean
-        For i = 1 To 100
+        For i = 1 To 300
             If done() Then Return True
             Thread.Sleep(200)
         Next

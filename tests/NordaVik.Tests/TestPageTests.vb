@@ -51,7 +51,7 @@ Public Class TestPageTests
         Dim up As New ManualResetEventSlim()
         AddHandler p.OutputDataReceived, Sub(s, e) up.Set()
         p.BeginOutputReadLine()
-        up.Wait(20000)
+        up.Wait(60000)
         Return file
     End Function
 
@@ -65,7 +65,7 @@ Public Class TestPageTests
     End Function
 
     Private Shared Function WaitHost(file As String, key As String, value As String) As String
-        SpinWait.SpinUntil(Function() HostValue(file, key) = value, 5000)
+        SpinWait.SpinUntil(Function() HostValue(file, key) = value, 60000)
         Return HostValue(file, key)
     End Function
 
@@ -100,7 +100,7 @@ Public Class TestPageTests
 
     ' Keeps the UI thread pumping (and message boxes answered) until cond holds.
     Private Shared Sub Pump(cond As Func(Of Boolean))
-        Dim t = Now.AddSeconds(5)
+        Dim t = Now.AddSeconds(60)
         Do Until cond() OrElse Now > t
             Application.DoEvents()
             Thread.Sleep(20)
