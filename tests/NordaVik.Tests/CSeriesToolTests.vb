@@ -1,39 +1,5 @@
 Public Class CSeriesToolTests
-    Implements IDisposable
-
-    ' The tool writes My.Settings (hotel, user); they are put back after each test.
-    Private ReadOnly _settings As Object = Ui.Member(GetType(FrmMain).Assembly.GetType("NordaVik.My.MySettings"), "Default")
-    Private ReadOnly _saved As New Dictionary(Of String, Object)
-
-    Public Sub New()
-        For Each p In _settings.Properties
-            _saved(p.Name) = _settings(p.Name)
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each kv In _saved
-            _settings(kv.Key) = kv.Value
-        Next
-        _settings.Save()
-    End Sub
-
-    ' Selects the tab "RCU 通讯" of the main window and returns the tool FrmMain embeds there.
-    Private Shared Function OpenTool(main As FrmMain) As FrmCSeriesConfig
-        Ui.Run(Sub() DirectCast(Ui.Member(main, "TabControl1"), TabControl).SelectedTab = DirectCast(Ui.Member(main, "tab_RCU_Communications"), TabPage))
-        Return DirectCast(main.CSeriesConfigobj, FrmCSeriesConfig)
-    End Function
-
-    ' In FrmHotelList: releases a held hotel, clicks the group's tree node, clicks the hotel's row and "选中".
-    Private Shared Sub SelectHotel(f As Form, group As String, hotel As String)
-        If Ui.Member(f, "Button5").Text = "释放" Then Ui.Click(f, "Button5")
-        Dim tv = DirectCast(Ui.Member(f, "TreeView1"), TreeView)
-        Dim node = tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith(group & "-("))
-        GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)})
-        Dim g = DirectCast(Ui.Member(f, "Grid5"), FlexCell.Grid)
-        Ui.ClickCell(g, Enumerable.Range(1, g.Rows - 1).First(Function(r) g.Cell(r, 2).Text = hotel), 2)
-        Ui.Click(f, "Button5")
-    End Sub
+    Inherits ToolTests
 
     <Fact>
     Public Sub ToolOpensInItsTabWithItsTexts()
@@ -66,7 +32,7 @@ Public Class CSeriesToolTests
                    Return DialogResult.None
                End Function)
         Dim label = Ui.Member(tool, "LblUserNames").Text
-        Dim code = _settings("ProjectCode")
+        Dim code = Settings("ProjectCode")
         Session.Close(main)
         Assert.Equal({"DemoGroup-(8)", "TestGroup-(1)"}, groups)
         Assert.Equal("TestHotel", found)

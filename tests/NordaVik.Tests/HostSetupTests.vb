@@ -4,62 +4,7 @@
 ''' stand-in and the DhcpServer stand-in; and the tool's frame checks.
 ''' </summary>
 Public Class HostSetupTests
-    Implements IDisposable
-
-    Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "hostsetup-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _hosts As New List(Of Process)
-    Private ReadOnly _out As New Dictionary(Of String, List(Of String))
-    Private Shared ReadOnly Settings As Object = Ui.Member(GetType(FrmMain).Assembly.GetType("NordaVik.My.MySettings"), "Default")
-    Private ReadOnly _saved As New Dictionary(Of String, Object)
-
-    Public Sub New()
-        Directory.CreateDirectory(_dir)
-        For Each p In Settings.Properties
-            _saved(p.Name) = Settings(p.Name)
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each p In _hosts
-            If Not p.HasExited Then p.Kill()
-            p.WaitForExit()
-        Next
-        Directory.Delete(_dir, True)
-        For Each kv In _saved
-            Settings(kv.Key) = kv.Value
-        Next
-        Settings.Save()
-    End Sub
-
-    Private Shared ReadOnly RcuHostExe As New Lazy(Of String)(
-        Function()
-            Dim d = AppDomain.CurrentDomain.BaseDirectory
-            Do Until Directory.Exists(Path.Combine(d, "stubs", "RcuHost"))
-                d = Path.GetDirectoryName(d.TrimEnd(Path.DirectorySeparatorChar))
-            Loop
-            Dim proj = Path.Combine(d, "stubs", "RcuHost")
-            Process.Start(New ProcessStartInfo("dotnet", $"build ""{proj}"" -nologo -v q") With {.UseShellExecute = False}).WaitForExit()
-            Return Path.Combine(proj, "bin", "Debug", "net48", "RcuHost.exe")
-        End Function)
-
-    ' Starts an RcuHost stand-in on ip whose state file starts with the seed lines; returns the state file.
-    Private Function StartHost(ip As String, ParamArray seed As String()) As String
-        Dim st = Path.Combine(_dir, ip & ".txt")
-        IO.File.WriteAllLines(st, seed)
-        Dim p = Process.Start(New ProcessStartInfo("mono", $"""{RcuHostExe.Value}"" --ip {ip} --port 3341 --tftp-port 69 --state ""{st}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        _hosts.Add(p)
-        Dim lines As New List(Of String), up As New ManualResetEventSlim()
-        _out(ip) = lines
-        AddHandler p.OutputDataReceived, Sub(s, e)
-                                             SyncLock lines
-                                                 lines.Add(e.Data)
-                                             End SyncLock
-                                             up.Set()
-                                         End Sub
-        p.BeginOutputReadLine()
-        up.Wait(60000)
-        Return st
-    End Function
+    Inherits ToolTests
 
     Private Shared Function State(file As String) As Dictionary(Of String, String)
         Return IO.File.ReadAllLines(file).ToDictionary(Function(l) l.Substring(0, l.IndexOf("="c)), Function(l) l.Substring(l.IndexOf("="c) + 1))
@@ -68,20 +13,6 @@ Public Class HostSetupTests
     Private Shared Function Mac(st As String) As String
         Return BitConverter.ToString(Enumerable.Range(0, 6).Select(Function(i) Convert.ToByte((State(st)("macPrefix") & State(st)("r.0014")).Substring(i * 2, 2), 16)).ToArray())
     End Function
-
-    ' Selects the tab "RCU 通讯" of the main window and returns the tool FrmMain embeds there.
-    Private Shared Function OpenTool(main As FrmMain) As FrmCSeriesConfig
-        Ui.Run(Sub() DirectCast(Ui.Member(main, "TabControl1"), TabControl).SelectedTab = DirectCast(Ui.Member(main, "tab_RCU_Communications"), TabPage))
-        Return DirectCast(main.CSeriesConfigobj, FrmCSeriesConfig)
-    End Function
-
-    ' Brings the tab pages holding the control to the front, as a user does before using it.
-    Private Shared Sub ShowPage(ctl As Control)
-        Do While ctl IsNot Nothing
-            If TypeOf ctl Is TabPage AndAlso TypeOf ctl.Parent Is TabControl Then DirectCast(ctl.Parent, TabControl).SelectedTab = DirectCast(ctl, TabPage)
-            ctl = ctl.Parent
-        Loop
-    End Sub
 
     Private Shared Sub Press(tool As FrmCSeriesConfig, name As String)
         ShowPage(DirectCast(Ui.Member(tool, name), Control))
@@ -103,31 +34,6 @@ Public Class HostSetupTests
         Next
         Return d
     End Function
-
-    ' On the UI thread: lets the program run (replies, dialogs) until cond holds or ms pass.
-    Private Shared Sub WaitUi(cond As Func(Of Boolean))
-        Dim until = Now.AddSeconds(60)
-        Do Until cond() OrElse Now > until
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-    End Sub
-
-    ' In FrmHotelList: releases a held hotel, clicks the group's node, the hotel's row and "选中", then closes.
-    Private Shared Sub PickHotel(tool As FrmCSeriesConfig, group As String, hotel As String)
-        Ui.Run(Sub() Ui.Click(tool, "TSMSwitchHotel"),
-               Function(f)
-                   If Ui.Member(f, "Button5").Text = "释放" Then Ui.Click(f, "Button5")
-                   Dim tv = DirectCast(Ui.Member(f, "TreeView1"), TreeView)
-                   Dim node = tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith(group & "-("))
-                   GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)})
-                   Dim g = DirectCast(Ui.Member(f, "Grid5"), FlexCell.Grid)
-                   Ui.ClickCell(g, Enumerable.Range(1, g.Rows - 1).First(Function(r) g.Cell(r, 2).Text = hotel), 2)
-                   Ui.Click(f, "Button5")
-                   Ui.Click(f, "Button1")
-                   Return DialogResult.None
-               End Function)
-    End Sub
 
     ' "搜索" until the hosts at ips are listed, then "停止"; returns the grid.
     Private Shared Function Search(tool As FrmCSeriesConfig, ParamArray ips As String()) As FlexCell.Grid
@@ -203,12 +109,12 @@ Public Class HostSetupTests
     <Fact>
     Public Sub DirectModeLeasesAnAddressAndPollsTheHosts()
         ' netsh does not change the network card here: a stand-in on PATH records its command lines.
-        Dim netshLog = Path.Combine(_dir, "netsh.log"), netsh = Path.Combine(_dir, "netsh"), path0 = Environment.GetEnvironmentVariable("PATH")
+        Dim netshLog = Path.Combine(Dir, "netsh.log"), netsh = Path.Combine(Dir, "netsh"), path0 = Environment.GetEnvironmentVariable("PATH")
         IO.File.WriteAllText(netsh, $"#!/bin/sh{vbLf}echo ""$@"" >> '{netshLog}'{vbLf}")
         Process.Start("chmod", $"+x ""{netsh}""").WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", _dir & ":" & path0)
+        Environment.SetEnvironmentVariable("PATH", Dir & ":" & path0)
         Dim st = StartHost("127.0.26.4", "r.0030=01020200")
-        Dim polls = Function() _out("127.0.26.4").ToList().Where(Function(l) l = "RX B1 [5] 0100000000").Count()
+        Dim polls = Function() HostOutput("127.0.26.4").ToList().Where(Function(l) l = "RX B1 [5] 0100000000").Count()
         Dim main = Session.Login()
         Dim tool = OpenTool(main)
         Dim mode = DirectCast(Ui.Member(tool, "ComboBox31"), ComboBox), dhcp = DirectCast(Ui.Member(tool, "Dhcp_table"), FlexCell.Grid)
@@ -360,7 +266,7 @@ Public Class HostSetupTests
         Dim image = Enumerable.Range(0, 1300).Select(Function(i) CByte(i * 7 Mod 251)).ToArray()
         Dim info = New Byte() {&HE9, 3, &HD1, 7, 0, 0}.Concat(Text.Encoding.ASCII.GetBytes("V2.0".PadRight(20, vbNullChar) & "C12MCU".PadRight(16, vbNullChar))).ToArray()
         info.CopyTo(image, 0)
-        Dim hex = Path.Combine(_dir, "C12_APP_V2.hex"), dat = Path.Combine(_dir, "Standard_1.dat")
+        Dim hex = Path.Combine(Dir, "C12_APP_V2.hex"), dat = Path.Combine(Dir, "Standard_1.dat")
         WriteHex(hex, image)
         IO.File.WriteAllBytes(dat, Text.Encoding.ASCII.GetBytes("PELRETIA_C12 config 1"))
         Dim cstool = Path.Combine(Application.StartupPath, "CStool")
@@ -398,7 +304,7 @@ Public Class HostSetupTests
             If Directory.Exists(cstool) Then Directory.Delete(cstool, True)
         End Try
         Session.Close(main)
-        Dim s = State(st), files = Path.Combine(_dir, "RcuHost-127.0.26.2-files")
+        Dim s = State(st), files = Path.Combine(Dir, "RcuHost-127.0.26.2-files")
         Assert.Equal({"C1F_A_L2_42_1_M.hex", "C1F_A_L4_42_1_M.hex"}, cloud)
         Assert.Equal({"升级成功", "C12_APP_V2"}, firmware)
         Assert.Equal(image, IO.File.ReadAllBytes(Path.Combine(files, "C12_APP_V2.hex")))

@@ -1,59 +1,16 @@
 ' Test pages, R&D page and batch cloud data of the C-series tool (J32-J34), run from FrmMain's tab
 ' "RCU 通讯" against RcuHost stand-ins started here (127.0.32.x) with state files of their own.
 Public Class TestPageTests
-    Implements IDisposable
+    Inherits ToolTests
 
-    Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), "testpage-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly _hosts As New List(Of Process)
-    Private ReadOnly _settings As Object = Ui.Member(GetType(FrmMain).Assembly.GetType("NordaVik.My.MySettings"), "Default")
-    Private ReadOnly _saved As New Dictionary(Of String, Object)
     Private ReadOnly _boundRooms As New List(Of String)
 
-    Public Sub New()
-        Directory.CreateDirectory(_dir)
-        For Each p In _settings.Properties
-            _saved(p.Name) = _settings(p.Name)
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each p In _hosts
-            If Not p.HasExited Then p.Kill()
-            p.WaitForExit()
-        Next
+    Public Overrides Sub Dispose()
         For Each room In _boundRooms
             BindCloudMac(room, "")
         Next
-        Directory.Delete(_dir, True)
-        For Each kv In _saved
-            _settings(kv.Key) = kv.Value
-        Next
-        _settings.Save()
+        MyBase.Dispose()
     End Sub
-
-    Private Shared ReadOnly RcuHostExe As New Lazy(Of String)(
-        Function()
-            Dim d = AppDomain.CurrentDomain.BaseDirectory
-            Do Until Directory.Exists(Path.Combine(d, "stubs", "RcuHost"))
-                d = Path.GetDirectoryName(d.TrimEnd(Path.DirectorySeparatorChar))
-            Loop
-            Dim proj = Path.Combine(d, "stubs", "RcuHost")
-            Process.Start(New ProcessStartInfo("dotnet", $"build ""{proj}"" -nologo -v q") With {.UseShellExecute = False}).WaitForExit()
-            Return Path.Combine(proj, "bin", "Debug", "net48", "RcuHost.exe")
-        End Function)
-
-    ' Starts an RcuHost on ip whose state file begins with the given lines; returns the state file.
-    Private Function StartHost(ip As String, state As String()) As String
-        Dim file = Path.Combine(_dir, ip & ".txt")
-        IO.File.WriteAllLines(file, state)
-        Dim p = Process.Start(New ProcessStartInfo("mono", $"""{RcuHostExe.Value}"" --ip {ip} --port 3341 --tftp-port 0 --state ""{file}""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        _hosts.Add(p)
-        Dim up As New ManualResetEventSlim()
-        AddHandler p.OutputDataReceived, Sub(s, e) up.Set()
-        p.BeginOutputReadLine()
-        up.Wait(60000)
-        Return file
-    End Function
 
     ' One value of a host's state file (Nothing if absent, "" while the file is being rewritten).
     Private Shared Function HostValue(file As String, key As String) As String
@@ -74,22 +31,8 @@ Public Class TestPageTests
         Using c As New Net.WebClient()
             c.Encoding = Text.Encoding.UTF8
             c.Headers(Net.HttpRequestHeader.ContentType) = "application/x-www-form-urlencoded"
-            c.UploadString(_settings("CloudApiUrl") & "/api/SetHostMAC", $"Code=1001&RoomNumber={room}&MAC={mac}")
+            c.UploadString(Settings("CloudApiUrl") & "/api/SetHostMAC", $"Code=1001&RoomNumber={room}&MAC={mac}")
         End Using
-    End Sub
-
-    Private Shared Function OpenTool(main As FrmMain) As FrmCSeriesConfig
-        Ui.Run(Sub() DirectCast(Ui.Member(main, "TabControl1"), TabControl).SelectedTab = DirectCast(Ui.Member(main, "tab_RCU_Communications"), TabPage))
-        Return DirectCast(main.CSeriesConfigobj, FrmCSeriesConfig)
-    End Function
-
-    ' Brings the tab pages holding the control to the front, as a user does before using it.
-    Private Shared Sub ShowPage(ctl As Control)
-        Dim c = ctl
-        Do While c IsNot Nothing
-            If TypeOf c Is TabPage AndAlso TypeOf c.Parent Is TabControl Then DirectCast(c.Parent, TabControl).SelectedTab = DirectCast(c, TabPage)
-            c = c.Parent
-        Loop
     End Sub
 
     ' A mouse click on a control that is no button (check box, or a button of the hidden batch page).
@@ -98,19 +41,10 @@ Public Class TestPageTests
         Application.DoEvents()
     End Sub
 
-    ' Keeps the UI thread pumping (and message boxes answered) until cond holds.
-    Private Shared Sub Pump(cond As Func(Of Boolean))
-        Dim t = Now.AddSeconds(60)
-        Do Until cond() OrElse Now > t
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-    End Sub
-
     ' Waits until n message boxes came and went: a box of the tool's reply thread disables the main
     ' window (and so every button) while it is open.
     Private Shared Sub Replied(main As FrmMain, n As Integer)
-        Pump(Function() Ui.Messages.Count >= n AndAlso main.Enabled)
+        WaitUi(Function() Ui.Messages.Count >= n AndAlso main.Enabled)
     End Sub
 
     ' Runs a click that opens a message box while a dialog is being answered (Ui's timer does not tick
@@ -139,7 +73,7 @@ Public Class TestPageTests
         Ui.Run(Sub()
                    ShowPage(grid)
                    Ui.Click(tool, "Button25")
-                   Pump(Function() ips.All(Function(ip) HostRow(tool, ip) > 0))
+                   WaitUi(Function() ips.All(Function(ip) HostRow(tool, ip) > 0))
                    Ui.Click(tool, "Button25")
                    Ui.ClickCell(grid, HostRow(tool, ips(0)), 8)
                    For Each ip In ips
@@ -148,28 +82,12 @@ Public Class TestPageTests
                End Sub)
     End Sub
 
-    ' FrmHotelList: the group's node, the hotel's row, "选中", close.
-    Private Shared Sub PickHotel(tool As FrmCSeriesConfig)
-        Ui.Run(Sub() Ui.Click(tool, "TSMSwitchHotel"),
-               Function(f)
-                   If Ui.Member(f, "Button5").Text = "释放" Then Ui.Click(f, "Button5")
-                   Dim tv = DirectCast(Ui.Member(f, "TreeView1"), TreeView)
-                   Dim node = tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("DemoGroup-("))
-                   GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)})
-                   Dim g = DirectCast(Ui.Member(f, "Grid5"), FlexCell.Grid)
-                   Ui.ClickCell(g, Enumerable.Range(1, g.Rows - 1).First(Function(r) g.Cell(r, 2).Text = "DemoHotel"), 2)
-                   Ui.Click(f, "Button5")
-                   Ui.Click(f, "Button1")
-                   Return DialogResult.None
-               End Function)
-    End Sub
-
     ' Signs in, opens the tool and picks the host (by its IP); R&D also picks DemoHotel (right 17) and shows "研发使用".
     Private Function Start(ip As String, state As String(), Optional rd As Boolean = False) As (main As FrmMain, tool As FrmCSeriesConfig, file As String)
         Dim file = StartHost(ip, state)
         Dim main = Session.Login()
         Dim tool = OpenTool(main)
-        If rd Then PickHotel(tool)
+        If rd Then PickHotel(tool, "DemoGroup", "DemoHotel")
         PickHost(tool, ip)
         If rd Then Ui.Run(Sub() ShowPage(Ui.Member(tool, "TabPage12")))
         Return (main, tool, file)
@@ -192,7 +110,7 @@ Public Class TestPageTests
                    Ui.Click(c12, "BtnInputTest")
                    Ui.Click(c12, "Button23")
                    Ui.Click(c12, "Button21")
-                   Pump(Function() Ui.Member(c12, "Label48").Text = "Pass")
+                   WaitUi(Function() Ui.Member(c12, "Label48").Text = "Pass")
                    seen.AddRange({Ui.Member(c12, "BtnRelay3").BackColor.Name, Ui.Member(c12, "BtnOutput2").BackColor.Name, Ui.Member(c12, "LblInput1").BackColor.Name,
                                   Ui.Member(c12, "LblInput2").BackColor.Name, Ui.Member(c12, "LblInput3").BackColor.Name, Ui.Member(c12, "Label48").Text})
                End Sub)
@@ -222,7 +140,7 @@ Public Class TestPageTests
                        seen.Add(f.GetType().Name & " " & f.Text)
                        Ui.Click(f, m.Item3)
                        Ui.Click(f, If(m.Item2 = "_pelretiaC5TestForm", "Button22", "BtnInputTest"))
-                       Pump(Function() Ui.Member(f, m.Item4).BackColor = Color.Lime)
+                       WaitUi(Function() Ui.Member(f, m.Item4).BackColor = Color.Lime)
                        seen.Add(Ui.Member(f, m.Item4).BackColor.Name)
                    End Sub)
         Next
@@ -262,7 +180,7 @@ Public Class TestPageTests
                    Return DialogResult.None
                End Function)
         Dim mac = WaitHost(s.file, "r.0014", "12ABCDEF")
-        Ui.Run(Sub() Pump(Function() Ui.Messages.Count > 0))
+        Ui.Run(Sub() WaitUi(Function() Ui.Messages.Count > 0))
         Dim messages = Ui.Messages.ToList()
         Session.Close(s.main)
         Assert.Equal("12ABCDEF", mac)
@@ -326,7 +244,7 @@ Public Class TestPageTests
                        Ui.Member(s.tool, box).Text = ""
                    Next
                    Ui.Click(s.tool, "Button23")
-                   Pump(Function() Ui.Member(s.tool, "TBoRoomTNId").Text <> "")
+                   WaitUi(Function() Ui.Member(s.tool, "TBoRoomTNId").Text <> "")
                    seen.AddRange({Ui.Member(s.tool, "TBoProjectCode").Text, Ui.Member(s.tool, "TBoRoomTN").Text.TrimEnd(ChrW(0)), Ui.Member(s.tool, "TBoRoomTNId").Text})
                End Sub)
         Session.Close(s.main)
@@ -348,7 +266,7 @@ Public Class TestPageTests
         Ui.Run(Sub()
                    Replied(s.main, 1)
                    Ui.Click(s.tool, "Button34")
-                   Pump(Function() Ui.Member(s.tool, "Label71").Text = "重启成功")
+                   WaitUi(Function() Ui.Member(s.tool, "Label71").Text = "重启成功")
                    label = Ui.Member(s.tool, "Label71").Text
                End Sub)
         Session.Close(s.main)
@@ -364,7 +282,7 @@ Public Class TestPageTests
                Function(f)
                    If read IsNot Nothing Then Return If(Ui.Messages.Count > 0, DialogResult.Cancel, DialogResult.None)
                    Ui.Click(f, "BtnRead")
-                   Pump(Function() Ui.Member(f, "TextBox3").Text <> "")
+                   WaitUi(Function() Ui.Member(f, "TextBox3").Text <> "")
                    read = {Ui.Member(f, "CheckBox1").Checked.ToString(), Ui.Member(f, "TextBox1").Text, Ui.Member(f, "TextBox2").Text, Ui.Member(f, "TextBox3").Text}
                    Press(f, "CheckBox1")
                    Ui.Member(f, "TextBox1").Text = "69"
@@ -387,7 +305,7 @@ Public Class TestPageTests
         Dim seen As New List(Of String)
         Ui.Run(Sub()
                    Ui.Click(s.tool, "Button5")
-                   Pump(Function() Ui.Member(s.tool, "CheckBox32").Checked)
+                   WaitUi(Function() Ui.Member(s.tool, "CheckBox32").Checked)
                    For i = 0 To boxes.Length - 1
                        Ui.Member(s.tool, boxes(i)).Text = values(i)
                    Next
@@ -398,7 +316,7 @@ Public Class TestPageTests
                        Ui.Member(s.tool, b).Text = ""
                    Next
                    Ui.Click(s.tool, "Button5")
-                   Pump(Function() Ui.Member(s.tool, "CheckBox32").Checked)
+                   WaitUi(Function() Ui.Member(s.tool, "CheckBox32").Checked)
                    seen.AddRange(boxes.Select(Function(b) CStr(Ui.Member(s.tool, b).Text)))
                    seen.AddRange({"CheckBox31", "CheckBox32", "CheckBox33"}.Select(Function(b) CStr(Ui.Member(s.tool, b).Checked)))
                End Sub)
@@ -445,7 +363,7 @@ Public Class TestPageTests
                    Next
                    Ui.Click(s.tool, "Button42")
                    Ui.Click(s.tool, "Button47")
-                   Pump(Function() Ui.Member(s.tool, "TextBox64").Text <> "" AndAlso Ui.Member(s.tool, "TextBox65").Text <> "")
+                   WaitUi(Function() Ui.Member(s.tool, "TextBox64").Text <> "" AndAlso Ui.Member(s.tool, "TextBox65").Text <> "")
                    seen.AddRange({"TextBox64", "TextBox66", "TextBox62", "TextBox65"}.Select(Function(b) CStr(Ui.Member(s.tool, b).Text)))
                End Sub)
         Session.Close(s.main)
@@ -489,7 +407,7 @@ Public Class TestPageTests
                    Ui.Member(s.tool, "TextBox28").Text = ""
                    Ui.Member(s.tool, "NumericUpDown1").Value = 1
                    Ui.Click(s.tool, "Button19")
-                   Pump(Function() Ui.Member(s.tool, "TextBox28").Text <> "" AndAlso Ui.Member(s.tool, "NumericUpDown1").Value = 300)
+                   WaitUi(Function() Ui.Member(s.tool, "TextBox28").Text <> "" AndAlso Ui.Member(s.tool, "NumericUpDown1").Value = 300)
                    seen.AddRange({Ui.Member(s.tool, "TextBox28").Text, Ui.Member(s.tool, "NumericUpDown1").Value.ToString()})
                End Sub)
         Session.Close(s.main)
@@ -512,7 +430,7 @@ Public Class TestPageTests
                    Replied(s.main, 2)
                    seen.AddRange(Ui.Messages)
                    Ui.Click(s.tool, "Button30")
-                   Pump(Function() Ui.Member(s.tool, "Label56").Text = "34")
+                   WaitUi(Function() Ui.Member(s.tool, "Label56").Text = "34")
                    seen.AddRange({Ui.Member(s.tool, "Label58").Text, Ui.Member(s.tool, "Label56").Text})
                End Sub)
         Session.Close(s.main)
@@ -531,7 +449,7 @@ Public Class TestPageTests
         Next
         Dim main = Session.Login()
         Dim tool = OpenTool(main)
-        PickHotel(tool)
+        PickHotel(tool, "DemoGroup", "DemoHotel")
         If ips.Length > 0 Then PickHost(tool, ips)
         Return (main, tool, files, ips)
     End Function
@@ -603,7 +521,7 @@ Public Class TestPageTests
                    Press(s.tool, "Button29")
                    Press(s.tool, "Button32")
                    Press(s.tool, "Button33")
-                   Pump(Function() Ui.Messages.Count > 2)
+                   WaitUi(Function() Ui.Messages.Count > 2)
                End Sub)
         Dim messages = Ui.Messages.ToList()
         Session.Close(s.main)
