@@ -47,7 +47,7 @@ Public Class TaskListTests
     Public Sub TaskListRefreshesSearchesJumpsToTheOpenTaskAndShowsItsDetails()
         Dim main = OpenTasks()
         Dim g = DirectCast(Ui.Member(main, "EventITable_tbl"), FlexCell.Grid)
-        Dim found, refreshed As String(), jumped As Integer, details As String = ""
+        Dim found As String() = Nothing, refreshed As String() = Nothing, jumped As Integer, details As String = ""
         Try
             Ui.Run(Sub()
                        DirectCast(Ui.Member(main, "mapping_txt"), TextBox).Text = "Door sensor"
