@@ -6,8 +6,9 @@
 Public Class HostSetupTests
     Inherits ToolTests
 
+    ' A host's state file; a line the host is still writing (no "=" yet) is passed over.
     Private Shared Function State(file As String) As Dictionary(Of String, String)
-        Return IO.File.ReadAllLines(file).ToDictionary(Function(l) l.Substring(0, l.IndexOf("="c)), Function(l) l.Substring(l.IndexOf("="c) + 1))
+        Return IO.File.ReadAllLines(file).Where(Function(l) l.Contains("="c)).ToDictionary(Function(l) l.Substring(0, l.IndexOf("="c)), Function(l) l.Substring(l.IndexOf("="c) + 1))
     End Function
 
     Private Shared Function Mac(st As String) As String

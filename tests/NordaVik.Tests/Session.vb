@@ -6,12 +6,13 @@ Public Module Session
     Public Function Login(Optional user As String = "admin", Optional pwd As String = "admin123") As FrmMain
         Dim main As FrmMain = Nothing
         Ui.Run(Sub()
+                   Dim before = Application.OpenForms.OfType(Of FrmMain).ToList()
                    Dim f As New FrmLogin()
                    f.Show()
                    DirectCast(Ui.Member(f, "TxtUserName"), TextBox).Text = user
                    DirectCast(Ui.Member(f, "TxtPwd"), TextBox).Text = pwd
                    Ui.Click(f, "BtnLogin")
-                   main = Application.OpenForms.OfType(Of FrmMain).FirstOrDefault()
+                   main = Application.OpenForms.OfType(Of FrmMain).Except(before).FirstOrDefault()
                    f.Dispose()
                End Sub)
         Return main
