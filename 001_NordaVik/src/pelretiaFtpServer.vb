@@ -127,7 +127,7 @@ Public Class pelretiaFtpServer
     ''' <remarks></remarks>
     Public Function Enumerationdirectory(ByVal dirpath As String) As List(Of String)
         ' Returns the full path of every file under dirpath: the folder's own files first, then
-        ' each subfolder recursively. A missing folder is created and yields an empty list.
+        ' each subfolder recursively. A missing folder shows a message and yields an empty list.
         Dim FilePath_li As New List(Of String)
         Dim DirPath_li As New List(Of String)
         If Directory.Exists(dirpath) Then
@@ -141,7 +141,7 @@ Public Class pelretiaFtpServer
                 FilePath_li.AddRange(Enumerationdirectory(d))
             Next
         Else
-            Directory.CreateDirectory(dirpath)
+            MessageBox.Show("同步文件夹不存在")
         End If
         Return FilePath_li
     End Function

@@ -163,7 +163,6 @@ Partial Public Class FrmMain
         If IsNothing(_TableInteraction) Then Exit Sub
 
         '编译表格
-        If String.IsNullOrEmpty(g_Xml_FullName) OrElse Not g_Xml_FullName.EndsWith(".pelretia") Then MsgBox("请先保存逻辑表文件！") : Exit Sub
         _TableInteraction.TableCompiletoByte(g_Xml_FullName)
     End Sub
 

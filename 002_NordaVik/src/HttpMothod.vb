@@ -8,14 +8,14 @@ Public NotInheritable Class HttpMothod
     ''' Sends data as a UTF-8 form body and returns the whole response text. A non-success status
     ''' surfaces as a WebException from GetResponse.
     ''' </summary>
-    Public Shared Function PostData(url As String, data As String) As String
+    Public Shared Function PostData(url As String, data As String, Optional contentType As String = "application/x-www-form-urlencoded") As String
         '取消"Expect: 100-continue"验证，防止返回"远程服务器返回错误: (417)"
         ServicePointManager.Expect100Continue = False
         Dim repData As HttpWebRequest = WebRequest.Create(url)
         '请求方式
         repData.Method = "POST"
         '内容类型
-        repData.ContentType = "application/x-www-form-urlencoded"
+        repData.ContentType = contentType
         '把字符串转为字节
         Dim bp As New UTF8Encoding()
         ' ContentLength must be the encoded byte count, not the character count, because non-ASCII
@@ -37,18 +37,7 @@ Public NotInheritable Class HttpMothod
     ''' 以 JSON 正文（UTF-8）POST，返回整个响应文本。
     ''' </summary>
     Public Shared Function PostData2(url As String, data As String) As String
-        ServicePointManager.Expect100Continue = False
-        Dim repData As HttpWebRequest = WebRequest.Create(url)
-        repData.Method = "POST"
-        repData.ContentType = "application/json"
-        Dim byteReq As Byte() = New UTF8Encoding().GetBytes(data)
-        repData.ContentLength = byteReq.Length
-        Using reqStream As Stream = repData.GetRequestStream()
-            reqStream.Write(byteReq, 0, byteReq.Length)
-        End Using
-        Using sr As New StreamReader(repData.GetResponse().GetResponseStream())
-            Return sr.ReadToEnd()
-        End Using
+        Return PostData(url, data, "application/json")
     End Function
 
 End Class
