@@ -102,16 +102,9 @@ Public Module FunctionModule
         Return IntToByteHB(data.Length).Concat(data).ToArray()
     End Function
 
-    'CRC-16/MODBUS，低字节在前
+    'CRC-16/MODBUS，低字节在前（同逻辑表编译）
     Public Function GetCRC16CheckSum(dataBuff As Byte(), length As Integer) As Byte()
-        Dim crc As Integer = &HFFFF
-        For i As Integer = 0 To length - 1
-            crc = crc Xor dataBuff(i)
-            For b As Integer = 0 To 7
-                crc = If((crc And 1) <> 0, (crc >> 1) Xor &HA001, crc >> 1)
-            Next
-        Next
-        Return {CByte(crc And &HFF), CByte(crc >> 8)}
+        Return New TableCompile().GetCRC16CheckSum(dataBuff, length)
     End Function
 
     '十六进制文本转字节
