@@ -721,6 +721,14 @@ Partial Public Class FrmMain
         TsBtnAddAction_Click(Nothing, Nothing)
     End Sub
 
+    Private Sub TsmiAddMode_Click(sender As Object, e As EventArgs) Handles TsmiAddMode.Click
+        TsBtnAddModel_Click(Nothing, Nothing)
+    End Sub
+
+    Private Sub TsmiRemoveNode_Click(sender As Object, e As EventArgs) Handles TsmiRemoveNode.Click
+        tsb_DeleteRows_Click(Nothing, Nothing)
+    End Sub
+
     Private Sub TsBtnSaveAs_Click(sender As Object, e As EventArgs) Handles TsBtnSaveAs.Click
         SaveFileAs()
     End Sub

@@ -115,6 +115,7 @@ Public Class EventTableTests
             Ui.Run(Sub()
                        Sel(model, Nodes(model, RowNode.RowTypeEnum.ContextualModels).Single())
                        Ui.Click(main, "TsBtnAddModel")
+                       Ui.Click(main, "TsmiAddMode")
                        Sel(model, Nodes(model, RowNode.RowTypeEnum.DeviceEventAllActions).Single())
                        Ui.Click(main, "TsBtnAddActions")
                        Sel(model, openEvent)
@@ -132,7 +133,7 @@ Public Class EventTableTests
                    End Sub, Pick(ModelDir & "485Model/Relay485.xml"))
 
             Assert.Equal({"添加节点失败，父节点接口类型[RELAY]与新增节点接口类型[RS485Polling]不匹配"}, Ui.Messages)
-            Assert.Equal(2, Nodes(model, RowNode.RowTypeEnum.ContextualModels).Single().Count)
+            Assert.Equal(3, Nodes(model, RowNode.RowTypeEnum.ContextualModels).Single().Count)
             Assert.Equal(2, Nodes(model, RowNode.RowTypeEnum.DeviceEventAllActions).Single().Count)
             Assert.Equal(2, openEvent.Count)
             Assert.Equal(2, Child(openEvent.Nodes(1), RowNode.RowTypeEnum.DeviceEventActions).Count)
@@ -206,6 +207,11 @@ Public Class EventTableTests
             Assert.Equal({a1}, group.Nodes.Cast(Of RowNode))
             Ui.Run(Sub() Ui.Click(main, "tsb_Undo"))
             Assert.Equal({a1, a2}, group.Nodes.Cast(Of RowNode))
+            Ui.Run(Sub()
+                       Sel(model, a1)
+                       Ui.Click(main, "TsmiRemoveNode")
+                   End Sub, messageResult:=DialogResult.Yes)
+            Assert.Equal({a2}, group.Nodes.Cast(Of RowNode))
         Finally
             Session.Close(main)
         End Try
@@ -313,6 +319,22 @@ Public Class EventTableTests
                    End Sub, Pick(exported))
             Assert.Equal({"导入节点完成"}, Ui.Messages)
             Assert.Equal("继电器/灯2/开关", $"{into.Nodes(1).DeviceType}/{into.Nodes(1).DeviceName}/{into.Nodes(1).DeviceMothed}")
+
+            ' Back to files with fewer entries (no event 关闭, no condition 22), then the table still compiles.
+            messages.Clear()
+            For Each item In {("更新基类ToolStripMenuItem", "BaseClass.xml", "关闭"), ("更新条件ToolStripMenuItem", "Condition.xml", "22 判断")}
+                Dim s = item, fewer = Path.Combine(_dir, item.Item2)
+                File.WriteAllLines(fewer, File.ReadAllLines(ModelDir & "BaseModel/" & item.Item2).Where(Function(l) Not l.Contains(s.Item3)))
+                Ui.Run(Sub() Ui.Click(main, s.Item1), Pick(fewer))
+                messages.AddRange(Ui.Messages)
+            Next
+            Dim xml = Path.Combine(_dir, "room.xml")
+            Ui.Run(Sub() Ui.Click(main, "TsBtnSaveAs"), Pick(xml))
+            Ui.Run(Sub() Ui.Click(main, "tsb_Compile"))
+            messages.AddRange(Ui.Messages)
+            Assert.Equal({"更新基类模型完成", "更新条件模型完成", "保存文件成功" & xml, "编译完成， 配置版本号：0"}, messages)
+            Assert.False(Nodes(model, RowNode.RowTypeEnum.DeviceEvent).Any(Function(n) n.Name = "关闭"))
+            Assert.True(File.Exists(Path.ChangeExtension(xml, ".dat")))
         Finally
             Session.Close(main)
         End Try

@@ -633,7 +633,10 @@ Partial Public Class DeviceEventModel
             Dim deviceNode = New RowNode With {
                 .RowType = RowNode.RowTypeEnum.DeviceGroup,
                 .Name = String.Format("{0}", devGrouop.Name),
-                .Text = "设备组：" & devGrouop.Name
+                .Text = "设备组：" & devGrouop.Name,
+                .Interface = devGrouop.Interface,
+                .DEV_TYPE_DATA = devGrouop.DEV_TYPE_DATA,
+                .PROTOCOL_VER = devGrouop.PROTOCOL_VER
             }
             pNode.AddNode(deviceNode)
             '给主机添加设备

@@ -30,8 +30,10 @@ Partial Public Class DeviceEventModel
         ' user edits.
         SkipCellChange = True
         ' The grid row index is used directly as a RowList index here.
-        For iRow = 0 To _grd.Rows - 1
+        Dim iRow As Integer = 0
+        Do While iRow < _grd.Rows
             Dim rowNode = _rootNode.RowList(iRow)
+            iRow += 1
             Select Case rowNode.RowType
                 Case Is = RowNode.RowTypeEnum.DeviceEventActionModeGroup
                     UpdateExecMode(rowNode, dest)
@@ -39,7 +41,7 @@ Partial Public Class DeviceEventModel
                     UpdateExecCondition(rowNode, dest)
                 Case Else
             End Select
-        Next
+        Loop
         SkipCellChange = False
         UnLockGridAutoRedraw()
     End Sub
@@ -121,12 +123,14 @@ Partial Public Class DeviceEventModel
             ' with SkipCellChange set.
             dictDeviceClasses.Add(cls.Name, cls)
         Next
-        For iRow = 0 To _grd.Rows - 1
+        Dim iRow As Integer = 0
+        Do While iRow < _grd.Rows
             Dim rowNode = _rootNode.RowList(iRow)
-            If rowNode.RowType <> RowNode.RowTypeEnum.DeviceObject Then Continue For
+            iRow += 1
+            If rowNode.RowType <> RowNode.RowTypeEnum.DeviceObject Then Continue Do
             ' Rows without a type have no children to rebuild.
-            If String.IsNullOrEmpty(rowNode.DeviceType) Then Continue For
-            If String.IsNullOrEmpty(rowNode.DeviceType) Then Continue For
+            If String.IsNullOrEmpty(rowNode.DeviceType) Then Continue Do
+            If String.IsNullOrEmpty(rowNode.DeviceType) Then Continue Do
             If dictDeviceClasses.ContainsKey(rowNode.DeviceType) Then
                 UpdateObjectAttributes(rowNode, dictDeviceClasses(rowNode.DeviceType))
                 UpdateObjectEvents(rowNode, dictDeviceClasses(rowNode.DeviceType))
@@ -141,7 +145,7 @@ Partial Public Class DeviceEventModel
                 FillRowStyle(rowNode)
                 FillRowText(rowNode)
             End If
-        Next
+        Loop
         SkipCellChange = False
         UnLockGridAutoRedraw()
     End Sub
