@@ -977,6 +977,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripTextBox3.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
         Me.ToolStripTextBox3.MaxLength = 3
         Me.ToolStripTextBox3.Name = "ToolStripTextBox3"
+        Me.ToolStripTextBox3.AutoSize = False
         Me.ToolStripTextBox3.Size = New System.Drawing.Size(100, 25)
         Me.ToolStripTextBox3.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -991,6 +992,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripTextBox4.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
         Me.ToolStripTextBox4.MaxLength = 3
         Me.ToolStripTextBox4.Name = "ToolStripTextBox4"
+        Me.ToolStripTextBox4.AutoSize = False
         Me.ToolStripTextBox4.Size = New System.Drawing.Size(100, 25)
         Me.ToolStripTextBox4.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -1005,6 +1007,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripTextBox1.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
         Me.ToolStripTextBox1.MaxLength = 3
         Me.ToolStripTextBox1.Name = "ToolStripTextBox1"
+        Me.ToolStripTextBox1.AutoSize = False
         Me.ToolStripTextBox1.Size = New System.Drawing.Size(100, 25)
         Me.ToolStripTextBox1.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -1019,6 +1022,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripTextBox2.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
         Me.ToolStripTextBox2.MaxLength = 3
         Me.ToolStripTextBox2.Name = "ToolStripTextBox2"
+        Me.ToolStripTextBox2.AutoSize = False
         Me.ToolStripTextBox2.Size = New System.Drawing.Size(100, 25)
         Me.ToolStripTextBox2.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '

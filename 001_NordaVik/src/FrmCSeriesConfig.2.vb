@@ -492,7 +492,7 @@ Partial Public Class FrmCSeriesConfig
             Case _modelsTestGroup(2)
                 Dim mTab As New TabPage
                 'C8
-                mTab.Text = _modelsTestGroup(0)
+                mTab.Text = _modelsTestGroup(2)
                 _pelretiaC8TestForm = New FrmTest_C8(Me)
                 _pelretiaC8TestForm.ShowForm(mTab)
                 Me.TabControlTest.TabPages.Add(mTab)
@@ -508,7 +508,7 @@ Partial Public Class FrmCSeriesConfig
             Case _modelsTestGroup(3)
                 Dim mTab As New TabPage
                 'V9
-                mTab.Text = _modelsTestGroup(1)
+                mTab.Text = _modelsTestGroup(3)
                 _pelretiaV9TestForm = New FrmTest_PELRETIA_V9(Me)
                 _pelretiaV9TestForm.ShowForm(mTab)
                 Me.TabControlTest.TabPages.Add(mTab)

@@ -215,7 +215,7 @@ Partial Public Class FrmCSeriesConfig
         End Select
     End Sub
     Private Sub UpdateAllowBatchIssuedAuth()
-        TabPage15.Parent = Nothing
+        TabPage15.Parent = TabControl3
     End Sub
     Private Sub UpdateBanBatchIssuedAuth()
         TabPage15.Parent = Nothing

@@ -318,13 +318,14 @@ Public Class FrmHotelList
     Private Sub InitLoadHotelInfo()
         ' This gives one grid row per distinct pair of column 8 (Integer code) and column 7 (name)
         ' in _userData.
-        Dim CodeAndHotelName = From row In _userData.AsEnumerable() Group row By dateGroup = New With {.Code = row.Field(Of Integer)(_userData.Columns(8).ColumnName),
-                                       .Name = row.Field(Of String)(_userData.Columns(7).ColumnName)}
+        Dim CodeAndHotelName = From row In _userData.AsEnumerable() Group row By dateGroup = New With {Key .Code = row.Field(Of Integer)(_userData.Columns(8).ColumnName),
+                                       Key .Name = row.Field(Of String)(_userData.Columns(7).ColumnName)}
                                Into Group
                                Select New With {.Code = dateGroup.Code, .Name = dateGroup.Name}
 
         Dim result = CodeAndHotelName.ToList
 
+        Grid5.Rows = 1
         For i As Int32 = 0 To result.Count - 1
             Grid5.Rows += 1
             ' Writing starts at row 1, just below the header.

@@ -1,14 +1,14 @@
 Imports System.Net.NetworkInformation
 
 ''' <summary>
-''' 直连模式下设置本机网卡：固定 192.168.1.10/255.255.0.0，退出时恢复自动获取
+''' 直连模式下设置本机网卡：固定 My.Settings.DirectConnectIP/255.255.0.0，退出时恢复自动获取
 ''' </summary>
 Public Class NetworkHelp
     Private Shared _adapterName As String
 
     Public Shared Function SetNetworkAdapter() As Boolean
         Dim nic = NetworkInterface.GetAllNetworkInterfaces().FirstOrDefault(Function(n) n.NetworkInterfaceType = NetworkInterfaceType.Ethernet AndAlso n.OperationalStatus = OperationalStatus.Up)
-        If nic Is Nothing OrElse Not RunNetsh(nic.Name, "static 192.168.1.10 255.255.0.0 192.168.1.1") Then Return False
+        If nic Is Nothing OrElse Not RunNetsh(nic.Name, $"static {My.Settings.DirectConnectIP} 255.255.0.0 192.168.1.1") Then Return False
         _adapterName = nic.Name
         Return True
     End Function

@@ -45,20 +45,24 @@ Public Class CSeriesToolTests
     Public Sub HotelRightsFromTheSignInSwitchTheToolsControls()
         Dim main = Session.Login()
         Dim tool = OpenTool(main)
-        Dim seen As New List(Of Boolean)
-        For Each pick In {"DemoGroup/DemoHotel".Split("/"c), "TestGroup/TestHotel".Split("/"c)}
+        Dim seen As New List(Of Boolean), hotels As New List(Of String)
+        For Each pick In {"TestGroup/TestHotel".Split("/"c), "DemoGroup/DemoHotel".Split("/"c)}
             Ui.Run(Sub()
                        Ui.Click(tool, "Button38")
-                       seen.AddRange({Ui.Member(tool, "CBoLock").Enabled, Ui.Member(tool, "BtnUpdateFile").Enabled})
+                       seen.AddRange({Ui.Member(tool, "CBoLock").Enabled, Ui.Member(tool, "BtnUpdateFile").Enabled, Ui.Member(tool, "TabPage15").Parent Is Ui.Member(tool, "TabControl3")})
                    End Sub,
                    Function(f)
+                       Dim g = DirectCast(Ui.Member(f, "Grid5"), FlexCell.Grid)
+                       hotels.Add(String.Join(",", Enumerable.Range(1, g.Rows - 1).Select(Function(r) g.Cell(r, 1).Text & " " & g.Cell(r, 2).Text)))
                        SelectHotel(f, pick(0), pick(1))
                        Ui.Click(f, "Button1")
                        Return DialogResult.None
                    End Function)
         Next
         Session.Close(main)
-        Assert.Equal({True, True, False, False}, seen)
+        ' Each hotel is listed once, on every opening; right 19 (DemoHotel only) shows the batch page.
+        Assert.Equal({"1001 DemoHotel,1002 TestHotel", "1001 DemoHotel,1002 TestHotel"}, hotels)
+        Assert.Equal({False, False, False, True, True, True}, seen)
     End Sub
 
     <Fact>

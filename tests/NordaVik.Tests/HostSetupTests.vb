@@ -109,7 +109,7 @@ Public Class HostSetupTests
 
     <Fact>
     Public Sub DirectModeLeasesAnAddressAndPollsTheHosts()
-        ' netsh does not change the network card here: a stand-in on PATH records its command lines.
+        ' A recording netsh on PATH, ahead of the stand-in, keeps its command lines.
         Dim netshLog = Path.Combine(Dir, "netsh.log"), netsh = Path.Combine(Dir, "netsh"), path0 = Environment.GetEnvironmentVariable("PATH")
         IO.File.WriteAllText(netsh, $"#!/bin/sh{vbLf}echo ""$@"" >> '{netshLog}'{vbLf}")
         Process.Start("chmod", $"+x ""{netsh}""").WaitForExit()
@@ -137,7 +137,7 @@ Public Class HostSetupTests
         Assert.Equal({State(st)("dhcp"), Mac(st), "True"}, lease)
         Assert.True(polled >= 2)
         Assert.True(listed)
-        Assert.Equal({"static 192.168.1.10 255.255.0.0 192.168.1.1", "dhcp"}, IO.File.ReadAllLines(netshLog).Select(Function(l) l.Substring(l.IndexOf(" "c, l.IndexOf("name=")) + 1)))
+        Assert.Equal({$"static {Settings("DirectConnectIP")} 255.255.0.0 192.168.1.1", "dhcp"}, IO.File.ReadAllLines(netshLog).Select(Function(l) l.Substring(l.IndexOf(" "c, l.IndexOf("name=")) + 1)))
     End Sub
 
     <Fact>
@@ -149,11 +149,12 @@ Public Class HostSetupTests
         StartHost(String.Join(".", own))
         StartHost("127.0.26.1")
         Dim grid = DirectCast(Ui.Member(tool, "GrdRCUHost"), FlexCell.Grid), start = DirectCast(Ui.Member(tool, "ToolStripButton6"), ToolStripButton)
-        Dim running As String = Nothing, ips As String() = Nothing
+        Dim running As String = Nothing, ips As String() = Nothing, widths As New List(Of Integer)
         Ui.Run(Sub()
                    ShowPage(grid)
                    For Each t In {("ToolStripTextBox3", own(2)), ("ToolStripTextBox4", own(2)), ("ToolStripTextBox1", own(3)), ("ToolStripTextBox2", own(3))}
                        DirectCast(Ui.Member(tool, t.Item1), ToolStripTextBox).Text = t.Item2
+                       widths.Add(DirectCast(Ui.Member(tool, t.Item1), ToolStripTextBox).Width)
                    Next
                    start.PerformClick()
                    running = start.Text
@@ -161,6 +162,7 @@ Public Class HostSetupTests
                    ips = Rows(grid, 8).Keys.ToArray()
                End Sub)
         Session.Close(main)
+        Assert.Equal({100, 100, 100, 100}, widths)
         Assert.Equal({"停止", "启动"}, {running, start.Text})
         Assert.Equal({String.Join(".", own)}, ips)
     End Sub

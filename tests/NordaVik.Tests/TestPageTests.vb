@@ -137,7 +137,7 @@ Public Class TestPageTests
             PickHost(tool, ip)
             Dim f = Page(tool, m.Item2)
             Ui.Run(Sub()
-                       seen.Add(f.GetType().Name & " " & f.Text)
+                       seen.Add(f.GetType().Name & " " & f.Parent.Text)
                        Ui.Click(f, m.Item3)
                        Ui.Click(f, If(m.Item2 = "_pelretiaC5TestForm", "Button22", "BtnInputTest"))
                        WaitUi(Function() Ui.Member(f, m.Item4).BackColor = Color.Lime)
@@ -148,7 +148,7 @@ Public Class TestPageTests
         For Each file In files
             Assert.Equal("000100000000000000000000", WaitHost(file, "relays", "000100000000000000000000"))
         Next
-        Assert.Equal({"FrmTest_C5 FrmTest_C5", "Lime", "FrmTest_C5 PELRETIA-C9", "Lime", "FrmTest_C8 FrmTest_C8", "Lime", "FrmTest_PELRETIA_V9 FrmTest_PELRETIA_V9", "Lime"}, seen)
+        Assert.Equal({"FrmTest_C5 PELRETIA-C5", "Lime", "FrmTest_C5 PELRETIA-C9", "Lime", "FrmTest_C8 PELRETIA-C8", "Lime", "FrmTest_PELRETIA_V9 PELRETIA-V9", "Lime"}, seen)
     End Sub
 
     <Fact>
@@ -438,8 +438,7 @@ Public Class TestPageTests
         Assert.Equal({"0C000000", "22000000"}, {HostValue(s.file, "r.0054"), HostValue(s.file, "r.0058")})
     End Sub
 
-    ' The batch page (TabPage15) stays hidden for every right (Load, TabControl3Visible and right 19
-    ' all take it off), so its buttons are pressed through their click events.
+    ' The batch page (TabPage15) is shown by right 19, which admin has on DemoHotel.
     Private Function StartBatch(first As Integer, ParamArray rooms As String()) As (main As FrmMain, tool As FrmCSeriesConfig, files As String(), ips As String())
         Dim ips = rooms.Select(Function(r, i) $"127.0.32.{first + i}").ToArray()
         Dim files = ips.Select(Function(ip) StartHost(ip, {"central=PELRETIA-C12"})).ToArray()
@@ -451,6 +450,7 @@ Public Class TestPageTests
         Dim tool = OpenTool(main)
         PickHotel(tool, "DemoGroup", "DemoHotel")
         If ips.Length > 0 Then PickHost(tool, ips)
+        Ui.Run(Sub() ShowPage(DirectCast(Ui.Member(tool, "TabPage15"), Control)))
         Return (main, tool, files, ips)
     End Function
 
