@@ -196,7 +196,7 @@ Partial Public Class FrmMain
 
     End Sub
 
-    Private Sub ToolStripButton13_Click(sender As Object, e As EventArgs) Handles ToolStripButton13.Click
+    Private Sub ToolStripButton19_Click(sender As Object, e As EventArgs) Handles ToolStripButton19.Click
         If IsNothing(_TableInteraction) Then Return
         Using saveFileDialog = New SaveFileDialog()
             Dim fileName = ""

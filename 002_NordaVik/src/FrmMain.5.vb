@@ -415,7 +415,7 @@ Partial Public Class FrmMain
             End If
             Dim tmpDic As Dictionary(Of String, String) = New Dictionary(Of String, String)
             tmpDic.Clear()
-            tmpDic.Add("Directory", LoadPath.Replace("\", "\\"))
+            tmpDic.Add("Directory", LoadPath)
             tmpDic.Add("XML_FileName", tmpDestStr)
             tmpDic.Add("DAT_FileName", tmpDestStr.Replace(".xml", ".dat"))
             tmpDic.Add("Version", newcfgVer)

@@ -2495,7 +2495,7 @@ Partial Class FrmMain
         '
         'ToolStripButton13
         '
-        Me.ToolStripButton13.Enabled = True
+        Me.ToolStripButton13.Enabled = False
         Me.ToolStripButton13.Image = CType(resources.GetObject("ToolStripButton13.Image"), System.Drawing.Image)
         Me.ToolStripButton13.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.ToolStripButton13.Name = "ToolStripButton13"
@@ -2543,7 +2543,7 @@ Partial Class FrmMain
         '
         'ToolStripButton19
         '
-        Me.ToolStripButton19.Enabled = False
+        Me.ToolStripButton19.Enabled = True
         Me.ToolStripButton19.Font = New System.Drawing.Font("宋体", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.ToolStripButton19.ForeColor = System.Drawing.Color.Black
         Me.ToolStripButton19.Image = CType(resources.GetObject("ToolStripButton19.Image"), System.Drawing.Image)

@@ -341,8 +341,7 @@ Public Class FrmReleaseFirmware2
         InsertFirmware.Add("Luncher_Ver", "C1_L2")
         InsertFirmware.Add("Remark", Remark_txt.Text)
         InsertFirmware.Add("DateTime", Now.ToString("yyyy-MM-dd HH:mm:ss.fff"))
-        ' Each backslash is doubled, giving "\\Data\\Firmware\\".
-        InsertFirmware.Add("FilePath", "\Data\Firmware\".Replace("\", "\\"))
+        InsertFirmware.Add("FilePath", "\Data\Firmware\")
         InsertFirmware.Add("IsValid", "1")
 
         ' The L4 record starts as a copy of the L2 one and then overrides FileName, MD5Val and

@@ -139,7 +139,6 @@ Public Class UserControl1
                 _dic.SetData(_bitmap)
                 Clipboard.SetDataObject(_dic, False)
                 ProjectDescription_rictxt.Paste()
-                If Type.GetType("Mono.Runtime") IsNot Nothing Then ProjectDescription_rictxt.SelectedRtf = "{\rtf1{\pict\pngblip " & BitConverter.ToString(IO.File.ReadAllBytes(fPath)).Replace("-", "") & "}}"
             End If
         End Using
     End Sub

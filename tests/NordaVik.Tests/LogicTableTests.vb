@@ -225,7 +225,7 @@ Public Class LogicTableTests
                        Return DialogResult.None
                    End Function)
             Ui.Run(Sub() Ui.Click(main, "ToolStripButton11"), Function(f) PickFile(f, file))
-            Ui.Run(Sub() Ui.Click(main, "ToolStripButton13"), Function(f) PickFile(f, Path.Combine(_dir, "room.xls")))
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton19"), Function(f) PickFile(f, Path.Combine(_dir, "room.xls")))
             ' A new table, then "打开" the saved file over it, answering "No" to saving the new one.
             Ui.Run(Sub() Ui.Click(main, "T_OpenfileXML"), Function(f) PickFile(f, ModelDir & "RCUModel/LogicRCU.xml"), DialogResult.No)
             Ui.Run(Sub() Ui.Click(main, "ToolStripButton10"), Function(f) PickFile(f, file), DialogResult.No)

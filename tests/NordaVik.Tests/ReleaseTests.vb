@@ -50,6 +50,7 @@ Public Class ReleaseTests
         Dim log = Sql("SELECT * FROM tbl_profile_upload_logs WHERE RoomTypeID = '2901'").Rows.Cast(Of DataRow).Single()
         Assert.Equal(name, CStr(log("XML_FileName")))
         Assert.Equal("RCU-01", CStr(log("RCU_Model")))
+        Assert.Equal(ConfigDir.TrimEnd("/"c).Replace("/", "\"), CStr(log("Directory")))
         Assert.Matches("^[0-9A-F]{2}(:[0-9A-F]{2}){5}$", CStr(log("PC_MAC")))
 
         ' A fresh window without the local copy fetches it over FTP and loads it ("打开文件").
@@ -186,6 +187,7 @@ Public Class ReleaseTests
         Dim log = Sql("SELECT * FROM tbl_firmware_upload_logs WHERE FileName = @p0", HexName).Rows.Cast(Of DataRow).Single()
         Assert.Equal("Hex_Code", CStr(log("AppType")))
         Assert.Equal(Md5(hex), CStr(log("MD5Val")))
+        Assert.Equal("\Data\Firmware\", CStr(log("FilePath")))
         Dim rt = RoomType()
         Assert.Equal(HexName, CStr(rt("Hex_Code_For_L2")))
         Assert.Equal("C5", CStr(rt("Hex_Code_For_Model")))

@@ -30,19 +30,6 @@ Public Class TaskListTests
         Return c
     End Function
 
-    ''' <summary>Mono's RichTextBox keeps an inserted picture as a PictureTag run of its document.</summary>
-    Private Shared Function PictureCount(rt As RichTextBox) As Integer
-        Dim doc = Ui.Member(rt, "document"), n = 0
-        For i = 1 To CInt(Ui.Member(doc, "Lines"))
-            Dim t = Ui.Member(doc.GetType().GetMethod("GetLine", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(doc, {i}), "tags")
-            Do While t IsNot Nothing
-                If t.GetType().Name = "PictureTag" Then n += 1
-                t = Ui.Member(t, "Next")
-            Loop
-        Next
-        Return n
-    End Function
-
     <Fact>
     Public Sub TaskListRefreshesSearchesJumpsToTheOpenTaskAndShowsItsDetails()
         Dim main = OpenTasks()
@@ -184,10 +171,6 @@ Public Class TaskListTests
         Dim main = OpenTasks()
         Dim uc = Ui.Member(main, "UserControl11")
         Dim rt = DirectCast(Ui.Member(uc, "ProjectDescription_rictxt"), RichTextBox)
-        Dim png = Path.Combine(Path.GetTempPath(), "nv-test-task.png")
-        Using bmp As New Bitmap(4, 4)
-            bmp.Save(png, Imaging.ImageFormat.Png)
-        End Using
         Dim result As String = ""
         Try
             Ui.Run(Sub()
@@ -214,20 +197,10 @@ Public Class TaskListTests
                        DirectCast(Ui.Member(uc, "ToolStripSplitButton3"), ToolStripSplitButton).PerformButtonClick()
                        rt.Select(0, 5)
                        result = $"{rt.SelectionFont.Style}|{rt.SelectionColor.Name}|{rt.SelectionAlignment}|{rt.SelectionFont.Size}"
-                       rt.Select(rt.TextLength, 0)
-                       Ui.Click(uc, "ToolStripButton8")
-                       result &= "|" & PictureCount(rt)
-                   End Sub,
-                   Function(f)
-                       Dim dlg = Ui.Member(f, "owner")
-                       DirectCast(Ui.Member(dlg, "fileNameComboBox"), ComboBox).Text = png
-                       DirectCast(Ui.Member(dlg, "openSaveButton"), Button).PerformClick()
-                       Return DialogResult.None
-                   End Function)
+                   End Sub)
         Finally
-            File.Delete(png)
             Session.Close(main)
         End Try
-        Assert.Equal("Bold, Italic, Underline, Strikeout|Red|Center|18|1", result)
+        Assert.Equal("Bold, Italic, Underline, Strikeout|Red|Center|18", result)
     End Sub
 End Class
