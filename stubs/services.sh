@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts what NordaVik talks to on this machine, as root: MariaDB (schema + sample data), vsftpd FTPS on
-# localhost:2121 and the NordaVikServer stand-in on 127.0.0.1:8090. Re-running resets data and FTP files.
+# localhost:2121 and the NordaVikServer stand-in on 127.0.0.1:8090; puts the explorer.exe and netsh
+# stand-ins in /run/nordavik/tools (for PATH). Re-running resets data and FTP files.
 # Needs mariadb-server, vsftpd, openssl, mono (ca-certificates-mono) and the .NET SDK installed.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
@@ -52,7 +53,7 @@ if ! cmp -s <(openssl x509 -in "$cert") /usr/local/share/ca-certificates/nordavi
   cert-sync /etc/ssl/certs/ca-certificates.crt >/dev/null 2>&1
 fi
 
-# --- vsftpd (PLAN section 5) ---
+# --- vsftpd: TLS (FluentFTP encrypts the data channel), loopback, one local user ---
 cat > /etc/vsftpd-nordavik.conf <<EOF
 listen=YES
 listen_ipv6=NO
@@ -96,7 +97,16 @@ dotnet build -nologo -v q "$here/NordaVikServer/NordaVikServer.vbproj" -o "$run/
 setsid mono "$run/server/NordaVikServer.exe" 8090 >"$run/server.log" 2>&1 < /dev/null &
 echo $! > "$run/server.pid"
 
+# --- Host-program stand-ins (explorer.exe, netsh): built, with launchers in $run/tools for PATH ---
+for t in explorer netsh; do
+  dotnet build -nologo -v q "$here/HostTools/$t/$t.vbproj" -o "$run/tools/bin" >"$run/tools-build.log" 2>&1 \
+    || { cat "$run/tools-build.log" >&2; exit 1; }
+done
+printf '#!/bin/sh\nexec mono %s/tools/bin/explorer.exe "$@"\n' "$run" > "$run/tools/explorer.exe"
+printf '#!/bin/sh\nexec mono %s/tools/bin/netsh.exe "$@"\n' "$run" > "$run/tools/netsh"
+chmod +x "$run/tools/explorer.exe" "$run/tools/netsh"
+
 up() { for _ in $(seq 30); do (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null && return 0; sleep 1; done; echo "services: nothing on port $1" >&2; return 1; }
 up 2121
 up 8090
-echo "services: MariaDB 127.0.0.1:3306, FTPS localhost:2121, NordaVikServer http://127.0.0.1:8090/ are up"
+echo "services: MariaDB 127.0.0.1:3306, FTPS localhost:2121, NordaVikServer http://127.0.0.1:8090/ are up; host tools in $run/tools"

@@ -75,12 +75,13 @@ Public Class LoginTests
     Public Sub BFrmLoginHandsThePasswordToTheMainWindow()
         Dim main As FrmMain = Nothing
         Ui.Run(Sub()
+                   Dim before = Application.OpenForms.OfType(Of FrmMain).ToList()
                    Dim f As New BFrmLogin()
                    f.Show()
                    DirectCast(Ui.Member(f, "TxtUserName"), TextBox).Text = "admin"
                    DirectCast(Ui.Member(f, "TxtPwd"), TextBox).Text = "admin123"
                    Ui.Click(f, "BtnLogin")
-                   main = Application.OpenForms.OfType(Of FrmMain).FirstOrDefault()
+                   main = Application.OpenForms.OfType(Of FrmMain).Except(before).FirstOrDefault()
                    f.Dispose()
                End Sub)
         Assert.NotNull(main)
