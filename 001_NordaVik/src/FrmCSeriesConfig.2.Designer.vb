@@ -977,7 +977,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripTextBox3.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
         Me.ToolStripTextBox3.MaxLength = 3
         Me.ToolStripTextBox3.Name = "ToolStripTextBox3"
-        Me.ToolStripTextBox3.AutoSize = False
+        Me.ToolStripTextBox3.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         Me.ToolStripTextBox3.Size = New System.Drawing.Size(100, 25)
         Me.ToolStripTextBox3.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -992,7 +992,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripTextBox4.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
         Me.ToolStripTextBox4.MaxLength = 3
         Me.ToolStripTextBox4.Name = "ToolStripTextBox4"
-        Me.ToolStripTextBox4.AutoSize = False
+        Me.ToolStripTextBox4.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         Me.ToolStripTextBox4.Size = New System.Drawing.Size(100, 25)
         Me.ToolStripTextBox4.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -1007,7 +1007,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripTextBox1.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
         Me.ToolStripTextBox1.MaxLength = 3
         Me.ToolStripTextBox1.Name = "ToolStripTextBox1"
-        Me.ToolStripTextBox1.AutoSize = False
+        Me.ToolStripTextBox1.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         Me.ToolStripTextBox1.Size = New System.Drawing.Size(100, 25)
         Me.ToolStripTextBox1.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '
@@ -1022,7 +1022,7 @@ Partial Class FrmCSeriesConfig
         Me.ToolStripTextBox2.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
         Me.ToolStripTextBox2.MaxLength = 3
         Me.ToolStripTextBox2.Name = "ToolStripTextBox2"
-        Me.ToolStripTextBox2.AutoSize = False
+        Me.ToolStripTextBox2.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         Me.ToolStripTextBox2.Size = New System.Drawing.Size(100, 25)
         Me.ToolStripTextBox2.TextBoxTextAlign = System.Windows.Forms.HorizontalAlignment.Center
         '

@@ -154,7 +154,7 @@ Public Class HostSetupTests
                    ShowPage(grid)
                    For Each t In {("ToolStripTextBox3", own(2)), ("ToolStripTextBox4", own(2)), ("ToolStripTextBox1", own(3)), ("ToolStripTextBox2", own(3))}
                        DirectCast(Ui.Member(tool, t.Item1), ToolStripTextBox).Text = t.Item2
-                       widths.Add(DirectCast(Ui.Member(tool, t.Item1), ToolStripTextBox).Width)
+                       widths.Add(DirectCast(Ui.Member(tool, t.Item1), ToolStripTextBox).Bounds.Width)
                    Next
                    start.PerformClick()
                    running = start.Text
