@@ -87,6 +87,8 @@ Public Class EventTableTests
             Ui.Run(Sub() Ui.Click(main, "TsBtnSaveAs"), Pick(xml))
             Dim root = XElement.Load(xml)
             Assert.Equal({"RcuConfig", "BaseClass.xml", "Condition.xml"}, {root.Name.LocalName, root.<BasicClassFilename>.Value, root.<ConctionFilename>.Value})
+            Ui.Run(Sub() Ui.Click(main, "tsb_OpenFileFolder"))
+            Assert.Empty(Ui.Messages)
 
             Ui.Run(Sub()
                        Edit(model, Nodes(model, RowNode.RowTypeEnum.ContextualModel).Single(), 2, "迎宾")
