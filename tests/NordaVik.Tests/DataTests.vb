@@ -2,20 +2,6 @@ Public Class DataTests
     Private Const ModelDir As String = "/NordaVik/Data/Model/"
     Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=pelretia_rcu_db;Uid=nordavik;Pwd=nordavik;charset=utf8;"
 
-    Private Shared Function Query(sql As String) As DataTable
-        Using db As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, Conn)
-            db.Open()
-            Return db.ExecuteDataTable(sql, True)
-        End Using
-    End Function
-
-    Private Shared Function PickFile(f As Form, path As String) As DialogResult
-        Dim dlg = Ui.Member(f, "owner")
-        DirectCast(Ui.Member(dlg, "fileNameComboBox"), ComboBox).Text = path
-        DirectCast(Ui.Member(dlg, "openSaveButton"), Button).PerformClick()
-        Return DialogResult.None
-    End Function
-
     <Fact>
     Public Sub DbExecutorQueriesAndReturnsNothingForAFailedStatement()
         Using db As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, Conn)
@@ -39,7 +25,7 @@ Public Class DataTests
             Assert.ThrowsAny(Of Exception)(Sub() db.ExecuteDataTable("SELECT * FROM no_such_table", True))
             db.RollbackTransaction()
         End Using
-        Assert.Empty(Query("SELECT * FROM tbl_room_ble_devlist WHERE HotelID = 'rollback-test'").Rows)
+        Assert.Empty(Query(Conn, "SELECT * FROM tbl_room_ble_devlist WHERE HotelID = 'rollback-test'").Rows)
     End Sub
 
     <Fact>
@@ -86,11 +72,11 @@ Public Class DataTests
                    End Sub)
             Assert.Empty(Ui.Messages)
             Assert.Equal("3001:8101,3002:8102", rooms)
-            Dim row = Query("SELECT * FROM tbl_room_ble_devlist WHERE HotelID = '1001' AND RoomID = '3001'").Rows.Cast(Of DataRow).Single()
+            Dim row = Query(Conn, "SELECT * FROM tbl_room_ble_devlist WHERE HotelID = '1001' AND RoomID = '3001'").Rows.Cast(Of DataRow).Single()
             Assert.Equal({"2001", "7", "3", "E9-03-00-00-D1-07-00-00-B9-0B-00-00-00-00-00-00"}, {CStr(row("RoomTypeID")), CStr(row("DeviceAdd")), CStr(row("BleType")), CStr(row("BleKey"))})
         Finally
             Session.Close(main)
-            Query("DELETE FROM tbl_room_ble_devlist WHERE HotelID = '1001' AND RoomID = '3001'")
+            Query(Conn, "DELETE FROM tbl_room_ble_devlist WHERE HotelID = '1001' AND RoomID = '3001'")
             For Each f In files
                 File.Delete(f)
             Next

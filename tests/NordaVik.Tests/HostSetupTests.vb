@@ -71,6 +71,16 @@ Public Class HostSetupTests
         IO.File.WriteAllLines(file, lines)
     End Sub
 
+    ' Picks the host, ticks it, chooses room type and room, and presses "勾选下发" (Button26).
+    Private Shared Sub WriteRoom(tool As FrmCSeriesConfig, grid As FlexCell.Grid, ip As String, roomType As String, room As String)
+        Dim r = Rows(grid, 8)(ip)
+        Ui.ClickCell(grid, r, 8)
+        Ui.ClickCell(grid, r, 1)
+        Pick(DirectCast(Ui.Member(tool, "ComboBox16"), ComboBox), roomType)
+        Pick(DirectCast(Ui.Member(tool, "ComboBox17"), ComboBox), room)
+        Press(tool, "Button26")
+    End Sub
+
     Private Shared Function HostMacs(code As String) As Dictionary(Of String, String)
         Return RoomControlSystemAPI.Post(Of BackstageHostListResultBLL)("/api/GetHostList", "Code=" & code).Result.ToDictionary(Function(h) h.RoomNumber, Function(h) h.MAC)
     End Function
@@ -206,12 +216,7 @@ Public Class HostSetupTests
         Dim note As String = Nothing, bound As Dictionary(Of String, String)
         Try
             Ui.Run(Sub()
-                       Dim r = Rows(grid, 8)("127.0.26.2")
-                       Ui.ClickCell(grid, r, 8)
-                       Ui.ClickCell(grid, r, 1)
-                       Pick(DirectCast(Ui.Member(tool, "ComboBox16"), ComboBox), "Standard")
-                       Pick(DirectCast(Ui.Member(tool, "ComboBox17"), ComboBox), "8102")
-                       Press(tool, "Button26")
+                       WriteRoom(tool, grid, "127.0.26.2", "Standard", "8102")
                        WaitUi(Function() Ui.Messages.Count > 0)
                        note = DirectCast(Ui.Member(tool, "RichTextBox2"), RichTextBox).Text
                    End Sub)
@@ -239,12 +244,7 @@ Public Class HostSetupTests
         Dim result As String = Nothing, unbind As Boolean = True, bound As Dictionary(Of String, String)
         Try
             Ui.Run(Sub()
-                       Dim r = Rows(grid, 8)("127.0.26.2")
-                       Ui.ClickCell(grid, r, 8)
-                       Ui.ClickCell(grid, r, 1)
-                       Pick(DirectCast(Ui.Member(tool, "ComboBox16"), ComboBox), "Standard")
-                       Pick(DirectCast(Ui.Member(tool, "ComboBox17"), ComboBox), "8102")
-                       Press(tool, "Button26")
+                       WriteRoom(tool, grid, "127.0.26.2", "Standard", "8102")
                    End Sub,
                    Function(f)
                        result = Ui.Member(f, "TBoBindingTxt").Text

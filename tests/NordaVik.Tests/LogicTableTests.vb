@@ -36,24 +36,10 @@ Public Class LogicTableTests
         Return NordaVik.XmlSerializer.DeserializeFormXml(Of ConfigActionConcitons)(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Model", "BaseModel", "LogicCond.xml"))
     End Function
 
-    Private Shared Function PickFile(f As Form, file As String) As DialogResult
-        Dim dlg = Ui.Member(f, "owner")
-        DirectCast(Ui.Member(dlg, "fileNameComboBox"), ComboBox).Text = file
-        DirectCast(Ui.Member(dlg, "openSaveButton"), Button).PerformClick()
-        Return DialogResult.None
-    End Function
-
     ' Answers a dialog once; the steps run from its own message loop, so message boxes they open are answered as well.
     Private Shared Function Once(f As Form, steps As Action) As DialogResult
         If Handled.Add(f) Then f.BeginInvoke(steps)
         Return DialogResult.None
-    End Function
-
-    Private Shared Function Query(sql As String) As DataTable
-        Using db As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, Conn)
-            db.Open()
-            Return db.ExecuteDataTable(sql, True)
-        End Using
     End Function
 
     ' Signs in, waits for the start-up model sync, picks the hotel and room type in the tree, and starts a new logic table on the host model LogicRCU.
@@ -248,7 +234,7 @@ Public Class LogicTableTests
     <Fact>
     Public Sub ReleaseReachesFtpDatabaseAndCloudThenFirmwareAndNotes()
         Dim started = Now.AddSeconds(-1)
-        Dim before = Query("SELECT CFG_CURR_VER FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)(0)
+        Dim before = Query(Conn, "SELECT CFG_CURR_VER FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)(0)
         Dim folder = "/Data/Config/TestGroup/1002-TestHotel/"
         Dim main = NewTable("TestGroup", "TestHotel", "Single")
         Dim notes As String = Nothing
@@ -269,11 +255,11 @@ Public Class LogicTableTests
             notes = Ui.Messages.Single()
             Dim released = Directory.GetFiles(FtpRoot & folder, $"{before + 1}_Config-1002-TestHotel-Single-*.dat").Single()
             Dim name = Path.GetFileName(released).Replace(".dat", ".pelretia")
-            Dim row = Query("SELECT * FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)
+            Dim row = Query(Conn, "SELECT * FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)
             Assert.Equal({CStr(before + 1), name, main.GetStringMd5(released), "C1F_A_L2_42_1_M.hex"}, {CStr(row("CFG_CURR_VER")), CStr(row("CONFIG_XML")), CStr(row("CONFIG_BIN_MD5")), CStr(row("App_Cfg_For_L2"))})
             Assert.True(File.Exists(FtpRoot & folder & name))
             Assert.Contains(Frames(released), Function(f) Contains(f, {1, 0, 1, 0, 1, 0, 0, 1}))
-            Assert.Equal("logic table", Query($"SELECT Remark FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003 AND XML_FileName = '{name}'").Rows(0)(0))
+            Assert.Equal("logic table", Query(Conn, $"SELECT Remark FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003 AND XML_FileName = '{name}'").Rows(0)(0))
             Dim server = File.ReadAllText("/run/nordavik/server/data.json")
             Dim report = Newtonsoft.Json.Linq.JObject.Parse(server.Substring(server.IndexOf("{"c)))("reports").Last
             Assert.True(report.Value(Of Date)("Time") >= started)
@@ -281,10 +267,10 @@ Public Class LogicTableTests
             Assert.StartsWith("NordaVik:", notes)
         Finally
             Session.Close(main)
-            Query("UPDATE tbl_room_type_list SET CFG_CURR_VER = 0, Cfg_Type = NULL, CONFIG_XML = NULL, CONFIG_XML_MD5 = NULL, CONFIG_BIN = NULL, CONFIG_BIN_MD5 = NULL, " &
+            Query(Conn, "UPDATE tbl_room_type_list SET CFG_CURR_VER = 0, Cfg_Type = NULL, CONFIG_XML = NULL, CONFIG_XML_MD5 = NULL, CONFIG_BIN = NULL, CONFIG_BIN_MD5 = NULL, " &
                   "ConfigUploadDateTime = NULL, DESCRIPTION = NULL, App_Cfg_For_L2 = '', App_Cfg_For_L2_MD5 = '', App_Cfg_For_L4 = '', App_Cfg_For_L4_MD5 = '' WHERE ROOM_TYPE_OLD_ID = 2003")
-            Query("DELETE FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003")
-            Query("DELETE FROM tbl_configured_devlist WHERE RoomTypeID = '2003'")
+            Query(Conn, "DELETE FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003")
+            Query(Conn, "DELETE FROM tbl_configured_devlist WHERE RoomTypeID = '2003'")
             For Each f In Directory.GetFiles(FtpRoot & folder, "*_Config-1002-TestHotel-Single-*").Concat(Directory.GetFiles("/NordaVik" & folder, "*_Config-1002-TestHotel-Single-*"))
                 File.Delete(f)
             Next
@@ -351,12 +337,12 @@ Public Class LogicTableTests
             Assert.Equal("保存成功！", Ui.Messages.Single())
             Assert.Equal("模型更新完成", modelMessages)
             Assert.True(File.Exists(FtpRoot & "/Data/Model/485Model/LogicUploadTest.xml"))
-            Assert.Equal({main.GetStringMd5(model), "admin"}, Query("SELECT XLM_MD5, Author FROM tbl_model_file_data WHERE XML_FileName = 'LogicUploadTest.xml'").Rows(0).ItemArray.Select(Function(v) CStr(v)).ToArray())
+            Assert.Equal({main.GetStringMd5(model), "admin"}, Query(Conn, "SELECT XLM_MD5, Author FROM tbl_model_file_data WHERE XML_FileName = 'LogicUploadTest.xml'").Rows(0).ItemArray.Select(Function(v) CStr(v)).ToArray())
             Assert.Contains("001000009", circuits)
             Assert.DoesNotContain("001000001", circuits)
             Dim rows = Newtonsoft.Json.Linq.JObject.Parse(HttpMothod.PostData(cloud & "LoadRoomTypeModalsWithPage", "roomTypeID=2001"))("rows")
             Assert.Equal({"001000001 灯1", "001000002 灯2"}, rows.Select(Function(m) m("modalAddress").ToString() & " " & m("name").ToString()).ToArray())
-            Assert.Equal(1, Query("SELECT * FROM tbl_loopupdata_log WHERE RoomTypeID = '2001' AND UploadUser = 'admin'").Rows.Count)
+            Assert.Equal(1, Query(Conn, "SELECT * FROM tbl_loopupdata_log WHERE RoomTypeID = '2001' AND UploadUser = 'admin'").Rows.Count)
             Dim energy = Newtonsoft.Json.Linq.JObject.Parse(HttpMothod.PostData(cloud & "Partner/LoadEnergySaving", "roomTypeID=2001"))("Result")
             Assert.Equal({"300", "001000001"}, {energy("delay").ToString(), String.Join(",", energy("offLoops"))})
         Finally
@@ -366,8 +352,8 @@ Public Class LogicTableTests
                 m("type") = m("TypeName")
             Next
             HttpMothod.PostData2(cloud & "Partner/SaveRoomTypeModal", saved.ToString())
-            Query("DELETE FROM tbl_loopupdata_log WHERE RoomTypeID = '2001'")
-            Query("DELETE FROM tbl_model_file_data WHERE XML_FileName = 'LogicUploadTest.xml'")
+            Query(Conn, "DELETE FROM tbl_loopupdata_log WHERE RoomTypeID = '2001'")
+            Query(Conn, "DELETE FROM tbl_model_file_data WHERE XML_FileName = 'LogicUploadTest.xml'")
             File.Delete(FtpRoot & "/Data/Model/485Model/LogicUploadTest.xml")
             File.Delete(ModelDir & "485Model/LogicUploadTest.xml")
         End Try
@@ -414,11 +400,11 @@ Public Class LogicTableTests
                    End Function)
             Assert.Equal("发布密码错误", Ui.Messages.Last())
             Assert.False(Directory.Exists(FtpRoot & "/Data/Config/TestGroup/1002-TestHotel/") AndAlso Directory.GetFiles(FtpRoot & "/Data/Config/TestGroup/1002-TestHotel/", "*_Config-1002-TestHotel-Single-*").Any())
-            Assert.Equal(0, Query("SELECT * FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003").Rows.Count)
-            Assert.Equal(0, Query("SELECT CFG_CURR_VER FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)(0))
+            Assert.Equal(0, Query(Conn, "SELECT * FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003").Rows.Count)
+            Assert.Equal(0, Query(Conn, "SELECT CFG_CURR_VER FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)(0))
         Finally
             Session.Close(main)
-            Query("DELETE FROM tbl_configured_devlist WHERE RoomTypeID = '2003'")
+            Query(Conn, "DELETE FROM tbl_configured_devlist WHERE RoomTypeID = '2003'")
             For Each f In Directory.GetFiles("/NordaVik/Data/Config/TestGroup/1002-TestHotel/", "*_Config-1002-TestHotel-Single-*")
                 File.Delete(f)
             Next

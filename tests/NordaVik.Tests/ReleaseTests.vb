@@ -271,14 +271,6 @@ Public Class ReleaseTests
         GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(combo, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Answers Mono's file dialog: types the file name and presses its Open button.</summary>
-    Private Shared Function PickFile(f As Form, file As String) As DialogResult
-        Dim dlg = Ui.Member(f, "owner")
-        DirectCast(Ui.Member(dlg, "fileNameComboBox"), ComboBox).Text = file
-        DirectCast(Ui.Member(dlg, "openSaveButton"), Button).PerformClick()
-        Return DialogResult.None
-    End Function
-
     Private Shared Sub SelectRoomType(main As FrmMain)
         Dim tree = DirectCast(Ui.Member(main, "TvwMain"), TreeView)
         tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "RelTest").Nodes(0)

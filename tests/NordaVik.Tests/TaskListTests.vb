@@ -1,13 +1,6 @@
 Public Class TaskListTests
     Private Const Conn As String = "Server=127.0.0.1;Port=3306;Database=engineering_db;Uid=nordavik;Pwd=nordavik;charset=utf8;"
 
-    Private Shared Function Query(sql As String) As DataTable
-        Using db As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, Conn)
-            db.Open()
-            Return db.ExecuteDataTable(sql, True)
-        End Using
-    End Function
-
     ''' <summary>Signs in as admin and opens the "项目管理" tab as a user does.</summary>
     Private Shared Function OpenTasks() As FrmMain
         Dim main = Session.Login()
@@ -40,7 +33,7 @@ Public Class TaskListTests
                        DirectCast(Ui.Member(main, "mapping_txt"), TextBox).Text = "Door sensor"
                        Ui.Click(main, "Button5")
                        found = Ids(main)
-                       Query("INSERT INTO tbl_event_lists (ID, CurrentStatus, DateTime, EventDesc, Process_Handler, Process_TargetDateTime) VALUES (90, 1, '2024-07-01 08:00:00', 'nv-test refresh', 'admin', '2024-07-02 08:00:00')")
+                       Query(Conn, "INSERT INTO tbl_event_lists (ID, CurrentStatus, DateTime, EventDesc, Process_Handler, Process_TargetDateTime) VALUES (90, 1, '2024-07-01 08:00:00', 'nv-test refresh', 'admin', '2024-07-02 08:00:00')")
                        Ui.Click(main, "Button10")
                        refreshed = Ids(main)
                        Ui.Click(main, "Button9")
@@ -50,7 +43,7 @@ Public Class TaskListTests
                                  DirectCast(Ui.Member(Ui.Member(main, "UserControl11"), "ProjectDescription_rictxt"), RichTextBox).Lines(0) & "|" & String.Join(",", Labels(main))
                    End Sub)
         Finally
-            Query("DELETE FROM tbl_event_lists WHERE ID = 90")
+            Query(Conn, "DELETE FROM tbl_event_lists WHERE ID = 90")
             Session.Close(main)
         End Try
         Assert.Equal({"2", "1"}, found)
@@ -77,14 +70,14 @@ Public Class TaskListTests
                        Ui.Click(f, "Button1")
                        Return DialogResult.None
                    End Function)
-            Dim task = Query("SELECT * FROM tbl_event_lists WHERE EventDesc = 'nv-test new task'").Rows.Cast(Of DataRow).Single()
+            Dim task = Query(Conn, "SELECT * FROM tbl_event_lists WHERE EventDesc = 'nv-test new task'").Rows.Cast(Of DataRow).Single()
             Assert.Equal("1|admin|2|DemoGroup|DemoHotel|3002|Support|admin", String.Join("|", {"CurrentStatus", "Proposer", "EventType", "HotelID", "RoomTypeId", "RoomID", "Process_Department", "Process_Handler"}.Select(Function(c) task(c).ToString())))
-            Dim log = Query("SELECT * FROM tbl_event_process_logs WHERE EventID = " & CInt(task("ID"))).Rows.Cast(Of DataRow).Single()
+            Dim log = Query(Conn, "SELECT * FROM tbl_event_process_logs WHERE EventID = " & CInt(task("ID"))).Rows.Cast(Of DataRow).Single()
             Assert.Equal("1|2|2|admin", String.Join("|", {"BeforeStatus", "AfterStatus", "ProcessType", "Handle"}.Select(Function(c) log(c).ToString())))
             Assert.Contains(task("ID").ToString(), Ids(main))
         Finally
-            Query("DELETE FROM tbl_event_process_logs WHERE EventID IN (SELECT ID FROM tbl_event_lists WHERE EventDesc = 'nv-test new task')")
-            Query("DELETE FROM tbl_event_lists WHERE EventDesc = 'nv-test new task'")
+            Query(Conn, "DELETE FROM tbl_event_process_logs WHERE EventID IN (SELECT ID FROM tbl_event_lists WHERE EventDesc = 'nv-test new task')")
+            Query(Conn, "DELETE FROM tbl_event_lists WHERE EventDesc = 'nv-test new task'")
             Session.Close(main)
         End Try
     End Sub
@@ -129,7 +122,7 @@ Public Class TaskListTests
                End Function)
         Session.Close(main)
         Assert.Equal({"标题为空！！！", "项目为空！！！", "房型为空！！！", "房间ID为空！！！", "事件类型为空！！！", "优先级为空！！！", "处理部门为空！！！", "处理人为空！！！"}, shown)
-        Assert.Empty(Query("SELECT * FROM tbl_event_lists WHERE EventDesc = 'nv-test refused'").Rows)
+        Assert.Empty(Query(Conn, "SELECT * FROM tbl_event_lists WHERE EventDesc = 'nv-test refused'").Rows)
     End Sub
 
     <Fact>
@@ -154,14 +147,14 @@ Public Class TaskListTests
                    End Function)
             Assert.Equal({"urgent", "later"}, tags(0))
             Assert.Equal({"urgent"}, tags(1))
-            Dim task = Query("SELECT * FROM tbl_event_lists WHERE ID = 1").Rows(0)
+            Dim task = Query(Conn, "SELECT * FROM tbl_event_lists WHERE ID = 1").Rows(0)
             Assert.Equal("2|Support|viewer", String.Join("|", {"CurrentStatus", "Process_Department", "Process_Handler"}.Select(Function(c) task(c).ToString())))
-            Dim log = Query("SELECT * FROM tbl_event_process_logs WHERE EventID = 1").Rows.Cast(Of DataRow).Single()
+            Dim log = Query(Conn, "SELECT * FROM tbl_event_process_logs WHERE EventID = 1").Rows.Cast(Of DataRow).Single()
             Assert.Equal("1|2|2|admin", String.Join("|", {"BeforeStatus", "AfterStatus", "ProcessType", "Handle"}.Select(Function(c) log(c).ToString())))
             Assert.Equal({"2"}, Ids(main))
         Finally
-            Query("UPDATE tbl_event_lists SET CurrentStatus = 1, Process_Department = 'Engineering', Process_Handler = 'admin' WHERE ID = 1")
-            Query("DELETE FROM tbl_event_process_logs WHERE EventID = 1")
+            Query(Conn, "UPDATE tbl_event_lists SET CurrentStatus = 1, Process_Department = 'Engineering', Process_Handler = 'admin' WHERE ID = 1")
+            Query(Conn, "DELETE FROM tbl_event_process_logs WHERE EventID = 1")
             Session.Close(main)
         End Try
     End Sub

@@ -67,6 +67,22 @@ Public Module Ui
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Answers Mono's file dialog: types the file name and presses its Open/Save button.</summary>
+    Public Function PickFile(f As Form, file As String) As DialogResult
+        Dim dlg = Member(f, "owner")
+        DirectCast(Member(dlg, "fileNameComboBox"), ComboBox).Text = file
+        DirectCast(Member(dlg, "openSaveButton"), Button).PerformClick()
+        Return DialogResult.None
+    End Function
+
+    ''' <summary>Runs sql on the database conn through the program's DbExecutor.</summary>
+    Public Function Query(conn As String, sql As String) As DataTable
+        Using db As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, conn)
+            db.Open()
+            Return db.ExecuteDataTable(sql, True)
+        End Using
+    End Function
+
     ''' <summary>Reads a field or property of the program's objects, public or not.</summary>
     Public Function Member(owner As Object, name As String) As Object
         Dim flags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
