@@ -278,6 +278,7 @@ Public Class EventTableTests
     <Fact>
     Public Sub ModelUpdatesKeepTheTablesValuesAndNodesAreExportedAndImported()
         Dim main = Session.Login()
+        Session.PickHotel(main, "DemoGroup", "DemoHotel")
         Try
             Dim model = NewTable(main)
             Dim addr = Nodes(model, RowNode.RowTypeEnum.ModelAttribute).Last()
@@ -322,21 +323,31 @@ Public Class EventTableTests
             Assert.Equal({"导入节点完成"}, Ui.Messages)
             Assert.Equal("继电器/灯2/开关", $"{into.Nodes(1).DeviceType}/{into.Nodes(1).DeviceName}/{into.Nodes(1).DeviceMothed}")
 
-            ' Back to files with fewer entries (no event 关闭, no condition 22), then the table still compiles.
+            ' Back to files with fewer entries (no event 关闭, no condition 22; a peripheral with loop 2,
+            ' then without it), then an edit still reaches the saved table and its .dat.
             messages.Clear()
-            For Each item In {("更新基类ToolStripMenuItem", "BaseClass.xml", "关闭"), ("更新条件ToolStripMenuItem", "Condition.xml", "22 判断")}
+            Dim relay = File.ReadAllText(ModelDir & "485Model/Relay485.xml")
+            File.WriteAllText(Path.Combine(_dir, "Relay485.xml"), relay.Replace("</DeviceClass>", "<Node Name=""回路2"" Interface=""DO"" LoopAddr=""2"" DefaultClass=""继电器"" /></DeviceClass>"))
+            For Each item In {("更新基类ToolStripMenuItem", "BaseClass.xml", "关闭"), ("更新条件ToolStripMenuItem", "Condition.xml", "22 判断"),
+                              ("更新外设模型ToolStripMenuItem", "Relay485.xml", Nothing), ("更新外设模型ToolStripMenuItem", ModelDir & "485Model/Relay485.xml", Nothing)}
                 Dim s = item, fewer = Path.Combine(_dir, item.Item2)
-                File.WriteAllLines(fewer, File.ReadAllLines(ModelDir & "BaseModel/" & item.Item2).Where(Function(l) Not l.Contains(s.Item3)))
+                If s.Item3 IsNot Nothing Then File.WriteAllLines(fewer, File.ReadAllLines(ModelDir & "BaseModel/" & item.Item2).Where(Function(l) Not l.Contains(s.Item3)))
                 Ui.Run(Sub() Ui.Click(main, s.Item1), Pick(fewer))
                 messages.AddRange(Ui.Messages)
             Next
             Dim xml = Path.Combine(_dir, "room.xml")
             Ui.Run(Sub() Ui.Click(main, "TsBtnSaveAs"), Pick(xml))
             Ui.Run(Sub() Ui.Click(main, "tsb_Compile"))
+            Dim dat = File.ReadAllBytes(Path.ChangeExtension(xml, ".dat"))
+            Ui.Run(Sub()
+                       Edit(model, from.Nodes(0), 10, "关")
+                       Ui.Click(main, "tsb_Compile")
+                   End Sub)
             messages.AddRange(Ui.Messages)
-            Assert.Equal({"更新基类模型完成", "更新条件模型完成", "保存文件成功" & xml, "编译完成， 配置版本号：0"}, messages)
+            Assert.Equal({"更新基类模型完成", "更新条件模型完成", "更新外设模型完成", "更新外设模型完成", "保存文件成功" & xml, "编译完成， 配置版本号：0"}, messages)
+            Assert.Single(XElement.Load(xml).Descendants("Param"), Function(p) p.@Name = "状态" AndAlso p.Value = "关")
+            Assert.NotEqual(dat, File.ReadAllBytes(Path.ChangeExtension(xml, ".dat")))
             Assert.False(Nodes(model, RowNode.RowTypeEnum.DeviceEvent).Any(Function(n) n.Name = "关闭"))
-            Assert.True(File.Exists(Path.ChangeExtension(xml, ".dat")))
         Finally
             Session.Close(main)
         End Try

@@ -525,11 +525,12 @@ Partial Public Class DeviceEventModel
         Me.SkipCellChange = True
 
 
-        ' The bound _grd.Rows - 1 is evaluated once when the loop starts, and each grid row index
-        ' i is used directly as an index into _rootNode.RowList, so RowList must hold at least
-        ' _grd.Rows entries.
-        For i As Integer = 0 To _grd.Rows - 1
+        ' Each grid row index i is used directly as an index into _rootNode.RowList. The bound
+        ' _grd.Rows is read again on every pass, as UpdateModel may rebuild a model's rows.
+        Dim i As Integer = 0
+        Do While i < _grd.Rows
             Dim noderow As RowNode = _rootNode.RowList(i)
+            i += 1
             Select Case CType(noderow.RowType, RowNode.RowTypeEnum)
                 Case RowNode.RowTypeEnum.Model
                     If (isInterval) Then
@@ -552,9 +553,9 @@ Partial Public Class DeviceEventModel
                         Me.UpdateCondition(devModel_Conditon)
 
                         ' Only the first matching host Model row is updated. The ExternalModel
-                        ' branch below has no Exit For, so every peripheral row with a matching
+                        ' branch below has no Exit Do, so every peripheral row with a matching
                         ' name is rebuilt.
-                        Exit For
+                        Exit Do
                     End If
                 Case RowNode.RowTypeEnum.ExternalModel
                     If (isInterval = False) Then
@@ -564,7 +565,7 @@ Partial Public Class DeviceEventModel
                         Me.UpdateModel(noderow, updeviceModel, isInterval)
                     End If
             End Select
-        Next
+        Loop
         Me.SkipCellChange = False
         Me.UnLockGridAutoRedraw()
     End Sub
