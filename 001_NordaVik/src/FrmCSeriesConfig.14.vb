@@ -226,9 +226,6 @@ Partial Public Class FrmCSeriesConfig
                 GrdRCUHost.Cell(i, 1).Text = "1"
             End If
         Next
-        For Each c In cloud
-            AddBatchRow(c, Color.MistyRose)
-        Next
     End Sub
 
     Private Sub CheckBox30_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox30.CheckedChanged

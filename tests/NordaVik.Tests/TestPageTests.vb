@@ -479,20 +479,19 @@ Public Class TestPageTests
     Public Sub CompareLinesCloudRowsUpWithTheHostsByMacAndAClickMarksTheHost()
         Dim s = StartBatch(40, "8101", "8102")
         Dim grid = DirectCast(Ui.Member(s.tool, "GrdRCUHost"), FlexCell.Grid), batch = DirectCast(Ui.Member(s.tool, "GrdBatchData"), FlexCell.Grid)
-        Dim rows As List(Of String) = Nothing, marked As String = Nothing, rest As String = Nothing
+        Dim rows As List(Of String) = Nothing, marked As String = Nothing
         Ui.Run(Sub()
                    Press(s.tool, "Button29")
                    Press(s.tool, "Button32")
                    rows = BatchRows(s.tool)
-                   rest = batch.Cell(batch.Rows - 1, 2).Text & " " & batch.Cell(batch.Rows - 1, 2).BackColor.Name
                    Ui.ClickCell(batch, HostRow(s.tool, s.ips(1)), 2)
                    marked = grid.Cell(HostRow(s.tool, s.ips(1)), 2).BackColor.Name
                End Sub)
-        Dim r0 = HostRow(s.tool, s.ips(0)), r1 = HostRow(s.tool, s.ips(1))
+        Dim r0 = HostRow(s.tool, s.ips(0)), r1 = HostRow(s.tool, s.ips(1)), hosts = grid.Rows - 1
         Session.Close(s.main)
         Assert.Equal("1|8101|34D012002028|127.0.0.1", rows(r0 - 1))
         Assert.Equal("1|8102|34D012002029|127.0.0.2", rows(r1 - 1))
-        Assert.Equal("8201 MistyRose", rest)
+        Assert.Equal(hosts, rows.Count)
         Assert.Equal("LightSkyBlue", marked)
     End Sub
 
@@ -516,18 +515,18 @@ Public Class TestPageTests
 
     <Fact>
     Public Sub BatchConfigureWritesTheCloudRoomAndAddressToTheMatchedHosts()
-        Dim s = StartBatch(42, "8101", "8102", "8201")
+        ' Two hosts, three rooms in the cloud: 8101 has no host.
+        Dim s = StartBatch(42, "8102", "8201")
         Ui.Run(Sub()
                    Press(s.tool, "Button29")
                    Press(s.tool, "Button32")
                    Press(s.tool, "Button33")
-                   WaitUi(Function() Ui.Messages.Count > 2)
+                   WaitUi(Function() Ui.Messages.Count > 1)
                End Sub)
         Dim messages = Ui.Messages.ToList()
         Session.Close(s.main)
-        Assert.Equal({"设置成功！", "设置成功！", "设置成功！"}, messages)
-        Assert.Equal({"7F000001", "38313031"}, {HostValue(s.files(0), "r.0000"), HostValue(s.files(0), "r.0100")})
-        Assert.Equal({"7F000002", "38313032"}, {HostValue(s.files(1), "r.0000"), HostValue(s.files(1), "r.0100")})
-        Assert.Equal({"7F000003", "38323031"}, {HostValue(s.files(2), "r.0000"), HostValue(s.files(2), "r.0100")})
+        Assert.Equal({"设置成功！", "设置成功！"}, messages)
+        Assert.Equal({"7F000002", "38313032"}, {HostValue(s.files(0), "r.0000"), HostValue(s.files(0), "r.0100")})
+        Assert.Equal({"7F000003", "38323031"}, {HostValue(s.files(1), "r.0000"), HostValue(s.files(1), "r.0100")})
     End Sub
 End Class
