@@ -14,6 +14,10 @@ Public Module Session
                    Ui.Click(f, "BtnLogin")
                    main = Application.OpenForms.OfType(Of FrmMain).Except(before).FirstOrDefault()
                    f.Dispose()
+                   ' A window's model-sync loop runs on a pool thread until the process ends; the tests open
+                   ' many windows in one process, so each loop ends with its window. Mono adds a pool thread
+                   ' only every half second, so loops left running would hold up the FTP and socket callbacks.
+                   If main IsNot Nothing Then AddHandler main.FormClosed, Sub(o, e) DirectCast(Ui.Member(o, "_pelretiaSync"), pelretiaFtpServer).IsRuning = False
                End Sub)
         Return main
     End Function

@@ -101,8 +101,8 @@ Public Module Ui
     Private ReadOnly Property Host As Control
         Get
             If _host Is Nothing Then
-                ' Each FrmMain a test opens keeps its model-sync loop on a pool thread (the program has one
-                ' window per process); enough pool threads keep the FTP and socket callbacks from waiting.
+                ' The tool's receive loops hold pool threads (Session.Login ends each window's model-sync
+                ' loop); enough pool threads keep the FTP and socket callbacks from waiting.
                 ThreadPool.SetMinThreads(100, 100)
                 Dim ready As New ManualResetEvent(False)
                 Dim th As New Thread(Sub()
