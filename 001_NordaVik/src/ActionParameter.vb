@@ -380,7 +380,7 @@ Public Class ActionParameter
                     Dim rowCount = Grid1.Rows - 1
                     Dim index As Integer
                     ' Walks from the bottom so deleting a row does not shift rows not yet visited.
-                    For i = 0 To rowCount
+                    For i = 0 To rowCount - 1
                         index = rowCount - i
                         strTemp = Grid1.Cell(index, 1).Text
                         Console.WriteLine(strTemp)
@@ -457,7 +457,7 @@ Public Class ActionParameter
                 windspeed.Add("3 风速高速")
                 windspeed.Add("2 风速中速")
                 windspeed.Add("1 风速低速")
-                Grid1.Row(Grid1.Rows - 1).Delete()
+                If Grid1.Rows > ComboBox1.Items.Count Then Grid1.Row(Grid1.Rows - 1).Delete()
                 strtemp = Grid1.Cell(1, 1).Text
                 If strtemp.Equals("开关机功能") Then
                     Table_Grid1.Row(3).Visible = False
@@ -474,7 +474,7 @@ Public Class ActionParameter
                 For i = 16 To 32
                     temperature.Add(i)
                 Next
-                Grid1.Row(Grid1.Rows - 1).Delete()
+                If Grid1.Rows > ComboBox1.Items.Count Then Grid1.Row(Grid1.Rows - 1).Delete()
                 strtemp = Grid1.Cell(1, 1).Text
                 If strtemp.Equals("开关机功能") Then
                     Table_Grid1.Row(3).Visible = False
@@ -649,8 +649,8 @@ Public Class ActionParameter
     End Sub
     Public CmdGridoldrow As Integer = 0
     Private Sub CmdGrid_Click(ByVal Sender As Object, ByVal e As System.EventArgs) Handles CmdGrid.Click
-        If (CmdGrid.ActiveCell.Row > 0) AndAlso (CmdGridoldrow < CmdGrid.ActiveCell.Row) Then
-            CmdGrid.Range(CmdGridoldrow, 0, CmdGridoldrow, 2).BackColor = Color.White
+        If (CmdGrid.ActiveCell.Row > 0) AndAlso (CmdGridoldrow <> CmdGrid.ActiveCell.Row) Then
+            If CmdGridoldrow < CmdGrid.Rows Then CmdGrid.Range(CmdGridoldrow, 0, CmdGridoldrow, 2).BackColor = Color.White
             CmdGrid.Range(CmdGrid.ActiveCell.Row, 0, CmdGrid.ActiveCell.Row, 2).BackColor = Color.LightBlue
             CmdGridoldrow = CmdGrid.ActiveCell.Row
         End If
@@ -683,7 +683,7 @@ Public Class ActionParameter
 
         If (e.Col = 2) Then
             Try
-                Dim LgPen As Pen = New Pen(Color.CornflowerBlue, 1)
+                Using LgPen As Pen = New Pen(Color.CornflowerBlue, 1)
                 LgPen.DashStyle = Drawing2D.DashStyle.Solid
                 ' The 17-pixel strip at Right-18 must match the rectangle Table_Grid1_Click tests.
                 Dim ComboList As Rectangle = New Rectangle(e.Bounds.Right - 15, e.Bounds.Top + (e.Bounds.Height - 9) / 2, 8, 8)
@@ -696,12 +696,14 @@ Public Class ActionParameter
                 e.Graphics.DrawLine(Pens.Gray, ComboList.Left, ComboList.Top + 3, ComboList.Left + 4, ComboList.Bottom - 1)
                 e.Graphics.DrawLine(Pens.Gray, ComboList.Left + 4, ComboList.Bottom - 1, ComboList.Right, ComboList.Top + 3)
 
-                Dim sbBrush = New SolidBrush(Table_Grid1.Cell(e.Row, e.Col).ForeColor)
+                Using sbBrush = New SolidBrush(Table_Grid1.Cell(e.Row, e.Col).ForeColor)
                 sbBrush.Color = Color.Black
                 With Table_Grid1.Cell(e.Row, e.Col)
                     Dim myFont = .Font
                     e.Graphics.DrawString(.Text, myFont, sbBrush, e.Bounds.Left, e.Bounds.Top + ((e.Bounds.Height - e.Graphics.MeasureString(.Text, .Font).Height) / 2) + 1)
                 End With
+                End Using
+                End Using
 
             Catch ex As Exception
             End Try
@@ -807,7 +809,7 @@ Public Class ActionParameter
                                     Dim dataList As New List(Of String)
                                     isok = False
                                     ' CDbl throws if the value is not numeric.
-                                    If paramS.Name.Equals("无") And CDbl(arrvalue(2 + index)) = 0 Then
+                                    If paramS.Name.Equals("无") AndAlso CDbl(arrvalue(2 + index)) = 0 Then
                                         Continue For
                                     ElseIf paramS.DataType.Equals("List") Then
                                         Dim arr = paramS.DataRange.Split(",")
@@ -841,17 +843,20 @@ Public Class ActionParameter
                                         End If
                                     End If
                                 Next
-                                Return True
+                                isok = True
+                                Exit For
                             Else
                                 Return False
                             End If
                         End If
                     Next
-                    Return False
+                    If Not isok Then Return False
+                    Exit For
                 End If
             Next
+            If Not isok Then Return False
         Next
-        Return False
+        Return True
     End Function
 
     ''' <summary>

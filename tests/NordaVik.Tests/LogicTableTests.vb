@@ -188,6 +188,9 @@ Public Class LogicTableTests
             Dim row = Table(main).Dic_ActionConfiguration(0).G_DicRow
             Assert.Equal({"1,1,1152921504606846977", "2,1,0,2,", "√"}, {g.Cell(7, 6).Text, g.Cell(7, 7).Text, g.Cell(7, 8).Text})
             Assert.Equal({"1,1,1152921504606846977", "0,2,1,开关,0*秒*1 开"}, {row(6), row(8)})
+            ' A command of several lines is checked line by line: a bad unit on the second line refuses it.
+            Assert.True(ActionParameter.CheckDataIsOk("RELAY", row(8) & vbLf & row(8), Table(main).BasicClasses))
+            Assert.False(ActionParameter.CheckDataIsOk("RELAY", row(8) & vbLf & "0,9,1,开关,0*秒*1 开", Table(main).BasicClasses))
             Assert.Equal({"按键1", "勿扰服务"}, Column(g, 7, 5))
             Assert.StartsWith("后门" & vbLf, g.Cell(5, 1).Text)
             Assert.Equal("门口,,,,,", Table(main).Dic_Devicemodel("LogicRCU").Nodes.Single(Function(n) n.Name = "Virtual_Card").Nodes(0).Description)
