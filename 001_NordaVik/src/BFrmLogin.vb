@@ -42,8 +42,8 @@ Public Class BFrmLogin
         _isLogging = True
         BtnLogin.BackgroundImage = My.Resources._6
 
-        Dim userAccount As String = TxtUserName.Text
-        Dim userPassword As String = TxtPwd.Text
+        Dim userAccount As String = If(TxtUserName.Text.Trim.Equals("请输入账号"), String.Empty, TxtUserName.Text)
+        Dim userPassword As String = If(TxtPwd.Text.Trim.Equals("请输入密码"), String.Empty, TxtPwd.Text)
 
         Try
             CheckUserAccount(userAccount)
