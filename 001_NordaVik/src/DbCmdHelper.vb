@@ -124,11 +124,11 @@ Public Class SqliteDataParam
                 builder.Append(String.Format(" {0}", DataType))
         End Select
 
-        If IsAutoIncrement Then builder.Append(" AUTOINCREMENT")
-
         builder.Append(IIf(IsNull, " Default Null", " Not Null"))
 
         If IsPrimaryKey Then builder.Append(" PRIMARY KEY")
+
+        If IsAutoIncrement Then builder.Append(" AUTOINCREMENT")
 
         Return builder.ToString()
     End Function
