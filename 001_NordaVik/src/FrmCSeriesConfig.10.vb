@@ -157,6 +157,7 @@ Partial Public Class FrmCSeriesConfig
                                 End If
                             End If
                         End If
+                        tftpSocket.Close()
                     End If
                 Next
             Else
