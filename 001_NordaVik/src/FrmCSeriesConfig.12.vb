@@ -27,9 +27,9 @@ Partial Public Class FrmCSeriesConfig
             Dim checkedCount2 = GetLocalTableCheckCount()
 
 
-            ' Both tables must each have more than one checked row, and the counts must be
-            ' equal. A single checked row in each falls through to the message.
-            If checkedCount1 > 1 AndAlso CInt(checkedCount2) > 1 AndAlso checkedCount1 = CInt(checkedCount2) Then
+            ' Both tables must each have at least one checked row, and the counts must be
+            ' equal.
+            If checkedCount1 >= 1 AndAlso CInt(checkedCount2) >= 1 AndAlso checkedCount1 = CInt(checkedCount2) Then
 
                 '开始做配置任务
 

@@ -529,4 +529,19 @@ Public Class TestPageTests
         Assert.Equal({"7F000002", "38313032"}, {HostValue(s.files(0), "r.0000"), HostValue(s.files(0), "r.0100")})
         Assert.Equal({"7F000003", "38323031"}, {HostValue(s.files(1), "r.0000"), HostValue(s.files(1), "r.0100")})
     End Sub
+
+    <Fact>
+    Public Sub BatchConfigureWritesASingleTickedHost()
+        Dim s = StartBatch(44, "8101")
+        Ui.Run(Sub()
+                   Press(s.tool, "Button29")
+                   Press(s.tool, "Button32")
+                   Press(s.tool, "Button33")
+                   WaitUi(Function() Ui.Messages.Count > 0)
+               End Sub)
+        Dim messages = Ui.Messages.ToList()
+        Session.Close(s.main)
+        Assert.Equal({"设置成功！"}, messages)
+        Assert.Equal({"7F000001", "38313031"}, {HostValue(s.files(0), "r.0000"), HostValue(s.files(0), "r.0100")})
+    End Sub
 End Class
