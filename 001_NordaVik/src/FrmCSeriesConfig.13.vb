@@ -159,12 +159,13 @@ Partial Class FrmCSeriesConfig
     Public Sub ToolStripButton6_Click(sender As Object, e As EventArgs) Handles ToolStripButton6.Click
         ' The button caption is the running state: "启动" means idle and "停止" means searching.
         If ToolStripButton6.Text = "启动" Then
-            ' CInt throws on empty or non-numeric text. The third and fourth boxes allow 0 to 255,
+            ' Empty or non-numeric text shows the range message. The third and fourth boxes allow 0 to 255,
             ' and the first two allow 1 to 255.
-            If CInt(ToolStripTextBox3.Text) > 255 OrElse CInt(ToolStripTextBox4.Text) > 255 Then
+            Dim v1, v2, v3, v4 As Integer
+            If Not Integer.TryParse(ToolStripTextBox3.Text, v3) OrElse Not Integer.TryParse(ToolStripTextBox4.Text, v4) OrElse v3 > 255 OrElse v4 > 255 Then
                 MsgBox("请输入正确的IP网关范围 最小为0,最大为255")
             Else
-                If CInt(ToolStripTextBox1.Text) > 255 OrElse CInt(ToolStripTextBox2.Text) > 255 OrElse CInt(ToolStripTextBox1.Text) = 0 OrElse CInt(ToolStripTextBox2.Text) = 0 Then
+                If Not Integer.TryParse(ToolStripTextBox1.Text, v1) OrElse Not Integer.TryParse(ToolStripTextBox2.Text, v2) OrElse v1 > 255 OrElse v2 > 255 OrElse v1 = 0 OrElse v2 = 0 Then
                     MsgBox("请输入正确的IP地址范围 最小为1,最大为255")
                 Else
                     ' The connection is opened and the list and flags reset before polling state 2
@@ -223,6 +224,10 @@ Partial Class FrmCSeriesConfig
         ' 64 bytes is exactly 16 blocks of 4, one for each address after 0x5C. Text must encode to
         ' at most 64 UTF-8 bytes to fit.
         Dim buffer(63) As Byte
+        If contentBytes.Length > buffer.Length Then
+            MsgBox("请输入正确的内容")
+            Return
+        End If
         Array.Copy(contentBytes, buffer, contentBytes.Length)
         Dim offset As Integer = 0
         Dim block As Byte()

@@ -368,7 +368,7 @@ Public Class HostSetupTests
             Ui.Run(Sub() Press(tool, b))
             messages.AddRange(Ui.Messages)
         Next
-        For Each range In {({"1", "0"}, "0"), ({"1", "1"}, "256")}
+        For Each range In {({"1", "0"}, "0"), ({"1", "1"}, "256"), ({"", "1"}, "0")}
             Ui.Run(Sub()
                        For Each t In {("ToolStripTextBox1", range.Item1(0)), ("ToolStripTextBox2", range.Item1(1)), ("ToolStripTextBox3", "0"), ("ToolStripTextBox4", range.Item2)}
                            DirectCast(Ui.Member(tool, t.Item1), ToolStripTextBox).Text = t.Item2
@@ -378,6 +378,6 @@ Public Class HostSetupTests
             messages.AddRange(Ui.Messages)
         Next
         Session.Close(main)
-        Assert.Equal({"请选择要配置的主机！", "请选择要升级的文件！", "请选择要升级的文件！", "请输入正确的IP地址范围 最小为1,最大为255", "请输入正确的IP网关范围 最小为0,最大为255"}, messages)
+        Assert.Equal({"请选择要配置的主机！", "请选择要升级的文件！", "请选择要升级的文件！", "请输入正确的IP地址范围 最小为1,最大为255", "请输入正确的IP网关范围 最小为0,最大为255", "请输入正确的IP地址范围 最小为1,最大为255"}, messages)
     End Sub
 End Class
