@@ -43,7 +43,7 @@ Partial Public Class FrmCSeriesConfig
 
     Private Sub ReceivingDataProcessing(recvBuffer() As Byte, recvLength As Integer, ep As IPEndPoint)
         '接收数据处理
-        Console.WriteLine($"{Now.ToString("yyyy-MM-dd HH:mm:ss.fff")}:网络接收数据：（{recvBuffer.Length}）{ByteToString(recvBuffer)}")
+        Console.WriteLine($"{Now.ToString("yyyy-MM-dd HH:mm:ss.fff")}:网络接收数据：（{recvLength}）{ByteToString(recvBuffer.Take(recvLength).ToArray())}")
 
         Dim index As Integer = 0
 
@@ -155,7 +155,7 @@ Partial Public Class FrmCSeriesConfig
             Case &HD9
                 D9CmdSetConfigData(dataBuff)
             Case Else
-                MsgBox($"{LanguageData.StringList(173)}!")
+                BeginInvoke(New MethodInvoker(Sub() MsgBox($"{LanguageData.StringList(173)}!")))
 
         End Select
 
@@ -490,7 +490,7 @@ Partial Public Class FrmCSeriesConfig
                 Return 0
             Else
                 If CDbl(configData(2)) < 255 Then
-                    Return CInt(CDbl(configData(0)) + CDbl(configData(1)) * 255)
+                    Return CInt(CDbl(configData(0)) + CDbl(configData(1)) * 256)
                 Else
                     Return 0
                 End If
