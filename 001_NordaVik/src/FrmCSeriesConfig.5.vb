@@ -18,6 +18,10 @@ Partial Public Class FrmCSeriesConfig
     ''' 查询主机状态
     ''' </summary>
     Private Sub DealCmdQueryDeviceState(ByVal dataBuff As Byte(), ByVal ep As IPEndPoint)
+        If Me.InvokeRequired Then
+            Me.Invoke(New MethodInvoker(Sub() DealCmdQueryDeviceState(dataBuff, ep)))
+            Exit Sub
+        End If
         RefreshQueryDveStateIPAndAddr(ep)
         Dim devCount As Int16 = dataBuff(15)
         RefreshQueryDveState(devCount)
@@ -332,9 +336,9 @@ Partial Public Class FrmCSeriesConfig
             projectNameInfos(3) = dataBuff(47)
         End If
 
-        Dim proBumber As Integer = configVerInfos(3) * &H100 + configVerInfos(2) * &H100 + configVerInfos(1) * &H100 + configVerInfos(0)
+        Dim proBumber As Integer = BitConverter.ToInt32(configVerInfos, 0)
         Dim configVers As String = $"{proBumberInfos(0)}.{proBumberInfos(1)}.{proBumberInfos(2)}.{proBumberInfos(3)}"
-        Dim romNumber As Integer = romNumberInfos(3) * &H100 + romNumberInfos(2) * &H100 + romNumberInfos(1) * &H100 + romNumberInfos(0)
+        Dim romNumber As Integer = BitConverter.ToInt32(romNumberInfos, 0)
         Dim roomTypes As String = Encoding.UTF8.GetString(projectNameInfos)
         roomTypes = roomTypes.Replace(vbNullChar, "")
         RefreshSearchConfigInfo(proBumber, configVers, romNumber, roomTypes)
@@ -362,7 +366,7 @@ Partial Public Class FrmCSeriesConfig
         Array.Copy(dataBuff, 20, tempBuff, 0, 4)
         Dim groupID As Integer = tempBuff(0) + tempBuff(1) * 256 ^ 1
 
-        For lenNum = 32 To dataBuff.Length - 3 Step 8
+        For lenNum = 32 To dataBuff.Length - 8 Step 8
             For sub_lenNum = 4 To 7
                 projectNameInfoList.Add(dataBuff(lenNum + sub_lenNum))
             Next
@@ -390,7 +394,7 @@ Partial Public Class FrmCSeriesConfig
             '工程编号;;;F1低;F1高;房间锁状态;;;;F2低;F2高房间状态
             '房间季节;;;F3低;F3高 NU备注备注ID;;;F4低;F4高
             '房间NU备注
-            If ReadDI_Data.Length > 100 Then
+            If ReadDI_Data.Length > 107 Then
                 Dim readProjectNumAddr As Byte() = {ReadDI_Data(0), ReadDI_Data(1), ReadDI_Data(2), ReadDI_Data(3)}
                 Dim readProjectNum = $"{BitConverter.ToUInt32(readProjectNumAddr, 0)}"
 
