@@ -20,7 +20,7 @@ Partial Public Class FrmCSeriesConfig
     Private Sub DealCmdConfigIssued(dataBuff As Byte())
         If dataBuff(15) = 1 Then
             RefreshSearchTipInfo(String.Format("{0}！", LanguageData.StringList(184)), 0)
-        ElseIf dataBuff(16) = 2 Then
+        ElseIf dataBuff(15) = 2 Then
             RefreshSearchTipInfo(String.Format("{0}！", LanguageData.StringList(185)), 0)
         End If
     End Sub
