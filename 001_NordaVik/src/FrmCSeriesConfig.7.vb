@@ -241,7 +241,7 @@ Partial Public Class FrmCSeriesConfig
     End Sub
 
     Private Sub ComboBox12_DropDown(sender As Object, e As EventArgs) Handles ComboBox12.DropDown
-        If ComboBox11.Text Is Nothing Then
+        If String.IsNullOrEmpty(ComboBox11.Text) Then
             MsgBox(String.Format("{0}！", LanguageData.StringList(187)))
             Exit Sub
         End If
@@ -334,7 +334,7 @@ Partial Public Class FrmCSeriesConfig
 
     ''  自动测试界面设置 工程号
     Private Sub SetProjectInfo()
-        TextBox30.Text = GrdRCUHost.Cell(GrdRCUHost.ActiveCell.Row, 9).Text                  ' 工程号
+        TextBox30.Text = GrdRCUHost.Cell(GrdRCUHost.ActiveCell.Row, 3).Text                  ' 工程号
     End Sub
 
     '  Date:   2022 08 18 
