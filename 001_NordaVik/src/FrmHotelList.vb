@@ -253,9 +253,9 @@ Public Class FrmHotelList
 
 
     Private Sub TreeView1_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick
-        ' Only the part before the first "-" is compared, so a group name that contains "-" never
-        ' matches.
-        Dim currentData() As String = e.Node.Text.Split("-")
+        ' For group nodes, the trailing "-(count)" is removed before comparing the group name.
+        Dim nodeText As String = e.Node.Text
+        Dim currentData() As String = {If(e.Node.Parent IsNot Nothing AndAlso nodeText.LastIndexOf("-(") >= 0, nodeText.Substring(0, nodeText.LastIndexOf("-(")), nodeText)}
         Grid5.NewFile()
         Call InitHotelTable()
 
