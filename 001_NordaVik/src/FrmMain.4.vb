@@ -11,6 +11,7 @@ Partial Public Class FrmMain
             ' publish falls to the Else branch and shows the select-node message instead of
             ' starting another release.
             Releaseflag = Not Releaseflag   '' 防止在短时间内同时发布
+            Try
             Dim Release_dateTime As DateTime = Now
             Dim Release_CfgVerPath As String
             Dim Release_CfgVerFileName As String
@@ -49,7 +50,9 @@ Partial Public Class FrmMain
             If projectCompile(Release_CfgVerFullName, False, True, old_cfg_masApp_data) Then
                 ReleaseConfigXmlToDB(Release_CfgVerPath, Release_CfgVerFileName, Release_RoomTypeCfgVerOld, Release_RoomTypeCfgVerNew, old_cfg_masApp_data)
             End If
-            Releaseflag = Not Releaseflag
+            Finally
+                Releaseflag = Not Releaseflag
+            End Try
         Else
             MsgBox("请选择发布节点")
         End If
@@ -298,7 +301,7 @@ Partial Public Class FrmMain
             End If
         Else
             ' Returns without running the rule check or compile.
-            Return True
+            Return False
         End If
 
     End Function
