@@ -77,7 +77,8 @@ Partial Public Class FrmMain
                                         Return
                                     End If
                                 Else
-
+                                    ToolStripButton12_Click(Nothing, Nothing)
+                                    If Not FileExist(g_Xml_FullName) Then Return
                                 End If
                             Case MsgBoxResult.No
                             Case MsgBoxResult.Cancel
@@ -120,6 +121,8 @@ Partial Public Class FrmMain
             UpdateWindowTitle()
             Me.Cursor = Cursors.Default '把鼠标光标设置成默认的形状
         Catch ex As Exception
+            MsgBox(String.Format("打开文件失败：{0}", ex.Message))
+        Finally
             Me.Cursor = Cursors.Default '把鼠标光标设置成默认的形状
         End Try
     End Sub
@@ -156,6 +159,7 @@ Partial Public Class FrmMain
         ' starting another one.
         If Releaseflag = True And Not IsNothing(TvwMain.SelectedNode) Then
             Releaseflag = False
+            Try
             Dim Dt As Date = Now
             Dim version As String = Format(Dt, "yyMMddHHmmss")
 
@@ -177,7 +181,6 @@ Partial Public Class FrmMain
 
 
             Dim Rtn As New List(Of Dictionary(Of String, String))
-            Try
                 ' The compile writes the file to the target path and fills Rtn. Only a successful
                 ' compile goes on to the database release.
                 If Not TableInteractionprojectCompile(TargetFullFilename, False, True, Rtn) Then

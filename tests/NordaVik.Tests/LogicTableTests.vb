@@ -217,6 +217,11 @@ Public Class LogicTableTests
             Ui.Run(Sub() Ui.Click(main, "ToolStripButton19"), Function(f) PickFile(f, Path.Combine(_dir, "room.xls")))
             ' A new table, then "打开" the saved file over it, answering "No" to saving the new one.
             Ui.Run(Sub() Ui.Click(main, "T_OpenfileXML"), Function(f) PickFile(f, ModelDir & "RCUModel/LogicRCU.xml"), DialogResult.No)
+            ' Edits on a table never saved: "Yes" saves them through Save As before the file opens.
+            Dim copy = Path.Combine(_dir, "copy.pelretia")
+            Ui.Run(Sub() Choose(g, 7, 8, Chr(-24116)))
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton10"), Function(f) PickFile(f, If(TypeOf Ui.Member(f, "owner") Is SaveFileDialog, copy, file)), DialogResult.Yes)
+            Assert.True(IO.File.Exists(copy))
             Ui.Run(Sub() Ui.Click(main, "ToolStripButton10"), Function(f) PickFile(f, file), DialogResult.No)
             Dim reopened = {g.Cell(7, 8).Text, g.Cell(8, 1).Text, g.Cell(8, 5).Text}
             Ui.Run(Sub() Ui.Click(main, "ToolStripButton7"))
