@@ -50,8 +50,8 @@ Public Class FrmSerialportSetting
             FCsConfig.SerialPort.Close()
             Call CloseSerialPort()
         Else
-            Call ConfigSerialPort(portName, portBaud)
             Try
+                Call ConfigSerialPort(portName, portBaud)
                 FCsConfig.SerialPort.Open()
                 _isSerialPort = True
                 Call OpenSerialPort()
