@@ -259,6 +259,7 @@ Public Class FrmTest_C12
         Dim frmTemp As New FrmTest_C12_Dimming(FCsConfig, "C12调光")
 
         frmTemp.ShowDialog()
+        frmTemp.Dispose()
     End Sub
 
 End Class
