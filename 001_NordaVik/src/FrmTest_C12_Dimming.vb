@@ -154,9 +154,10 @@ Public Class FrmTest_C12_Dimming
                 Command = &H32
                 ProtocolV = &H0
                 Dim _C8deviceid As Integer = ProtocolV
-                ' If parsing fails, TryParse sets the value to 0. Addresses above 255 make the
-                ' Byte conversion below throw an OverflowException.
+                ' If parsing fails, TryParse sets the value to 0. Addresses above 255 do not fit
+                ' in one byte, so no packet is sent for them.
                 Integer.TryParse(C8_TextBox1.Text, _C8deviceid)
+                If _C8deviceid > Byte.MaxValue Then Exit Sub
                 ProtocolV = CType(_C8deviceid, Byte)
 
                 DeviceSN = CType(Index, Byte)
