@@ -249,8 +249,9 @@ Public Class FrmTest_C8
     End Sub
 
     Private Sub BtnDimming_Click(sender As Object, e As EventArgs) Handles BtnDimming.Click
-        Dim frmDm As New FrmTest_C12_Dimming(FCsConfig, "C8调光")
-        frmDm.ShowDialog()
+        Using frmDm As New FrmTest_C12_Dimming(FCsConfig, "C8调光")
+            frmDm.ShowDialog()
+        End Using
     End Sub
 
     Public Sub ShowForm1(parentControl As Control, ftext As String) Implements IFrmTest.ShowForm1
