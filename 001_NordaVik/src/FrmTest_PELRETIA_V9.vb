@@ -291,6 +291,7 @@ Public Class FrmTest_PELRETIA_V9
     Private Sub BtnDimming_Click(sender As Object, e As EventArgs) Handles BtnDimming.Click
         Dim testForm As New FrmTest_C12_Dimming(FCsConfig, "V9调光")
         testForm.ShowDialog()
+        testForm.Dispose()
     End Sub
 
     Public Sub ShowForm1(parentControl As Control, ftext As String) Implements IFrmTest.ShowForm1
