@@ -22,6 +22,7 @@ End Class
 ''' </summary>
 Public Class MoveUpCommand : Inherits GridCommand
     Private _model As DeviceEventModel
+    Private _moved As Boolean
     Private _selectFirstRow As Integer
     Private _selectLastRow As Integer
     Private _selectFirstCol As Integer
@@ -63,6 +64,7 @@ Public Class MoveUpCommand : Inherits GridCommand
         X_RowIndex = node.RowListIndex
         Dim PrevNode As RowNode = node.PrevNode
         ' With no sibling above, nothing moves and the selection is kept.
+        _moved = PrevNode IsNot Nothing
         If PrevNode Is Nothing Then
             Return
         End If
@@ -105,6 +107,7 @@ Public Class MoveUpCommand : Inherits GridCommand
     ''' down by that sibling's height.
     ''' </summary>
     Public Overrides Sub Undo()
+        If Not _moved Then Return
 
         Dim rowidx As Integer = _selectFirstRow
         Dim SelectContextRows As Integer = _selectLastRow - _selectFirstRow + 1
@@ -164,6 +167,7 @@ End Class
 ''' </summary>
 Public Class MoveDownCommand : Inherits GridCommand
     Private _model As DeviceEventModel
+    Private _moved As Boolean
     Private _selectFirstRow As Integer
     Private _selectLastRow As Integer
     Private _selectFirstCol As Integer
@@ -182,6 +186,7 @@ Public Class MoveDownCommand : Inherits GridCommand
     ''' Same steps as MoveUpCommand.Redo.
     ''' </summary>
     Public Overrides Sub Undo()
+        If Not _moved Then Return
         Dim rowidx As Integer = _selectFirstRow
         Dim SelectContextRows As Integer = _selectLastRow - _selectFirstRow + 1
 
@@ -269,6 +274,7 @@ Public Class MoveDownCommand : Inherits GridCommand
             CoutSelectNode += 1
             NextNode = NextNode.NextNode
         End While
+        _moved = NextNode IsNot Nothing
         If NextNode Is Nothing Then
             Return
         End If
