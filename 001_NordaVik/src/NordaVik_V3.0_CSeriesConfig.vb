@@ -250,7 +250,7 @@ Partial Public Class FrmCSeriesConfig
                         If isUnbindSuccess Then
                             AppendMatchTipText(String.Format("项目编码：[{0}], 房号：[{1}], MAC地址解绑成功！", _projectNumber, roomNumber), Color.Green)
                         Else
-                            AppendMatchTipText(String.Format("项目编码：[{0}], 房号：[{1}], MAC地址解绑失败！", _projectNumber, roomNumber), Color.Green)
+                            AppendMatchTipText(String.Format("项目编码：[{0}], 房号：[{1}], MAC地址解绑失败！", _projectNumber, roomNumber), Color.Red)
                         End If
 
                         _isMACUnbundle = False
