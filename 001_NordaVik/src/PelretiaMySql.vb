@@ -25,11 +25,12 @@ Public Class PelretiaMySql
 		Try
 			Dim mySqlcmd As New MySqlCommand(strInsert, _mySqlConn)
 			mySqlcmd.ExecuteNonQuery()
-			_mySqlConn.Close()
-			_mySqlConn.Dispose()
 		Catch e As Exception
 			Console.WriteLine(String.Format("MySql Error:{0}", e.Message))
 			Return False
+		Finally
+			_mySqlConn.Close()
+			_mySqlConn.Dispose()
 		End Try
 		Return True
 	End Function
@@ -38,10 +39,11 @@ Public Class PelretiaMySql
 		Try
 			Dim mySqlcmd As New MySqlCommand(strUpdate, _mySqlConn)
 			_RowsNumber = mySqlcmd.ExecuteNonQuery()
-			_mySqlConn.Close()
-			_mySqlConn.Dispose()
 		Catch e As Exception
 			Console.WriteLine(String.Format("MySql Error:{0}", e.Message))
+		Finally
+			_mySqlConn.Close()
+			_mySqlConn.Dispose()
 		End Try
 		Return _RowsNumber
 	End Function
