@@ -64,7 +64,7 @@ Public Class PollingHostThread
             _RemoteIP = Net.IPAddress.Parse(g_Grid.Cell(i, 8).Text)
             _RemotePort = g_Grid.Cell(i, 19).Text
             TimeSynchronization()
-            DicOnlineIP.Add(remoteip, DateAndTime.Now)
+            DicOnlineIP(remoteip) = DateAndTime.Now
             Setg_GridTextStyleMethod(i, $"检测是否在线中", Color.Blue)
             Thread.Sleep(1000)
             If DicOnlineIP.ContainsKey(remoteip) Then
@@ -76,7 +76,7 @@ Public Class PollingHostThread
         DicOnlineIP.Clear()
         If IsNothing(g_Grid) OrElse g_Grid.Rows = 0 Then Exit Sub
         Dim localips As List(Of Net.IPAddress) = GetLocalIp()
-        If localips.Count > 1 Then Exit Sub
+        If localips.Count <> 1 Then Exit Sub
         g_fcsconfig._searchHosts = True
         Dim l = localips.Item(0).ToString.Split(".")
         Dim ipPrefix As String = $"{l(0)}.{l(1)}."
