@@ -36,7 +36,7 @@ Public Class PowerSupply
     ''' </summary>
     Private Sub PowerSupplyForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Condition groups are read as JSON from the parent model's DevDescription.
-        InitIfGrid(UniqueDevice.Desc.DevDescription)
+        InitIfGrid(UniqueDevice.Desc.DevDescription, False)
         InitPortTable(NoCardNode)
     End Sub
     '解析必要信息
