@@ -95,7 +95,7 @@ Public Class ReleaseControl_frn
         ' Cleared on every attempt so that a retry after a rejected click does not Add the same
         ' key twice.
         FromDic.Clear()
-        If IsNothing(Firmwarefilename) OrElse Firmwarefilename.Count = 0 Then
+        If (IsNothing(Firmwarefilename) OrElse Firmwarefilename.Count = 0) AndAlso (IsNothing(Firmwarefilenamev4) OrElse Firmwarefilenamev4.Count = 0) Then
             MsgBox("未选择固件")
             Return
         End If
