@@ -247,8 +247,9 @@ Public Class RowNodeCompile
     ''' must be unique across objects, events and scene models, since all go into _modelGroups and
     ''' Dictionary.Add throws on a repeat.
     ''' </summary>
-    Public Sub FillActionGroups()
+    Public Sub FillActionGroups(Optional rethrow As Boolean = False)
         _objectLst.Clear()
+        _modelNode = Nothing
 
         _actionGroups.Clear()
         _modelGroups.Clear()
@@ -395,8 +396,9 @@ Public Class RowNodeCompile
 
         Catch ex As Exception
             ' A failure such as a duplicate alias ends the scan here. msg names the row being
-            ' scanned, and the method returns normally with the maps filled up to that row.
+            ' scanned; when compiling, the error is raised again after the message is shown.
             MsgBox(ex.Message & vbCrLf & vbCrLf & msg)
+            If rethrow Then Throw
         End Try
     End Sub
 
@@ -415,8 +417,8 @@ Public Class RowNodeCompile
         argEffMsg = ""
 
         ' Rebuilds all alias and where-used maps from the current tree. Errors inside are shown in
-        ' a message box and not rethrown.
-        FillActionGroups()
+        ' a message box and then rethrown.
+        FillActionGroups(True)
         ' Every later section reads attributes from the Model row, so compiling stops here when
         ' none was found.
         If _modelNode Is Nothing Then
@@ -1561,6 +1563,7 @@ Public Class RowNodeCompile
 
                 ' 42 and 43 are 中控管道 and 域控管道 in DeviceTypes. Their IP must be IPv4 to fill 4
                 ' bytes; IPv6 text would add 16 and shift every later field.
+                ip_data = New Byte(3) {}
                 If subNode.DEV_TYPE_DATA.Equals("42") Then
                     Dim ipadd = System.Net.IPAddress.Parse(FindAttributeValueUnderModel(pNode, "设备存在", "中控IP地址"))
                     ip_data = ipadd.GetAddressBytes()
@@ -2164,12 +2167,12 @@ Public Class RowNodeCompile
             lst = New List(Of Byte)
             Dim addBuf As Byte() = New Byte(31) {}
             lst.AddRange(tmpActionData)
-            eventNodeLst.Add(evntNode)
             Dim evntLst = GetCompileDataUnderEventCondition(evntNode)
 
             If evntLst.Count = 0 Then
                 Continue For
             End If
+            eventNodeLst.Add(evntNode)
 
             ' These indexes assume the event's children come as condition group, execution mode
             ' group, actions group. With that order, 2 is the 8-byte condition mask, 3 the single
