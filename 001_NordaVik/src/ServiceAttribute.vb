@@ -122,7 +122,7 @@ Public Class ServiceAttribute
 			Dim ArrStr() As String = itmstr.Split(",")
 			If ArrStr.Length > 0 Then '选择相应设备
 				For tmpi = 0 To Dic_1.Count - 1
-					If CStr(Dic_1(tmpi)).Contains(ArrStr(0)) Then
+					If CStr(Dic_1(tmpi)).StartsWith(ArrStr(0) & ":") Then
 						str1 = Dic_1(tmpi)
 						Table_Grid1.Cell(Table_Grid1.Rows - 1, 4).Text = str1
 						Exit For
@@ -303,7 +303,7 @@ Public Class ServiceAttribute
 					End If
 				Else
 					' Leaving the check-in device resets an action that only check-in allows.
-					If Table_Grid1.Cell(e.Row, 3).Text = "3:置位首次取电" Then
+					If Table_Grid1.Cell(e.Row, 3).Text = "3:置位首次取电" OrElse Table_Grid1.Cell(e.Row, 3).Text = "4:仅取电" Then
 						Table_Grid1.Cell(e.Row, 3).Text = "1 : 打开"
 					End If
 					If Dic_2.Count = 3 Then
