@@ -421,10 +421,11 @@ Public Class SetLoopInformation
     End Sub
 
     Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs) Handles ToolStripButton4.Click
-        Dim bufform As New AddLoopInfo
-        If bufform.ShowDialog() = DialogResult.OK Then
-            AddRowGrid1(bufform.LoopInfodic.ToArray, True)
-        End If
+        Using bufform As New AddLoopInfo
+            If bufform.ShowDialog() = DialogResult.OK Then
+                AddRowGrid1(bufform.LoopInfodic.ToArray, True)
+            End If
+        End Using
     End Sub
 
     Private Sub ToolStripButton7_Click(sender As Object, e As EventArgs) Handles ToolStripButton7.Click
@@ -473,7 +474,7 @@ Public Class SetLoopInformation
 
                         If item.ModalAddress.Equals(Grid1.Cell(i, 3).Text) Then
                             bufMark = False
-                            Name = Grid1.Cell(i, 4).Text
+                            Dim Name As String = Grid1.Cell(i, 4).Text
                             If item.Name.Equals(Name) Then
                                 If item.IsUploadBaoJing Then
 
@@ -504,8 +505,8 @@ Public Class SetLoopInformation
                                 Console.WriteLine(String.Format("{0}——{1}——{2}", i, item.Name, Name))
                                 Grid1.Cell(i, 5).Text = item.ModalAddress
                                 Grid1.Cell(i, 6).Text = item.Name
-                                Grid1.Cell(i, 7).ForeColor = Color.Red
-                                Grid1.Cell(i, 3).ForeColor = Color.Red
+                                Grid1.Cell(i, 6).ForeColor = Color.Red
+                                Grid1.Cell(i, 4).ForeColor = Color.Red
                             End If
                             Exit For
                         End If
@@ -632,12 +633,14 @@ Public Class SetLoopInformation
 		                        ,'{2}'		                      
 		                        ,'{3}')", MySql.Data.MySqlClient.MySqlHelper.EscapeString(If(HotelID, "")), MySql.Data.MySqlClient.MySqlHelper.EscapeString(If(RoomTypeID, "")), MySql.Data.MySqlClient.MySqlHelper.EscapeString(If(ConfigVersion, "")), MySql.Data.MySqlClient.MySqlHelper.EscapeString(If(UploadUser, "")))
         Using sqlconn As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, DbConnString)
-            sqlconn.Open()
             Try
-                sqlconn.ExecuteDataTable(bufinsertSql, True)
+                sqlconn.Open()
+                If sqlconn.ExecuteDataTable(bufinsertSql, True) Is Nothing Then Return bufhaveupdate
             Catch ex As Exception
+                Console.WriteLine(ex.Message)
                 sqlconn.Close()
                 bufhaveupdate = False
+                Return bufhaveupdate
 
             End Try
             sqlconn.Close()
