@@ -20,6 +20,7 @@ Public Class SqlServerDAL
                     For i As Integer = 0 To dt.Columns.Count - 1
                         dic.Add(dt.Columns(i).ColumnName, dr(i).ToString)
                     Next
+                    Exit For
                 Next
             End If
 
