@@ -93,8 +93,8 @@ Public Class CTelrolixFtp
     Public Function FtpDownload(remotePath As String, loadPath As String, Optional existMode As FtpLocalExists = FtpLocalExists.Overwrite) As FtpStatus
         Using client As FtpClient = New FtpClient(_ftpHost, _ftpPort, _ftpUser, _ftpPwd)
             AddHandler client.ValidateCertificate, AddressOf OnValidateCertificate
-            client.EncryptionMode = FtpEncryptionMode.None
-            client.ConnectAsync()
+            client.EncryptionMode = FtpEncryptionMode.Auto
+            client.Connect()
             Dim returnValue As FtpStatus = client.DownloadFile(loadPath, remotePath, existMode)
             client.Disconnect()
             Return returnValue
