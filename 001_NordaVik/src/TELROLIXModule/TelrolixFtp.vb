@@ -122,7 +122,9 @@ Public Class TelrolixFtp
             client.EncryptionMode = FtpEncryptionMode.Auto
             client.AutoConnect()
             Dim uploadStatus = client.UploadFile(loadPath, remotePath, FtpRemoteExists.Overwrite, True)
-            uploadStatus = client.UploadFile(fileload, fileremo, FtpRemoteExists.Overwrite, True)
+            If uploadStatus = FtpStatus.Success Then
+                uploadStatus = client.UploadFile(fileload, fileremo, FtpRemoteExists.Overwrite, True)
+            End If
             client.Disconnect()
             Return uploadStatus
         End Using
@@ -145,7 +147,7 @@ Public Class TelrolixFtp
             client.AutoConnect()
             For Each ftp In FtpDownloadfile
                 returnValue = client.DownloadFile(ftp.Value, ftp.Key, existMode)
-                If flag Then
+                If flag AndAlso returnValue = FtpStatus.Success Then
                     returnValue = client.DownloadFile(ftp.Value.Replace(".xml", ".dat"), ftp.Key.Replace(".xml", ".dat"), existMode)
                 End If
 
