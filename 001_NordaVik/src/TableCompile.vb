@@ -231,9 +231,9 @@ Public Class TableCompile
                 ' The retry count goes into one byte, so it must be 0 to 255.
                 mlist.Add(CInt(FindAttributeValueUnderModel(pNode, "设备存在", "重发次数"))) '重发次数
                 mlist.AddRange(RetryTime) '重发时间
-                ' Only types 42 and 43 set the address. For other types the 4 bytes stay zero or
-                ' keep the address set for an earlier group in this call. The address must be
-                ' IPv4, because an IPv6 one adds 16 bytes.
+                ' Only types 42 and 43 set the address. For other types the 4 bytes stay zero.
+                ' The address must be IPv4, because an IPv6 one adds 16 bytes.
+                IPAddr = New Byte(3) {}
                 If child.DEV_TYPE_DATA.Equals("42") Then
                     Dim Addrstr As System.Net.IPAddress = System.Net.IPAddress.Parse(FindAttributeValueUnderModel(pNode, "设备存在", "中控IP地址"))
                     IPAddr = Addrstr.GetAddressBytes
@@ -429,7 +429,7 @@ Public Class TableCompile
         Else
             For Each Deviceinfo In Children.Nodes
                 SwithcNum += 1
-                Dim DONameBuff() As Byte
+                Dim DONameBuff() As Byte = Nothing
                 If Not String.IsNullOrEmpty(Deviceinfo.Name) Then
                     DONameBuff = AliasEncoding.GetBytes(Deviceinfo.Name)
                 End If
@@ -552,8 +552,7 @@ Public Class TableCompile
         Dim SceneNum() As Byte = Nothing
         For Each item In SwitchConfig
 
-            ' Count - 2 is written as the action count, so entries with two or fewer values are
-            ' skipped.
+            ' Entries with two or fewer values are skipped.
             If item.Value.Count - 2 <= 0 Then
                 Continue For
             End If
@@ -650,7 +649,7 @@ Public Class TableCompile
 
                 SceneGroup.AddRange(GroupNamebuff32)
                 ' The count is cast to one byte, so it must stay below 256.
-                Dim n As UInt16 = CType(item.Value.Count - 2, UInt16) '动作数量
+                Dim n As UInt16 = CType(ActionGroup.Count, UInt16) '动作数量
                 SceneGroup.Add(CType(n, Byte))
                 For Each sigle In ActionGroup
                     SceneGroup.AddRange(sigle)
@@ -858,7 +857,7 @@ Public Class TableCompile
                 Dim z As Integer = 0
                 Select Case strao.Count
                     Case 1
-                        x = strao(1)
+                        x = strao(0)
                     Case 2
                         x = strao(1)
                         y = strao(0)
