@@ -82,8 +82,9 @@ Partial Public Class TableInteraction
                 If Not IsNothing(defkey) Then
                     If defkey.ContainsKey("Dimming".ToUpper) Then
                         Dim defvalues() As String = defkey("Dimming".ToUpper).Split(" ")
-                        If Not IsNothing(defvalues) And Not String.IsNullOrEmpty(defvalues(0)) And str_values.Length > 2 Then
-                            Integer.TryParse(defvalues(0), str_values(2))
+                        If Not IsNothing(defvalues) And Not String.IsNullOrEmpty(defvalues(0)) Then
+                            Integer.TryParse(defvalues(0), dim_defptcode)
+                            If str_values.Length > 2 Then str_values(2) = dim_defptcode
                         End If
                     End If
                 End If
@@ -250,8 +251,8 @@ Partial Public Class TableInteraction
                             Return Nothing
                     End Select
                 Else
-                    If str_values.Length > 2 Then
-                        ' With three or more fields only the first byte is set, and the second
+                    If str_values.Length > 2 AndAlso str_values.Length <= 4 Then
+                        ' With three or four fields only the first byte is set, and the second
                         ' stays 0.
                         bydata(0) = str_values(2)
                     Else
