@@ -205,9 +205,9 @@ Partial Public Class TableInteraction
         Dim temlist As New List(Of Byte())
         For Each temDevice In Voicement
             For Each ClassNode In temDevice.Config
-                ' Every config group of a voice device needs a non-null CFG_Type, because Equals
-                ' is called on it directly.
-                If ClassNode.CFG_Type.Equals("XiaoBaoCMD") Then
+                ' Config groups of a voice device without a CFG_Type are skipped, as in the module
+                ' loop.
+                If Not IsNothing(ClassNode.CFG_Type) AndAlso ClassNode.CFG_Type.Equals("XiaoBaoCMD") Then
                     For Each ContentClass In ClassNode.Attributes
                         If Not String.IsNullOrEmpty(ContentClass.DataRangeValue) Then
                             Dim temone As New List(Of Byte)
@@ -325,7 +325,7 @@ Partial Public Class TableInteraction
             If Not TempClasCFG.DEV_TYPE_DATA.Equals("4") Then
                 For Each ClasCFG In TempClasCFG.Nodes
                     TemAliasCount += 1
-                    Dim ta() As Byte
+                    Dim ta() As Byte = Nothing
                     If Not String.IsNullOrEmpty(ClasCFG.Name) Then
                         ta = AliasEncoding.GetBytes(ClasCFG.Name)
                     End If
