@@ -51,7 +51,7 @@ Partial Public Class TableInteraction
 					Continue For
 				Else
 					dicDev.Add(Dic_Devicemodel.Values(index).filename, Dic_Devicemodel.Keys(index))
-					filename = String.Format("'{0}',", EscapeMySqlLiteral(Dic_Devicemodel.Values(index).filename))
+					filename &= String.Format("'{0}',", EscapeMySqlLiteral(Dic_Devicemodel.Values(index).filename))
 				End If
 			End If
 		Next
@@ -184,7 +184,9 @@ Partial Public Class TableInteraction
 		For Each item In devlist
 			insertsql &= item.Value
 		Next
-		Add_room_type_circuit_powers(DbConnString, insertsql)
+		If Not Add_room_type_circuit_powers(DbConnString, insertsql) AndAlso Not String.IsNullOrEmpty(insertsql) Then
+			Throw New Exception("设备列表上传失败")
+		End If
 	End Sub
 
 
@@ -308,6 +310,8 @@ Partial Public Class TableInteraction
 	''' 读取文件
 	''' </summary>
 	Public Function LoadFile(path As String) As Boolean
+		Dim gridLocked As Boolean = False
+		Dim handlersRemoved As Boolean = False
 		Try
 			' All scene state is reset before loading, so a later failure leaves it partly
 			' cleared.
@@ -321,10 +325,12 @@ Partial Public Class TableInteraction
 			_ColumnStartLoad = 8
 			initGrid1()
 			LockGridAutoRedraw() '锁定表格不刷新，在使用ExPasteGrids等方法时执行比较块不会频繁刷新
+			gridLocked = True
 			Dim aloader As New DrSeverGrid(Dic_Devicemodel, Dic_ActionConfiguration, _grd, BasicClassFilename, ConditionFileName)
 			' Grid handlers are detached while the loader fills the grid and reattached only after
 			' the service rows are recalculated.
 			grdRemoveHandler()
+			handlersRemoved = True
 			aloader.LoadFile(path)
 			hostname = _grd.Cell(1, 8).Text
 			' The loader's dictionary replaces the one passed to it.
@@ -343,6 +349,8 @@ Partial Public Class TableInteraction
 			UnLockGridAutoRedraw() '解锁定表格不刷新，在使用ExPasteGrids等方法时执行比较块不会频繁刷新
 			Return True
 		Catch ex As Exception
+			If handlersRemoved Then grdAddHandler()
+			If gridLocked Then UnLockGridAutoRedraw()
 			Return False
 		End Try
 
