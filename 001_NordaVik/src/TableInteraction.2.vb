@@ -225,7 +225,7 @@ Partial Public Class TableInteraction
         _grd.Range(1, Startid, 1, demoindex + len - 1).Merge
         _grd.Range(1, Startid, 1, demoindex + len - 1).Locked = True
         _grd.Cell(1, Startid).Text = moduStr.Name
-        _grd.Range(1, Startid, 5, Startid + len - 1).Alignment = AlignmentEnum.CenterCenter
+        _grd.Range(1, Startid, 5, demoindex + len - 1).Alignment = AlignmentEnum.CenterCenter
         For mm As Integer = 0 To len - 1
             Dim k As Integer = demoindex + mm
             _grd.Cell(4, k).Text = (mm + 1).ToString
@@ -302,6 +302,7 @@ Partial Public Class TableInteraction
                     tg.Set_G_Attributes("KEY", BasicClasses)
                     defenAction = "1,2,1224996690830819360"
                 End If
+                tg.G_DicRow.Item(6) = defenAction
                 Dic_ActionConfiguration.Add(tg)
                 If Not IsNothing(OPTdic) AndAlso OPTdic.Count <> 0 Then
                     If OPTdic.ContainsKey(DIModuFre.Nodes(Kkr).LoopAddr) Then
@@ -403,19 +404,19 @@ Partial Public Class TableInteraction
                     Dic_ActionConfiguration.Add(tg)
                 Else
                     ' The row's lock state is saved, cleared so InsertRow can run, and then
-                    ' restored onto the new row.
+                    ' restored onto the pushed-down original row.
                     Dim rowread As Boolean = _grd.Row(RowC).Locked
                     _grd.Row(RowC).Locked = False
                     _grd.InsertRow(RowC, 1)
-                    _grd.Row(RowC).Locked = rowread
+                    _grd.Row(RowC + 1).Locked = rowread
                     ' Dic_ActionConfiguration is kept parallel to the data rows, which start at
                     ' grid row 7, so a tag goes at list index RowC - 7; for example, a row
                     ' inserted at grid row 10 puts its tag at index 3.
                     Dic_ActionConfiguration.Insert(RowC - 7, tg)
                 End If
-                ' FirstRowC is set only for the first node of the first input list and anchors the
+                ' FirstRowC is set only for the first row added and anchors the
                 ' column-1 merge.
-                If Jj = 0 AndAlso Kkr = 0 Then
+                If FirstRowC = 0 Then
                     _grd.Cell(RowC, 1).Text = moduStrName
                     _grd.Cell(RowC, 1).WrapText = True
                     FirstRowC = RowC
@@ -541,12 +542,12 @@ Partial Public Class TableInteraction
     Protected Friend Sub UnLockGridAutoRedraw()
         If _grd Is Nothing Then Exit Sub
         _autoRedraw -= 1
-        ' Redraw and refresh happen only when the count reaches exactly zero; any other result
+        ' Redraw and refresh happen only when the count reaches exactly zero; a negative result
         ' sets the count back to zero.
         If _autoRedraw = 0 Then
             _grd.AutoRedraw = True
             _grd.Refresh()
-        Else
+        ElseIf _autoRedraw < 0 Then
             _autoRedraw = 0
         End If
     End Sub
