@@ -28,7 +28,7 @@ Partial Public Class TableInteraction
             Dim a = GetgrdRange(_grd.ActiveCell.Row, 1, tabRange.devname)
             ModifyingDeviceInformationGroup(a)
 
-        ElseIf _grd.ActiveCell.Row = 1 AndAlso _grd.ActiveCell.Col > 8 Then
+        ElseIf _grd.ActiveCell.Row = 1 AndAlso _grd.ActiveCell.Col >= 8 Then
             '修改设备类型
             Dim a = GetgrdRange(_grd.ActiveCell.Row, _grd.ActiveCell.Col, tabRange.devname)
             ModifyingDeviceInformationGroup(a)
@@ -150,10 +150,13 @@ Partial Public Class TableInteraction
         Dim InterlockAddrzhuozhao = New Dictionary(Of Integer, String) '对应
         Dim Altername = New Dictionary(Of String, String) '对应
         ' This is the device's column range in header row 1, searched from column 8. The DO block
-        ' is then searched in row 2, starting at the device's first column.
+        ' is then searched in row 2, starting at the device's first column, and kept only when it
+        ' lies within the device's columns.
         Dim locationdicColumn = GetCoLDevNametabRange(devname, 1, 8)
         Dim OLDTriggerNumberRow As Integer
-        If Not IsNothing(locationdicColumn) Then OLDTriggerNumberRow = locationdicColumn.fc : locationdicColumn = GetCoLDevNametabRange("DO", 2, locationdicColumn.fc)
+        Dim devlc As Integer
+        If Not IsNothing(locationdicColumn) Then OLDTriggerNumberRow = locationdicColumn.fc : devlc = locationdicColumn.lc : locationdicColumn = GetCoLDevNametabRange("DO", 2, locationdicColumn.fc)
+        If Not IsNothing(locationdicColumn) AndAlso locationdicColumn.fc > devlc Then locationdicColumn = Nothing
         'DO指令
         If Not IsNothing(locationdicColumn) Then
             For index = locationdicColumn.fc To locationdicColumn.lc
@@ -202,7 +205,7 @@ Partial Public Class TableInteraction
         End If
 
 
-        Dim AddPeripheralsss = New AddPeripherals
+        Using AddPeripheralsss As New AddPeripherals
         AddPeripheralsss.g_Devicemodel = Dic_Devicemodel
         AddPeripheralsss.g_grd = _grd
         AddPeripheralsss.g_Devintemp = GetDevLoopName("Temp", Nothing)
@@ -257,6 +260,7 @@ Partial Public Class TableInteraction
             Next
             UnLockGridAutoRedraw()
         End If
+        End Using
     End Sub
     ''' <summary>
     ''' The first node whose name matches decides the type. FreshAir and FloorHeat both give 4, and
@@ -480,9 +484,8 @@ Partial Public Class TableInteraction
                         Dim g_altername = New CtabRange(_grd, 2, e.Col)
                         Dim highpric = String.Format("{0}*{1}*{2}", g_devname.devname, _grd.Cell(4, e.Col).Text, g_altername.devname)
                         Dim lowpric = String.Format("{0}_{1}", g_devname.devname, _grd.Cell(5, e.Col).Text)
-                        If String.IsNullOrEmpty(lowpric) Then Exit Sub
                         ' Aliases must be unique. A duplicate is refused and the cell cleared.
-                        If ColumnAnothername.ContainsKey(lowpric) Then
+                        If Not String.IsNullOrEmpty(_grd.Cell(5, e.Col).Text) AndAlso ColumnAnothername.ContainsKey(lowpric) Then
                             MsgBox(String.Format("{0}:该别名已存在！请重新命名！", lowpric))
                             _grd.Cell(5, e.Col).Text = ""
                             Console.WriteLine(String.Format("{0}：{1}", e.Col, _grd.Cell(5, e.Col).Text))
@@ -498,6 +501,7 @@ Partial Public Class TableInteraction
                                 Exit For
                             End If
                         Next
+                        If String.IsNullOrEmpty(_grd.Cell(5, e.Col).Text) Then Exit Sub
                         ColumnAnothername.Add(lowpric, highpric)
 
                     End If
