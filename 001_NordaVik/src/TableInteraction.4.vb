@@ -298,7 +298,7 @@ Partial Public Class TableInteraction
             Case "485MUSIC"
 
 
-            Case "TEMP", "RS485_Curtain".ToUpper, "DRY_CURTAIN", "485FloorHeat".ToUpper, "485FreshAir".ToUpper, "INFRARED_FORWARD", "RELAY", "DO", "LIGHT", "CLED_FRESHAIR", "CLEDFLOORHEAT"
+            Case "TEMP", "RS485_Curtain".ToUpper, "CURTAIN", "DRY_CURTAIN", "485FloorHeat".ToUpper, "485FreshAir".ToUpper, "INFRARED_FORWARD", "RELAY", "DO", "LIGHT", "CLED_FRESHAIR", "CLEDFLOORHEAT"
                 ' The value must match one dropdown item exactly, 高级 included. Every name in this
                 ' case has an entry, so the lookup cannot throw.
                 For Each strsc As String In rtD(devname.ToUpper)
@@ -318,7 +318,7 @@ Partial Public Class TableInteraction
             Case "Dev_Energy_Monitor".ToUpper
             Case "Scene_Restore".ToUpper
             Case "Dev_VirtualGlobalSet".ToUpper
-            ' CURTAIN and PB_RELAY_DEVICE are not listed above, so they are checked here against
+            ' PB_RELAY_DEVICE is not listed above, so it is checked here against
             ' the switch-key characters.
             Case Else
                 For Each iitem In [Enum].GetValues(GetType(TableInteraction.TableColSwitchKeyDate))
@@ -396,7 +396,7 @@ Partial Public Class TableInteraction
                     AddSceneLine("开门磁", "")
                     _grd.Cell(currentrow + 1, 7).Text = "13,2,0,1,"
                     _grd.Cell(currentrow + 1, 5).Text = "关门磁"
-                    _grd.Cell(currentrow, 6).Text = "2,1,1152921504606846976" '取消上次场景
+                    _grd.Cell(currentrow + 1, 6).Text = "2,1,1152921504606846976" '取消上次场景
                     offsetrows += 1
                 Case Else
                     ' Any mode containing 滑动 becomes the left slide, and its partner row is named
