@@ -404,6 +404,12 @@ Partial Public Class TableInteraction
                             End If
                         End If
                     Next
+                    ChangeTheServiceLineNumber()
+                    For Each SN In serverlist
+                        For Each anname In SN.Trim.Split(ChrW(&HA))
+                            grdRemoveServerRow(anname)
+                        Next
+                    Next
                 End If
                 DeleteTableClunm(ctab.fc, ctab.lc)
                 Dim keycount As Integer = ColumnAnothername.Count
@@ -673,7 +679,9 @@ Partial Public Class TableInteraction
         Next
         File.WriteAllBytes(p, asList.ToArray())
 
-        MsgBox($"编译完成：{p}")
+        If IsShowCompileResult Then
+            MsgBox($"编译完成：{p}")
+        End If
         Return True
     End Function
 

@@ -163,7 +163,7 @@ Partial Public Class FrmMain
         If IsNothing(_TableInteraction) Then Exit Sub
 
         '编译表格
-        _TableInteraction.TableCompiletoByte(g_Xml_FullName)
+        _TableInteraction.TableCompiletoByte(g_Xml_FullName, True)
     End Sub
 
 #End Region
