@@ -161,9 +161,8 @@ Partial Public Class TableInteraction
                             Dim PBLowRateSet As New Dictionary(Of String, String)
                             Dim MusicAndPromptSet As New Dictionary(Of String, String)
                             ' These four values are declared outside the device loop and are only
-                            ' assigned by the branches below. A device type that does not set
-                            ' DimValue or the limits therefore sees whatever the last C12 device
-                            ' left.
+                            ' assigned by the branches below. DimValue and the limits are cleared
+                            ' for each device, so a device type that does not set them sees none.
                             Dim DimTimer As String = String.Empty
                             Dim DimValue As String = String.Empty
                             Dim DimLimitValueL As String = String.Empty
@@ -171,6 +170,9 @@ Partial Public Class TableInteraction
                             For Each CurrentDevItem In DeviceModuleDic.Values
                                 MusicAndPromptSet.Clear()
                                 PBLowRateSet.Clear()
+                                DimValue = String.Empty
+                                DimLimitValueL = String.Empty
+                                DimLimitValueU = String.Empty
                                 Select Case CurrentDevItem.Desc.Name
                                     Case "灯带"
                                         PBLowRateSet.Add("Dimming".ToUpper, "36 灯带调光渐变时间")
@@ -263,10 +265,9 @@ Partial Public Class TableInteraction
                                     Dim tempList As List(Of Byte()) = GetActionDatagather(DeviceModuleDic, CurrentDevItem.Name, "PB_STRIP_DEVICE", 1, String.Format("0,0,9,{0}", DimTimer), PBLowRateSet, 0, 1)
                                     If Not IsNothing(tempList) Then ActionGroupList.AddRange(tempList.ToArray)
                                 End If
-                                If PBLowRateSet.ContainsKey("PB_LINE_CONTROL".ToUpper) Then
-                                    ' Continue For moves to the next device, so an empty timer and
-                                    ' value also skip the dimming and music steps for this device.
-                                    If String.IsNullOrEmpty(DimTimer) AndAlso String.IsNullOrEmpty(DimValue) Then Continue For
+                                ' An empty timer and value skip the line control and dimming
+                                ' steps, but the music step for this device still runs.
+                                If PBLowRateSet.ContainsKey("PB_LINE_CONTROL".ToUpper) AndAlso Not (String.IsNullOrEmpty(DimTimer) AndAlso String.IsNullOrEmpty(DimValue)) Then
                                     Dim tempList As List(Of Byte()) = GetActionDatagather(DeviceModuleDic, CurrentDevItem.Name, "PB_LINE_CONTROL", 1, String.Format("0,0,9,{0}", DimTimer), PBLowRateSet, 0, 1)
                                     If Not IsNothing(tempList) Then ActionGroupList.AddRange(tempList.ToArray)
                                     If Not String.IsNullOrEmpty(DimValue) Then
@@ -286,8 +287,7 @@ Partial Public Class TableInteraction
                                         If Not IsNothing(tempList) Then ActionGroupList.AddRange(tempList.ToArray)
                                     End If
                                 End If
-                                If PBLowRateSet.ContainsKey("Dimming".ToUpper) Then
-                                    If String.IsNullOrEmpty(DimTimer) AndAlso String.IsNullOrEmpty(DimValue) Then Continue For
+                                If PBLowRateSet.ContainsKey("Dimming".ToUpper) AndAlso Not (String.IsNullOrEmpty(DimTimer) AndAlso String.IsNullOrEmpty(DimValue)) Then
                                     ' Dimming sub-codes are 1 for the fade time, then 48, 50 and
                                     ' 49 for value, lower and upper limit, sent as rows 1, 2 and
                                     ' 3. PBLowRateSet is replaced before each call so that only
@@ -431,25 +431,25 @@ Partial Public Class TableInteraction
                                     ' example, "a,b,c,d,e,f" gives "a,b,c,e".
                                     tempValue = String.Format("{0},{1},{2},{3}", argValue(0), argValue(1), argValue(2), argValue(argValue.Length - 2))
                                     ActionArgList = GetActionDatagather(DeviceModuleDic, KeyGovernorName, KeyTriggerOutputName, CurrentCellRowIndex, tempValue, JsonRow, 0, 1)
-                                    ActionGroupList.AddRange(ActionArgList.ToArray)
+                                    If Not IsNothing(ActionArgList) Then ActionGroupList.AddRange(ActionArgList.ToArray)
                                 ElseIf fItem.Contains("1 开机") Then
                                     Dim argValue() As String = fItem.Split(",")
                                     tempValue = String.Format("{0},{1},{2},{3}", argValue(0), argValue(1), argValue(2), argValue(argValue.Length - 2))
                                     ActionArgList = GetActionDatagather(DeviceModuleDic, KeyGovernorName, KeyTriggerOutputName, CurrentCellRowIndex, tempValue, JsonRow, 0, 1)
-                                    ActionGroupList.AddRange(ActionArgList.ToArray)
+                                    If Not IsNothing(ActionArgList) Then ActionGroupList.AddRange(ActionArgList.ToArray)
                                     If fItem.Contains("声道") Then
                                         tempValue = String.Format("{0},{1},{2},0,{3}", argValue(0), argValue(1), argValue(3), argValue(argValue.Length - 2))
                                         ActionArgList = GetActionDatagather(DeviceModuleDic, KeyGovernorName, KeyTriggerOutputName, CurrentCellRowIndex, tempValue, JsonRow, 0, 1)
-                                        ActionGroupList.AddRange(ActionArgList.ToArray)
+                                        If Not IsNothing(ActionArgList) Then ActionGroupList.AddRange(ActionArgList.ToArray)
                                     End If
                                     If fItem.Contains("音量") Then
                                         tempValue = String.Format("{0},{1},0,{2},{3},{4}", argValue(0), argValue(1), argValue(4), argValue(5), argValue(argValue.Length - 2))
                                         ActionArgList = GetActionDatagather(DeviceModuleDic, KeyGovernorName, KeyTriggerOutputName, CurrentCellRowIndex, tempValue, JsonRow, 0, 1)
-                                        ActionGroupList.AddRange(ActionArgList.ToArray)
+                                        If Not IsNothing(ActionArgList) Then ActionGroupList.AddRange(ActionArgList.ToArray)
                                     Else
                                         tempValue = String.Format("{0},{1},0,{2},{3}", argValue(0), argValue(1), argValue(4), argValue(argValue.Length - 2))
                                         ActionArgList = GetActionDatagather(DeviceModuleDic, KeyGovernorName, KeyTriggerOutputName, CurrentCellRowIndex, tempValue, JsonRow, 0, 1)
-                                        ActionGroupList.AddRange(ActionArgList.ToArray)
+                                        If Not IsNothing(ActionArgList) Then ActionGroupList.AddRange(ActionArgList.ToArray)
                                     End If
                                 End If
 
