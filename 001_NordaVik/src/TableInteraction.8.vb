@@ -115,7 +115,7 @@ Partial Public Class TableInteraction
                 System.Array.Copy(li.ToArray, source1, JustTestKeyCount)
                 ' These copies are taken before li is overwritten below, so groups 2 and 3 start
                 ' from the data after key removal but before conditions are applied.
-                System.Array.Copy(li.ToArray, source, li.Count - 1)
+                System.Array.Copy(li.ToArray, source, li.Count)
                 Dim conditions = GetConditionDataUnderConditionGroup("1224996759550300160")
                 Dim cc = li.ToArray
                 ' Bytes 9 to 16 of each group header are replaced by the 8 condition bytes of the
@@ -197,8 +197,8 @@ Partial Public Class TableInteraction
                 Dim lis2 As New List(Of Byte) 'scenrio
                 Dim source(li.Count - 1) As Byte
                 Dim source1(li.Count - 1) As Byte
-                System.Array.Copy(li.ToArray, source1, li.Count - 1)
-                System.Array.Copy(li.ToArray, source, li.Count - 1)
+                System.Array.Copy(li.ToArray, source1, li.Count)
+                System.Array.Copy(li.ToArray, source, li.Count)
                 Dim conditions = GetConditionDataUnderConditionGroup("1224996691906658304")
                 Dim cc = li.ToArray
                 System.Array.Copy(conditions, 0, cc, 9, 8)
