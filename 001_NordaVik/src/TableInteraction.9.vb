@@ -230,7 +230,6 @@ Partial Public Class TableInteraction
                     End If
 
                     If foramts(1).Equals("1") Then
-                        Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.互锁.ToString).Trim.Split("*")
                         ActionList.Add(GetActionData(DeviceModuleDic, hostname, "MUSIC", 1, "0,2,3,1,12,0", 0, 1))
                     End If
 
@@ -408,19 +407,21 @@ Partial Public Class TableInteraction
                     End If
                     ' In states 7 to 10, WathId 0 adds nothing and WathId 5 or 7 skips the state.
                     ' Every other value, including 1 to 4, goes to Case Else, which reads the
-                    ' three fan keys, so those keys must exist there.
+                    ' three fan keys only when key (7,3) exists.
                     Select Case WathId
                         Case 0
 
                         Case 5, 7
                             Continue For
                         Case Else
-                            Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.风低.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
-                            foramt = ProtocolData(AddPeripherals.Temproweven.风中.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
-                            foramt = ProtocolData(AddPeripherals.Temproweven.风高.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                            If AddPeripherals.CheckWhetherTheKeyExists(7, 3, ProtocolData) Then
+                                Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.风低.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                                foramt = ProtocolData(AddPeripherals.Temproweven.风中.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                                foramt = ProtocolData(AddPeripherals.Temproweven.风高.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                            End If
                     End Select
                 Case 8
                     '低风2
@@ -436,12 +437,14 @@ Partial Public Class TableInteraction
                         Case 5, 7
                             Continue For
                         Case Else
-                            Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.风低.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-24116).ToString(), 0, 1))
-                            foramt = ProtocolData(AddPeripherals.Temproweven.风中.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
-                            foramt = ProtocolData(AddPeripherals.Temproweven.风高.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                            If AddPeripherals.CheckWhetherTheKeyExists(7, 3, ProtocolData) Then
+                                Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.风低.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-24116).ToString(), 0, 1))
+                                foramt = ProtocolData(AddPeripherals.Temproweven.风中.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                                foramt = ProtocolData(AddPeripherals.Temproweven.风高.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                            End If
                     End Select
                 Case 9
                     '低风3
@@ -458,12 +461,14 @@ Partial Public Class TableInteraction
                         Case 5, 7
                             Continue For
                         Case Else
-                            Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.风低.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
-                            foramt = ProtocolData(AddPeripherals.Temproweven.风中.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-24116).ToString(), 0, 1))
-                            foramt = ProtocolData(AddPeripherals.Temproweven.风高.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                            If AddPeripherals.CheckWhetherTheKeyExists(7, 3, ProtocolData) Then
+                                Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.风低.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                                foramt = ProtocolData(AddPeripherals.Temproweven.风中.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-24116).ToString(), 0, 1))
+                                foramt = ProtocolData(AddPeripherals.Temproweven.风高.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                            End If
                     End Select
                 Case 10
                     '低风4
@@ -480,12 +485,14 @@ Partial Public Class TableInteraction
                         Case 5, 7
                             Continue For
                         Case Else
-                            Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.风低.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
-                            foramt = ProtocolData(AddPeripherals.Temproweven.风中.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
-                            foramt = ProtocolData(AddPeripherals.Temproweven.风高.ToString).Trim.Split("*")
-                            ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-24116).ToString(), 0, 1))
+                            If AddPeripherals.CheckWhetherTheKeyExists(7, 3, ProtocolData) Then
+                                Dim foramt As String() = ProtocolData(AddPeripherals.Temproweven.风低.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                                foramt = ProtocolData(AddPeripherals.Temproweven.风中.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-23592).ToString(), 0, 1))
+                                foramt = ProtocolData(AddPeripherals.Temproweven.风高.ToString).Trim.Split("*")
+                                ActionList.Add(GetActionData(DeviceModuleDic, foramt(0), foramt(2), foramt(1), Chr(-24116).ToString(), 0, 1))
+                            End If
                     End Select
                 Case 11
                     ' State 11 reuses the state 1 infrared and interlock actions but adds no Temp
