@@ -49,6 +49,7 @@ Partial Public Class TableInteraction
             Return _grd
         End Get
         Set(value As FlexCell.Grid)
+            If _grd IsNot Nothing Then grdRemoveHandler()
             _grd = value
             ' Removing before adding keeps each handler attached once when the same grid is
             ' assigned again. RemoveHandler on a handler that is not attached does nothing.
@@ -140,12 +141,16 @@ Partial Public Class TableInteraction
             ' cell's font but drawn with the 8.2 font.
             Dim rtf As RectangleF = New RectangleF(e.Bounds.Left, e.Bounds.Top + (e.Bounds.Height - e.Graphics.MeasureString(Cellstruct.Text, Cellstruct.Font).Height) / 2 + 2, e.Bounds.Width, e.Bounds.Height)
             e.Graphics.DrawString(Cellstruct.Text, f, SBrush, rtf, sf)
+            SBrush.Dispose()
+            sf.Dispose()
+            f.Dispose()
             Cellstruct = Nothing
         Catch ex As Exception
 
         End Try
         ' Handled is set on every path, even after a caught exception, so the grid never draws
         ' these cells itself. The text drawn below is the only text shown.
+        mypen.Dispose()
         e.Handled = True
     End Sub
 
@@ -379,7 +384,7 @@ Partial Public Class TableInteraction
     End Sub
 
     Public Sub AddToTableDevMode(ByVal filepath As String)
-        Dim form As New AddPeripherals
+        Using form As New AddPeripherals
         form.Dirpath = filepath
         form.g_grd = _grd
         form.g_Devicemodel = Dic_Devicemodel
@@ -410,6 +415,7 @@ Partial Public Class TableInteraction
                 End If
             Next
         End If
+        End Using
     End Sub
 
     Public Shared Function CURTAIN_check(ByVal grd As FlexCell.Grid, ByVal col As Integer) As List(Of Integer)
