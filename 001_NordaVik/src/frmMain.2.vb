@@ -325,6 +325,7 @@ Partial Public Class FrmMain
 
     Private Sub TsBtnLoad_Click(sender As Object, e As EventArgs) Handles TsBtnLoad.Click
         Me.Cursor = Cursors.WaitCursor
+        Dim ruleCheckStopped As Boolean = False
 
         Try
             Dim tickCount As Integer, ErrObjsId As Integer
@@ -339,6 +340,7 @@ Partial Public Class FrmMain
                 _grdModel.CreateErrHightTimer(False)
                 'XliFile 处于打开状态，_gIsEnableGobleRuleCheck值为True，代码不会进行整个项目检查
                 _grdModel._gIsEnableGobleRuleCheck = False
+                ruleCheckStopped = True
 
                 '判断一个项目如果没有保存，防止数据因为没有保存丢失
                 If _grdModel._isCellChanged Then
@@ -432,10 +434,16 @@ Partial Public Class FrmMain
             _grdModel.StartGobleRuleCheck(tickCount, ErrObjsId)
             _grdModel.CreateErrHightTimer(True)
             _grdModel._gIsEnableGobleRuleCheck = True
+            ruleCheckStopped = False
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MsgBox(ex.Message, MsgBoxStyle.Information, "打开文件错误")
         Finally
+            If ruleCheckStopped Then
+                _grdModel.CreateErrHightTimer(True)
+                _grdModel._gIsEnableGobleRuleCheck = True
+            End If
             ' Finally resets the cursor on every path, including the Exit Sub returns inside the
             ' Try.
             Me.Cursor = Cursors.Default
@@ -443,11 +451,13 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub TsBtnNewFile_Click(sender As Object, e As EventArgs) Handles TsBtnNewFile.Click
+        Dim timerStopped As Boolean = False
 
         Try
             If _grdModel IsNot Nothing Then
                 'XliFile 处于打开状态，值为True，代码不会初始化语法检查相关的时钟
                 _grdModel.CreateErrHightTimer(False)
+                timerStopped = True
                 '判断一个项目如果没有保存，防止数据因为没有保存丢失
                 If _grdModel._isCellChanged Then
                     Dim strinfo = "当前文件尚未保存，请保存后再打开新的文件！" & vbCrLf & vbCrLf _
@@ -540,9 +550,11 @@ Partial Public Class FrmMain
             Dim tickcount As Integer
             _grdModel.StartGobleRuleCheck(tickcount, ErrorId)
             _grdModel.CreateErrHightTimer(True)
+            timerStopped = False
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information, "新建文件错误")
-
+        Finally
+            If timerStopped Then _grdModel.CreateErrHightTimer(True)
         End Try
 
     End Sub
@@ -696,6 +708,8 @@ Partial Public Class FrmMain
                 ' Once a save succeeds, later saves can write straight to this path without Save
                 ' As.
                 g_Xml_FullName = Uploadfile_ftp_Local 'MainWin有FullName则不用Save AS， 没有则要
+            Else
+                Exit Sub
             End If
             Dim ftp As TELROLIXModule.TelrolixFtp
             ftp = TELROLIXModule.TelrolixFtp.CreateObject
