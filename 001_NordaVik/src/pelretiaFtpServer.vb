@@ -65,7 +65,7 @@ Public Class pelretiaFtpServer
             TelrolixFtp.InitConnectParams(FtpPort, FtpUser, FtpPwd)
             Dim ftp As TelrolixFtp = TelrolixFtp.CreateObject()
             ftp.FtpHost = FtpHost
-            ftp.FtpDownload(dirpath, filename, FtpLocalExists.Append)
+            ftp.FtpDownload(dirpath, filename, FtpLocalExists.Overwrite)
         Catch ex As Exception
 
         End Try
@@ -83,7 +83,7 @@ Public Class pelretiaFtpServer
                 RaiseEvent updateIcon(0)
                 num = 1800
                 Dim pathList As List(Of String) = Enumerationdirectory(_SyncLoadDirPath)
-                ' Hashing reads every local file, so an unreadable file throws out of the loop.
+                ' Hashing reads every local file; a file that cannot be read is left out of the listing.
                 Dim SQLfileData As List(Of Dictionary(Of String, String)) = filetosqlfunction(pathList)
                 Dim FileMysqlRow As List(Of Dictionary(Of String, String)) = GetMysqlfiledata(_dbLoginStr)
                 ' Proofreadfile also fills SyncNumber with the row indexes that FTPDownloadFile
@@ -104,10 +104,14 @@ Public Class pelretiaFtpServer
                 Dim FileMysqlRow As List(Of Dictionary(Of String, String)) = GetMysqlfiledata(_dbLoginStr, csql)
                 If FileMysqlRow.Count > 0 Then
                     SyncNumber.Add(0)
+                    ' Passing one row picks the overload that checks the room-type MD5 columns instead
+                    ' of XLM_MD5.
+                    FTPDownloadFile(separateMap, FileMysqlRow(0))
+                Else
+                    _startFlag = 1
+                    num = 600
+                    RaiseEvent updateIcon(1)
                 End If
-                ' Passing one row picks the overload that checks the room-type MD5 columns instead
-                ' of XLM_MD5.
-                FTPDownloadFile(separateMap, FileMysqlRow(0))
                 FileMysqlRow.Clear()
                 ' Clearing the request here keeps the next tick from repeating it.
                 separateMap.Clear()
@@ -152,13 +156,18 @@ Public Class pelretiaFtpServer
     ''' <param name="_FilePath_li"></param>
     ''' <remarks></remarks>
     Public Function filetosqlfunction(ByRef _FilePath_li As List(Of String)) As List(Of Dictionary(Of String, String))
-        ' Builds one record per file. For example, "C:\Sync\RoomA\cfg.xml" gives Directory
+        ' Builds one record per readable file. For example, "C:\Sync\RoomA\cfg.xml" gives Directory
         ' "C:\Sync\RoomA\" and FileName "cfg.xml". MD5 is uppercase hex. The caller's list is
         ' emptied.
         Dim SqlFileProperty_li As New List(Of Dictionary(Of String, String))
         For Each f As String In _FilePath_li
             Dim oneFile As New Dictionary(Of String, String)
-            Dim FileMD5 As String = GetStringMd5(f)
+            Dim FileMD5 As String = ""
+            Try
+                FileMD5 = GetStringMd5(f)
+            Catch ex As Exception
+                Continue For
+            End Try
             Dim DirPath As String = f.Substring(0, f.LastIndexOf("\") + 1)
             Dim FileName As String = f.Substring(DirPath.Length, f.Length - DirPath.Length)
             oneFile.Add("Directory", DirPath)
@@ -291,7 +300,7 @@ Public Class pelretiaFtpServer
             TelrolixFtp.InitConnectParams(FtpPort, FtpUser, FtpPwd)
             Dim ftp As TelrolixFtp = TelrolixFtp.CreateObject()
             ftp.FtpHost = FtpHost
-            Dim b As FtpStatus = ftp.FtpDownload(SyncToLoadFile, True, FtpLocalExists.Append)
+            Dim b As FtpStatus = ftp.FtpDownload(SyncToLoadFile, True, FtpLocalExists.Overwrite)
             If b = FtpStatus.Success Then
                 Dim f As Boolean = VerifyFileMD5(SyncToLoadFile.Values(0), dic("CONFIG_XML_MD5"))
                 If Not f Then
@@ -300,7 +309,7 @@ Public Class pelretiaFtpServer
                     RaiseEvent updateIcon(1)
                     Return
                 End If
-                Dim bin As Boolean = VerifyFileMD5(SyncToLoadFile.Values(0), dic("CONFIG_BIN_MD5"))
+                Dim bin As Boolean = VerifyFileMD5(SyncToLoadFile.Values(0).Replace(".xml", ".dat"), dic("CONFIG_BIN_MD5"))
                 If Not bin Then
                     _startFlag = 1
                     num = 600
@@ -335,7 +344,7 @@ Public Class pelretiaFtpServer
         CTelrolixFtp.InitConnectParams(FtpPort, FtpUser, FtpPwd)
         Dim ftp As CTelrolixFtp = CTelrolixFtp.CreateObject()
         ftp.FtpHost = FtpHost
-        Dim b As FtpStatus = ftp.FtpDownload(dirpath, filename, FtpLocalExists.Append)
+        Dim b As FtpStatus = ftp.FtpDownload(dirpath, filename, FtpLocalExists.Overwrite)
 
 
         If b = FtpStatus.Success Then
@@ -366,7 +375,7 @@ Public Class pelretiaFtpServer
                 RaiseEvent updateIcon(2)
                 Return
             End If
-            Dim b As FtpStatus = ftp.FtpDownload(SyncToLoadFile, False, FtpLocalExists.Append)
+            Dim b As FtpStatus = ftp.FtpDownload(SyncToLoadFile, False, FtpLocalExists.Overwrite)
             If b = FtpStatus.Success Then
                 For i As Integer = 0 To SyncToLoadFile.Count - 1
                     Dim f As Boolean = VerifyFileMD5(SyncToLoadFile.Values(i), FileMysqlRow(SyncNumber.Item(i))("XLM_MD5"))

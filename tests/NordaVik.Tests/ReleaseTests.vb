@@ -162,6 +162,10 @@ Public Class ReleaseTests
         File.Delete(local)
         Ui.Run(Sub() Ui.Click(main, "ToolStripStatusLabel1"))
         Assert.True(WaitFor(Function() File.Exists(local) AndAlso Md5(local) = Md5(FtpRoot & "/Data/Model/RelTest/reltest.txt")))
+        ' A stale local copy is replaced, not resumed from its length.
+        File.WriteAllText(local, "stale")
+        Ui.Run(Sub() Ui.Click(main, "ToolStripStatusLabel1"))
+        Assert.True(WaitFor(Function() File.Exists(local) AndAlso Md5(local) = Md5(FtpRoot & "/Data/Model/RelTest/reltest.txt")))
 
         Dim rows As New List(Of String)
         Ui.Run(Sub()
