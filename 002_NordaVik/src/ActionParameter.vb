@@ -274,13 +274,14 @@ Public Class ActionParameter
                     Dim lastRow As Integer = Grid1.Rows - 1
                     ' Walks the rows from the bottom up, so deleting a row does not shift rows not
                     ' yet visited.
-                    For i As Integer = 0 To lastRow
+                    For i As Integer = 0 To lastRow - 1
                         Dim row As Integer = lastRow - i
                         Dim item As String = Grid1.Cell(row, 1).Text
                         Console.WriteLine(item)
                         Select Case item
                             Case "设置播放音量", "设置全局百分比", "设置开关机"
                                 Grid1.Row(row).Delete()
+                                Continue For
                         End Select
                         Select Case arr(1)
                             Case "6"
@@ -461,6 +462,8 @@ Public Class ActionParameter
                 With Table_Grid1.Cell(e.Row, e.Col)
                     e.Graphics.DrawString(.Text, .Font, b, e.Bounds.Left, e.Bounds.Top + (e.Bounds.Height - e.Graphics.MeasureString(.Text, .Font).Height) / 2 + 1)
                 End With
+                b.Dispose()
+                pen.Dispose()
 
             Catch ex As Exception
             End Try
@@ -543,7 +546,7 @@ Public Class ActionParameter
                                     b = False
                                     ' A parameter named 无 passes when its value is 0. Otherwise it
                                     ' is checked by its DataType below.
-                                    If paramrow.Name.Equals("无") And CDbl(strArr2(2 + i)) = 0 Then
+                                    If paramrow.Name.Equals("无") AndAlso CDbl(strArr2(2 + i)) = 0 Then
                                         Continue For
                                     ElseIf paramrow.DataType.Equals("List") Then
                                         Dim deviceArr() As String = paramrow.DataRange.Split(",")
@@ -579,17 +582,20 @@ Public Class ActionParameter
                                         End If
                                     End If
                                 Next
-                                Return True
+                                b = True
+                                Exit For
                             Else
                                 Return False
                             End If
                         End If
                     Next
-                    Return False
+                    If Not b Then Return False
+                    Exit For
                 End If
             Next
+            If Not b Then Return False
         Next
-        Return False
+        Return True
     End Function
     Private Sub initCmdGrid()
         ' Column 1 holds the method name and column 2 the comma-joined parameter codes. Both are
