@@ -96,6 +96,7 @@ Public Class CreateProject
             Next
 
         Catch ex As Exception
+            MsgBox(String.Format("读取数据失败：{0}", ex.Message))
             Return Nothing
         End Try
 
