@@ -157,6 +157,10 @@ Public Class DeviceListFrom
             Dim devname As String = $"{Table_Grid1.Cell(rowIndex, 1).Text}{vbLf}设备端口:{Table_Grid1.Cell(rowIndex, 3).Text}{vbLf}设备地址:{Table_Grid1.Cell(rowIndex, 2).Text}"
             Dic_Devicemodel.Remove(devname)
             Table_Grid1.Row(Table_Grid1.ActiveCell.Row).Delete()
+            For r As Integer = rowIndex To Table_Grid1.Rows - 1
+                dic(r.ToString()) = dic((r + 1).ToString())
+            Next
+            dic.Remove(Table_Grid1.Rows.ToString())
         End If
     End Sub
 End Class
