@@ -311,11 +311,13 @@ Partial Public Class FrmMain
         ' An empty hotel code does nothing. Only the first hotel whose code matches, compared
         ' case-sensitively, is used; Exit Sub stops the search there.
         If Not String.IsNullOrEmpty(_project.HotelCode) Then
+            tsb_ReleaseToProjcet.Enabled = False
+            TvwMain.Nodes.Clear()
             For Each hGroup In AccountAuth.HotelData
                 For Each hotelItem In hGroup.Hotels
                     If hotelItem.Code.Equals(_project.HotelCode) Then
                         ' The tree is rebuilt only when authority 24 has kind 5. Otherwise the
-                        ' tree and the release button keep their previous state.
+                        ' tree stays empty and the release button stays disabled.
                         If PermissionsDetect(hotelItem.Auth, 24) = 5 Then
                             ' The release button also needs authority 22 with kind 5.
                             If PermissionsDetect(hotelItem.Auth, 22) = 5 Then
