@@ -49,9 +49,9 @@ Partial Public Class FrmMain
 
 
             ' The remote path is relative to the FTP root, and the local copy sits under
-            ' g_DataDir_Path at the same relative path. Append is FluentFTP's mode for when the
-            ' local file already exists.
-            objFtp.FtpDownload(tmp_FTP_Xml_FullName, tmp_Local_XmlFullName, FtpLocalExists.Append)
+            ' g_DataDir_Path at the same relative path. An existing local file is overwritten
+            ' with the remote content.
+            objFtp.FtpDownload(tmp_FTP_Xml_FullName, tmp_Local_XmlFullName, FtpLocalExists.Overwrite)
 
             Console.WriteLine("Function:DownloadXmlFile: " & strFileName & " ,Retry = " & i)
 
@@ -154,12 +154,13 @@ Partial Public Class FrmMain
 
     ''' <summary>
     ''' Releaseflag blocks a second release while one is running. It is cleared on entry and set
-    ''' again only after compiling and the database release finish. When it is False, the user sees
+    ''' again when the release attempt ends, whether or not it succeeded. When it is False, the user sees
     ''' the same "select a node" message as when no node is selected.
     ''' </summary>
     Private Sub tsb_ReleaseToProjcet_Click(sender As Object, e As EventArgs) Handles tsb_ReleaseToProjcet.Click
         If Releaseflag = True And Not IsNothing(TvwMain.SelectedNode) Then
             Releaseflag = False
+            Try
             Dim dtNow As System.DateTime = Now
             Dim time As String
             time = Format(dtNow, "yyMMddHHmmss")
@@ -188,7 +189,9 @@ Partial Public Class FrmMain
                 ReleaseConfigXmlToDB(tmp_FTP_path, tmp_Config_FileName, CStr(tmpint), CStr(tmpLastint), cfgVerList)
             End If
 
-            Releaseflag = True
+            Finally
+                Releaseflag = True
+            End Try
         Else
             MsgBox("请选择发布节点")
         End If
@@ -484,6 +487,7 @@ Partial Public Class FrmMain
     Private Sub tsb_HideAttributesRows_Click(sender As Object, e As EventArgs) Handles tsb_HideAttributesRows.Click
         ' The flag is flipped first, then applied. The button shows checked when the rows are
         ' hidden, the opposite of the flag.
+        If _grdModel Is Nothing Then Exit Sub
         _grdModel._isVisible_Attributes = Not _grdModel._isVisible_Attributes        '使用相反值隐藏属性行
         _grdModel.SetRowsVisible(RowNode.RowTypeEnum.DeviceAttribute, _grdModel._isVisible_Attributes)
         tsb_HideAttributesRows.Checked = Not _grdModel._isVisible_Attributes                '状态与参数值相反
@@ -492,6 +496,7 @@ Partial Public Class FrmMain
     Private Sub tsb_HideCondictions_Click(sender As Object, e As EventArgs) Handles tsb_HideCondictions.Click
         ' This works the same way as the attribute rows: flip, apply, then check the button when
         ' hidden.
+        If _grdModel Is Nothing Then Exit Sub
         _grdModel._isVisible_Conditions = Not _grdModel._isVisible_Conditions
         _grdModel.SetRowsVisible(RowNode.RowTypeEnum.DeviceEventAllConditions, _grdModel._isVisible_Conditions)
         tsb_HideCondictions.Checked = Not _grdModel._isVisible_Conditions      '状态与参数值相反
