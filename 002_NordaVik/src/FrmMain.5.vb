@@ -139,6 +139,10 @@ Partial Public Class FrmMain
         Dim tmpTabname As String = "tbl_profile_upload_logs"
         Dim tmpwherestr As String = String.Format(" `RoomTypeID` = '{0}' And `XML_FileName` ='{1}'", EscapeSqlText(_project.RoomType(g_CurrentTreeNodeRoomTypeItemIndex).structRoomType_ID), EscapeSqlText(_project.RoomType(g_CurrentTreeNodeRoomTypeItemIndex).structRoomType_XML_Filename))
         Dim tmplist = GetRoonConfigHistoryVersion(tmpTabname, tmpwherestr, DbConnString)
+        If tmplist.Count = 0 Then
+            MsgBox("数据库数据丢失，无此发布日志。请联系管理员更新发布日志")
+            Return
+        End If
         Dim tmpRowData = tmplist(0)
         Dim tmpImage = ImgLstMain.Images(51)
         VHFromDownFile(tmpRowData)
