@@ -192,6 +192,7 @@ Partial Public Class FrmMain
 
         If (_EvenDic.Count < 1) Then
             Button9.ImageKey = ""
+            TabPage8.ImageKey = ""
             tab_Pojermanag.ImageKey = ""
         Else
             tab_Pojermanag.ImageKey = "Warning.ico"
@@ -244,12 +245,12 @@ Partial Public Class FrmMain
         ' ANSI code page on .NET Framework.
         Dim Bittextbyte As String() = dic.Item("RtfText").Split("|")
         Dim bittext As Byte() = New Byte(Bittextbyte.Length - 1) {}
-        If IsDBNull(dic.Item("RtfText")) = False Then
+        If String.IsNullOrEmpty(dic.Item("RtfText")) = False Then
             For a As Integer = 0 To Bittextbyte.Length - 2
                 bittext(a) = Convert.ToByte(Bittextbyte(a))
             Next
+            UserControl11.ProjectDescription_rictxt.Rtf = Encoding.Default.GetString(bittext)
         End If
-        UserControl11.ProjectDescription_rictxt.Rtf = Encoding.Default.GetString(bittext)
     End Sub
 
     ''' <summary>
@@ -380,6 +381,7 @@ Partial Public Class FrmMain
                 FileRow.Add(dic)
             Next
         Catch ex As Exception
+            MsgBox(String.Format("读取数据失败：{0}", ex.Message))
             Return Nothing
         End Try
         Return FileRow

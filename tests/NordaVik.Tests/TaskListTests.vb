@@ -27,7 +27,7 @@ Public Class TaskListTests
     Public Sub TaskListRefreshesSearchesJumpsToTheOpenTaskAndShowsItsDetails()
         Dim main = OpenTasks()
         Dim g = DirectCast(Ui.Member(main, "EventITable_tbl"), FlexCell.Grid)
-        Dim found As String() = Nothing, refreshed As String() = Nothing, jumped As Integer, details As String = ""
+        Dim found As String() = Nothing, refreshed As String() = Nothing, jumped As Integer, details As String = "", noText As String = Nothing
         Try
             Ui.Run(Sub()
                        DirectCast(Ui.Member(main, "mapping_txt"), TextBox).Text = "Door sensor"
@@ -41,6 +41,9 @@ Public Class TaskListTests
                        Ui.ClickCell(g, jumped, 3)
                        details = String.Join("|", {"ProjectTitle_lab", "handler_lab", "PojerStart_lab"}.Select(Function(n) DirectCast(Ui.Member(main, n), Label).Text)) & "|" &
                                  DirectCast(Ui.Member(Ui.Member(main, "UserControl11"), "ProjectDescription_rictxt"), RichTextBox).Lines(0) & "|" & String.Join(",", Labels(main))
+                       ' Task 90 has no description.
+                       Ui.ClickCell(g, 3, 3)
+                       noText = DirectCast(Ui.Member(main, "ProjectTitle_lab"), Label).Text & "|" & DirectCast(Ui.Member(Ui.Member(main, "UserControl11"), "ProjectDescription_rictxt"), RichTextBox).Text
                    End Sub)
         Finally
             Query(Conn, "DELETE FROM tbl_event_lists WHERE ID = 90")
@@ -50,6 +53,7 @@ Public Class TaskListTests
         Assert.Equal({"1", "2", "90"}, refreshed)
         Assert.Equal(2, jumped)
         Assert.Equal("标题：Replace the door sensor of room 8201|admin|处理中|Replace the door sensor of room 8201.|repair", details)
+        Assert.Equal("标题：nv-test refresh|", noText)
     End Sub
 
     <Fact>
