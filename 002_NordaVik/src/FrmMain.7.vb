@@ -126,8 +126,11 @@ Partial Public Class FrmMain
                 _TableInteraction.LoadTheHostTable(RcuModel)
 
             Catch ex As Exception
-                ' A load error is only reported, and the steps below still run.
+                ' A load error is reported, the path is cleared, and the steps below are skipped.
                 MsgBox($"加载RCU模型错误，{ex.Message}")
+                g_Xml_FullName = ""
+                UpdateWindowTitle()
+                Exit Sub
             End Try
 
             ' Clearing the path makes the next save find no existing file and go through Save
