@@ -74,7 +74,7 @@ Public Class FrmReleaseFirmware2
                     ' and numeric fifth and sixth fields.
                     If datea.Length = 6 AndAlso datea(1).ToLower.Equals("fw") AndAlso datea(0).ToLower.Contains("c") Then
                         If datea(2).ToLower.Equals(filelv.ToLower()) Then
-                            If IsNumeric(StrToHex(datea(3).ToString())) AndAlso IsNumeric(datea(4)) AndAlso IsNumeric(datea(5)) Then
+                            If StrToHex(datea(3).ToString()) <> -1 AndAlso IsNumeric(datea(4)) AndAlso IsNumeric(datea(5)) Then
                                 Return filesplit(0)
                             Else
                                 Return ""
@@ -91,7 +91,7 @@ Public Class FrmReleaseFirmware2
                     If datea.Length = 6 AndAlso datea(1).ToLower.Equals("a") AndAlso datea(0).ToLower.Equals("c1f") Then
                         If datea(5).ToLower.Equals("m") Or datea(5).ToLower.Equals("nm") Then
                             If datea(2).ToLower.Equals(filelv.ToLower()) Then
-                                If IsNumeric(StrToHex(datea(3).ToString())) AndAlso IsNumeric(datea(4)) Then
+                                If StrToHex(datea(3).ToString()) <> -1 AndAlso IsNumeric(datea(4)) Then
                                     Return filesplit(0)
                                 Else
                                     Return ""
@@ -125,16 +125,23 @@ Public Class FrmReleaseFirmware2
         If Not pbSrc.Length = 2 Then
             Return (-1)
         End If
-        Dim byte1 As Byte = CByte(pbSrc.Chars(0).ToString.ToLower())
-        Dim byte2 As Byte = CByte(Asc(pbSrc.Chars(1).ToString().ToLower()))
+        Dim byte1 As Byte = HexCharByte(pbSrc.Chars(0))
+        Dim byte2 As Byte = HexCharByte(pbSrc.Chars(1))
         Dim ch1, ch2 As Integer
         ch1 = toupper(byte1)
         ch2 = toupper(byte2)
-        If ch1 = -1 AndAlso ch2 = -1 Then
+        If ch1 = -1 OrElse ch2 = -1 Then
             Return (-1)
         Else
             Return (ch1 * 16 + ch2)
         End If
+    End Function
+
+    Private Function HexCharByte(ByVal ch As Char) As Byte
+        Dim c As Char = Char.ToLowerInvariant(ch)
+        If c >= "0"c AndAlso c <= "9"c Then Return CByte(AscW(c) - 48)
+        If c >= "a"c AndAlso c <= "f"c Then Return CByte(AscW(c))
+        Return CByte(255)
     End Function
 
     ''' <summary>
@@ -330,8 +337,8 @@ Public Class FrmReleaseFirmware2
 
         InsertFirmware.Add("AppType", Firmware_cbo.Text)
 
-        ' FileName is the text box value, which is empty when the pick was rejected.
-        If Not String.IsNullOrEmpty(FileName) Then
+        ' The L2 path box is empty when the pick was rejected or the type was changed.
+        If Not String.IsNullOrEmpty(strlv2) Then
             InsertFirmware.Add("FileName", SafeFileName)
             filemd5val = GetStringMd5(strlv2)
         End If
