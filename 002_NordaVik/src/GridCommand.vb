@@ -21,6 +21,7 @@ Public Class MoveUpCommand
     '选择区域
     Private _selectFirstRow, _selectLastRow, _selectFirstCol, _selectLastCol As Integer
     Private _grd As FlexCell.Grid
+    Private _moved As Boolean
 
     ''' <summary>
     ''' The selection must be captured here, before any move. Later changes to the grid selection do
@@ -55,8 +56,10 @@ Public Class MoveUpCommand
         Dim prevRow = row.PrevNode
         ' The first sibling has no predecessor, so nothing moves and the selection stays as it is.
         If prevRow Is Nothing Then
+            _moved = False
             Exit Sub
         End If
+        _moved = True
         MoveTopRow = prevRow.RowListIndex
         MoveRowCount = prevRow.AllChildCount + 1
         Dim selectRow = row
@@ -93,6 +96,7 @@ Public Class MoveUpCommand
     End Sub
 
     Public Overrides Sub Undo()
+        If Not _moved Then Exit Sub
         Dim TopRow As Integer = _selectFirstRow
         Dim RowCount As Integer = _selectLastRow - _selectFirstRow + 1
         Dim selectSumRowCount As Integer
@@ -157,6 +161,7 @@ Public Class MoveDownCommand
     '选择区域
     Private _selectFirstRow, _selectLastRow, _selectFirstCol, _selectLastCol As Integer
     Private _grd As FlexCell.Grid
+    Private _moved As Boolean
 
     Public Sub New(ByVal model As GridModel.DeviceEventModel)
         _model = model
@@ -171,6 +176,7 @@ Public Class MoveDownCommand
     ''' below it.
     ''' </summary>
     Public Overrides Sub Undo()
+        If Not _moved Then Exit Sub
         Dim TopRow As Integer = _selectFirstRow
         Dim RowCount As Integer = _selectLastRow - _selectFirstRow + 1
         Dim MoveTopRow As Integer
@@ -251,8 +257,10 @@ Public Class MoveDownCommand
             selectRow = selectRow.NextNode
         Loop
         If selectRow Is Nothing Then
+            _moved = False
             Exit Sub
         End If
+        _moved = True
         '上移目标行
         MoveTopRow = selectRow.RowListIndex
         MoveRowCount = selectRow.AllChildCount + 1

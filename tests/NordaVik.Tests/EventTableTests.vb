@@ -180,6 +180,13 @@ Public Class EventTableTests
                    End Sub)
             Assert.Same(a2, group.Nodes(0))
             Assert.Equal("灯2", g.Cell(group.RowListIndex + 1, 5).Text)
+            ' Moving the first row up moves nothing, so undoing it moves nothing either.
+            Ui.Run(Sub()
+                       Sel(model, a2)
+                       Ui.Click(main, "tsb_MoveUp")
+                       Ui.Click(main, "tsb_Undo")
+                   End Sub)
+            Assert.Equal({a2, a1}, group.Nodes.Cast(Of RowNode))
             Ui.Run(Sub()
                        Sel(model, a2)
                        Ui.Click(main, "tsb_MoveDown")
