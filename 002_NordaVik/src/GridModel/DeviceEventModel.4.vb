@@ -228,9 +228,12 @@ Partial Public Class DeviceEventModel
             SkipCellChange = True
             ' Only the first top-level node is shown. An empty RowNodes list throws here and Load
             ' returns False.
-            Me.FillGridByRootNode(_rootNode.Nodes(0), True)
-            SkipCellChange = False
-            Me.UnLockGridAutoRedraw()
+            Try
+                Me.FillGridByRootNode(_rootNode.Nodes(0), True)
+            Finally
+                SkipCellChange = False
+                Me.UnLockGridAutoRedraw()
+            End Try
             Me._isCellChanged = False   '刚加载完时没有改变
             CellNav_Clear()
             _gIsLoading = False
@@ -540,6 +543,7 @@ Partial Public Class DeviceEventModel
         '获取活动单元格的行号
         Dim row As Integer = _grd.ActiveCell.Row
         Dim rownode As RowNode = FindRowNode(row)
+        If rownode Is Nothing Then Throw New Exception("当前行节点不支持导出")
         ' Only event rows and their action rows can be exported.
         Select Case rownode.RowType
             Case RowNode.RowTypeEnum.DeviceEvents,
