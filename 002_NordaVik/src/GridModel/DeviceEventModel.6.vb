@@ -156,13 +156,14 @@ L_DO_NEXT_ROW:
         ' 将所有父节点加入列表(倒序)
         Dim tmpParentsList As List(Of RowNode) = New List(Of RowNode)
         Dim tmpNode As RowNode = argRow
-        Do While (tmpNode.Lever > Setting.NODELEVEL_VDEVICE)
+        Do While (tmpNode.ParentNode IsNot Nothing)
             tmpParentsList.Add(tmpNode)
             tmpNode = tmpNode.ParentNode
         Loop
 
         '依次展开父节点
-        For Each itemNode In Me._rootNode.RowList
+        For i As Integer = tmpParentsList.Count - 1 To 0 Step -1
+            Dim itemNode As RowNode = tmpParentsList(i)
             If (itemNode.Nodes.Count > 0) Then
                 itemNode.Expand()
             End If
@@ -840,8 +841,26 @@ L_DO_NEXT_ROW:
             Throw New Exception("模型未初始化")
         End If
 
+        If (Me._grd.ActiveCell Is Nothing) Then
+            Throw New Exception("未选择有效的设备位置")
+        End If
+
         ' 只有 动作，条件 节点可添加激活信息
-        _grd.Cell(Me._grd.ActiveCell.Row, 1).Text = "1"
+        Dim tmpNode As RowNode = Me.FindRowNode(_grd.ActiveCell.Row)
+        If (tmpNode Is Nothing) Then
+            Throw New Exception("未获取到节点信息")
+        End If
+        Select Case tmpNode.RowType
+            Case RowNode.RowTypeEnum.DeviceEventConditionItem, _
+                RowNode.RowTypeEnum.DeviceEventActions, _
+                RowNode.RowTypeEnum.DeviceEventAction, _
+                RowNode.RowTypeEnum.ContextualModel
+
+                _grd.Cell(Me._grd.ActiveCell.Row, 1).Text = "1"
+
+            Case Else
+                Throw New Exception("当前节点不支持激活")
+        End Select
 
     End Sub
 
@@ -1028,7 +1047,8 @@ L_DO_NEXT_ROW:
 
         If (Me._grdErrLst.EditorVisible) Then Exit Sub
         ' 获取行对应的节点
-        Dim tmpListIndex As Integer = CType(Me._grdErrLst.Cell(Me._grdErrLst.MouseRow, 3).Text, Integer)
+        Dim tmpListIndex As Integer
+        If Not Integer.TryParse(Me._grdErrLst.Cell(Me._grdErrLst.MouseRow, 3).Text, tmpListIndex) Then Exit Sub
         ' 获取当前选择节点
         Dim tmpCurrentNode As RowNode = FindRowNode(tmpListIndex)
         ' 行号有效性判断
