@@ -550,7 +550,7 @@ Partial Public Class DeviceEventModel
             Next
         End If
 
-        _rsm_node_xiaobao.Text = "小宝词条 (" & _rsm_node_xiaobao.Nodes.Count + 1 & ")"
+        _rsm_node_xiaobao.Text = "小宝词条 (" & _rsm_node_xiaobao.Nodes.Count & ")"
 
         ' The tree is cleared and the root re-added last, so the view shows only the rebuilt
         ' branches.
