@@ -119,7 +119,7 @@ Public Class DeleteRowsCommand
 
     Public Overrides Sub Redo()
 
-        ' selectRow never changes, because each removal shifts the following rows up into it.
+        ' selectRow only moves past kept rows, because each removal shifts the following rows up into it.
         Dim selectRow As Integer = _selectFirstRow
         Dim selectCnt As Integer = _selectLastRow - _selectFirstRow + 1
         Dim node As RowNode
@@ -130,6 +130,7 @@ Public Class DeleteRowsCommand
             node = _model.FindRowNode(selectRow)
             ' Redraw is unlocked before throwing so the grid is not left frozen.
             If node Is Nothing Then
+                _model.SkipCellChange = False
                 _model.UnLockGridAutoRedraw()
                 Throw New Exception($"未获取到行[{selectRow}]的节点信息")
             End If
@@ -173,9 +174,15 @@ Public Class DeleteRowsCommand
                     _model.RemoveNodeRow(node)
                     ii += node.AllChildCount
                 Case Else
+                    _model.SkipCellChange = False
                     _model.UnLockGridAutoRedraw()
                     Throw New Exception($"当前行[{node.RowListIndex}]不允许被移除，移除已终止")
             End Select
+            If Not _nodes.Contains(node) Then
+                selectRow += node.AllChildCount + 1
+                ii += node.AllChildCount
+                Continue For
+            End If
             _model.RemoveUsedTypes(node)
             _model.UpdateActionCnt(node)
         Next
