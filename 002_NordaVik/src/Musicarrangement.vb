@@ -35,8 +35,8 @@ Public Class MusicArrangement
                                 Dim v1 = -1
                                 Dim v2 = -1
                                 Dim ming() = dvMth.Params(2).DataRange.Split(",")
-                                Integer.TryParse(ming(0), v1)
-                                Integer.TryParse(ming(1), v2)
+                                If Not Integer.TryParse(ming(0), v1) Then v1 = -1
+                                If ming.Length < 2 OrElse Not Integer.TryParse(ming(1), v2) Then v2 = -1
                                 If v1 = -1 Or v2 = -1 Then
                                     gMUSIClist.Add(1)
                                 Else
@@ -71,7 +71,7 @@ Public Class MusicArrangement
         Dim args() As String = inputstr.Split(",")
         If args.Length > 0 Then
             For t As Integer = 0 To ComboBox1.Items.Count - 1
-                If ComboBox1.Items(t).ToString.Contains(args(0)) Then
+                If ComboBox1.Items(t).ToString.Trim.Split(" ")(0) = args(0).Trim Then
                     ComboBox1.SelectedIndex = t
                     Exit For
                 End If
@@ -79,7 +79,7 @@ Public Class MusicArrangement
         End If
         If args.Length > 1 Then
             For t As Integer = 0 To ComboBox3.Items.Count - 1
-                If ComboBox3.Items(t).ToString.Contains(args(1)) Then
+                If ComboBox3.Items(t).ToString.Trim.Split(" ")(0) = args(1).Trim Then
                     ComboBox3.SelectedIndex = t
                     Exit For
                 End If
@@ -87,7 +87,7 @@ Public Class MusicArrangement
         End If
         If args.Length > 2 Then
             For t As Integer = 0 To ComboBox2.Items.Count - 1
-                If ComboBox2.Items(t).ToString.Contains(args(2)) Then
+                If ComboBox2.Items(t).ToString.Trim.Split(" ")(0) = args(2).Trim Then
                     ComboBox2.SelectedIndex = t
                     Exit For
                 End If
@@ -114,13 +114,13 @@ Public Class MusicArrangement
             If dt.Name.Equals("MUSIC") Then
                 For Each dvMth As DeviceChildNodeMethod In dt.Methods
                     If dvMth.Params.Count >= 3 And dvMth.Name.IndexOf("播放") = 0 Then
-                        If dvMth.Params(1).DataRange.IndexOf(val(0).ToString) = 0 Then
+                        If dvMth.Params(1).DataRange.Trim.Split(" ")(0) = val(0).ToString Then
                             For Each t As String In dvMth.Params(0).DataRange.Split(",")
-                                If t.IndexOf(val(1).ToString) = 0 Then
+                                If t.Trim.Split(" ")(0) = val(1).ToString Then
                                     Select Case dvMth.Params(2).DataType
                                         Case "List"
                                             For Each m As String In dvMth.Params(2).DataRange.Split(",")
-                                                If m.IndexOf(val(2).ToString) = 0 Then
+                                                If m.Trim.Split(" ")(0) = val(2).ToString Then
                                                     Return True
                                                 End If
                                             Next
@@ -165,7 +165,7 @@ Public Class MusicArrangement
         ' Contents are looked up by the type, not the condition, so a condition change only resets
         ' the content to its first item.
         ComboBox2.Items.AddRange(gMUSICdic.Item(ComboBox1.Text).ToArray)
-        ComboBox2.SelectedIndex = 0
+        If ComboBox2.Items.Count > 0 Then ComboBox2.SelectedIndex = 0
     End Sub
 
     Private Sub ComboBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox2.SelectedIndexChanged
@@ -179,7 +179,7 @@ Public Class MusicArrangement
             name = String.Format("{0}{1},", name, arrarge(1).Trim)
         Else
             val = String.Format("{0}{1},", val, arrarge(0).Trim)
-            name = String.Format("{0}{1}", name, arrarge(0).Trim)
+            name = String.Format("{0}{1},", name, arrarge(0).Trim)
 
         End If
         arrarge = ComboBox3.Text.Split(" ")
@@ -188,7 +188,7 @@ Public Class MusicArrangement
             name = String.Format("{0}{1},", name, arrarge(1).Trim)
         Else
             val = String.Format("{0}{1},", val, arrarge(0).Trim)
-            name = String.Format("{0}{1}", name, arrarge(0).Trim)
+            name = String.Format("{0}{1},", name, arrarge(0).Trim)
 
         End If
         arrarge = ComboBox2.Text.Split(" ")
