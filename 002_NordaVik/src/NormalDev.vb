@@ -80,6 +80,7 @@ Public Class NormalDev
     End Sub
     Private Sub AddGrid1RowDragDrop()
         Do_li = New List(Of String)
+        ComboBox1.Items.Clear()
         If Not IsNothing(Resultmodel) Then
             For Each item As DeviceChildNodeClass In Resultmodel.Nodes
 
@@ -102,8 +103,8 @@ Public Class NormalDev
                 ElseIf item.Name.Equals("DO") Then
                     For Each indexnode As DeviceChildNode In item.Nodes
                         Do_li.Add(indexnode.LoopAddr)
+                        ComboBox1.Items.Add(indexnode.LoopAddr)
                     Next
-                    ComboBox1.Items.AddRange(Do_li.ToArray)
                     ' Selects the last output. With no DO nodes this is -1, which leaves nothing
                     ' selected.
                     ComboBox1.SelectedIndex = ComboBox1.Items.Count - 1
@@ -148,20 +149,24 @@ Public Class NormalDev
                 Case Tcolname.按键反馈灯
 
                     Dim LoopAddr As String = Table_Grid1.Cell(e.Row, Tcolname.按键反馈灯).Text.Trim
+                    Dim hasDo As Boolean = False
 
                     For Each item As DeviceChildNodeClass In Resultmodel.Nodes
                         If item.Interface.Equals("DO") Then
+                            hasDo = True
                             For Each indexnode As DeviceChildNode In item.Nodes
                                 If LoopAddr.Equals(indexnode.LoopAddr) Then
                                     ' A match ends the whole check, so the message and reset below
-                                    ' run only when this DO group has no match.
+                                    ' run only when no DO group has a match.
                                     Exit Select
                                 End If
                             Next
-                            MsgBox("背光序号不存在!!将恢复默认调光序号！")
-                            Table_Grid1.Cell(e.Row, Tcolname.按键反馈灯).Text = Table_Grid1.Cell(e.Row, Tcolname.输入序号).Text
                         End If
                     Next
+                    If hasDo Then
+                        MsgBox("背光序号不存在!!将恢复默认调光序号！")
+                        Table_Grid1.Cell(e.Row, Tcolname.按键反馈灯).Text = Table_Grid1.Cell(e.Row, Tcolname.输入序号).Text
+                    End If
             End Select
         End If
     End Sub
