@@ -36,9 +36,11 @@ Public Class PasteRowsCommand
         ' text.
         Dim sb = New System.Text.StringBuilder
         For ii = 0 To pasteData.Count - 1
+            If _selectFirstRow + ii >= _grd.Rows Then Exit For
             sb.Append(_grd.Cell(_selectFirstRow + ii, _selectFirstCol).Text)
             _cmdGroup.Add(New TextChangedCommand(_model, _selectFirstRow + ii, _selectFirstCol, pasteData(ii)(0)))
             For jj = 1 To pasteData(ii).Count - 1
+                If _selectFirstCol + jj >= _grd.Cols Then Exit For
                 sb.Append(vbTab + _grd.Cell(_selectFirstRow + ii, _selectFirstCol + jj).Text)
                 _cmdGroup.Add(New TextChangedCommand(_model, _selectFirstRow + ii, _selectFirstCol + jj, pasteData(ii)(jj)))
             Next
@@ -98,10 +100,10 @@ Public Class PasteRowsCommand
             tempRow.AddRange(row.Split(New Char() {vbTab}))
             grp.Add(tempRow)
         Next
-        ' The last split element is always dropped, because text ending in vbCrLf, as
+        ' The last split element is dropped when it is empty, because text ending in vbCrLf, as
         ' CutRowsCommand writes it, leaves an empty final entry. An empty clipboard splits to one
         ' element, so it ends as zero rows and zero commands.
-        If grp.Count > 0 Then
+        If grp.Count > 0 AndAlso grp(grp.Count - 1).Count = 1 AndAlso grp(grp.Count - 1)(0) = "" Then
             grp.RemoveAt(grp.Count - 1)
         End If
         Return grp
