@@ -71,8 +71,10 @@ Public Class ReleaseControl_frn
     Public Event ReleaseControlData(ReleasePassword As String, ReleaseNote As String, Firmwarefilename As Dictionary(Of String, String))
 
     Private Sub Confirm_btn_Click(sender As Object, e As EventArgs) Handles Confirm_btn.Click
+        FromDic.Remove("App_Cfg_For_L2")
+        FromDic.Remove("App_Cfg_For_L4")
 
-        If IsNothing(Firmwarefilename) OrElse Firmwarefilename.Count = 0 Then
+        If (IsNothing(Firmwarefilename) OrElse Firmwarefilename.Count = 0) AndAlso (IsNothing(Firmwarefilenamev4) OrElse Firmwarefilenamev4.Count = 0) Then
             MsgBox("未选择固件")
             Exit Sub
         End If
