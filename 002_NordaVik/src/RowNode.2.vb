@@ -234,7 +234,7 @@ Public Class RowNodes
         AddNodeUpdateRowList(_owner, node)
         AddNodeUpdateRowListIndex(node)
 
-        Return nodes.Count
+        Return nodes.Count - 1
     End Function
 
     Public Sub Insert(index As Integer, value As Object) Implements IList.Insert
@@ -271,7 +271,9 @@ Public Class RowNodes
     Public Sub Remove(value As Object) Implements IList.Remove
         Dim node As RowNode = DirectCast(value, RowNode)
         nodes.Remove(node)
-        _owner.UpdateVisibleCount(-(1 + node.VisibleNodesCount))
+        If node.Visible = True Then
+            _owner.UpdateVisibleCount(-(1 + node.VisibleNodesCount))
+        End If
         DelNodeUpdateAllChildCount(node)
         If node.PrevNode IsNot Nothing Then
             node.PrevNode.NextNode = node.NextNode
@@ -287,7 +289,9 @@ Public Class RowNodes
     Public Sub RemoveAt(index As Integer) Implements IList.RemoveAt
         Dim node As RowNode = nodes.Item(index)
         nodes.RemoveAt(index)
-        _owner.UpdateVisibleCount(-(1 + node.VisibleNodesCount))
+        If node.Visible = True Then
+            _owner.UpdateVisibleCount(-(1 + node.VisibleNodesCount))
+        End If
         DelNodeUpdateAllChildCount(node)
         If node.PrevNode IsNot Nothing Then
             node.PrevNode.NextNode = node.NextNode
@@ -541,8 +545,8 @@ Public Class AttributeRowNodeTag
         Me.DataRangeValue = String.Join(",", rangeValue)
         Me.Description = desc
         Me.DefalutValue = defalut
-        Me.Value = DefalutValue
         Me.Type = AttributeRowNodeTag.DataTypes.List
+        Me.Value = DefalutValue
     End Sub
     Public Sub New(name As String, type As String, rangeStr As String, rangeValue As String,
                    Optional desc As String = "", Optional defalut As String = "")
