@@ -278,10 +278,10 @@ Public NotInheritable Class RowNode
     End Sub
 
     Public Sub CollapseAll()
-        Collapse()
         For Each node As RowNode In Me.Nodes
             node.CollapseAll()
         Next
+        Collapse()
     End Sub
 
     Public Sub Toggle()
@@ -364,7 +364,7 @@ Public NotInheritable Class RowNode
     ''' Moves this node to just after its parent, among the grandparent's children.
     ''' </summary>
     Public Sub MoveLeft()
-        If Me._lever = 0 Then
+        If Me._lever = 0 OrElse ParentNode.ParentNode Is Nothing Then
             Return
         End If
 
