@@ -125,9 +125,10 @@ Public Class RowNodeCompile
     ''' _modelGroups, and DeviceEvent and ContextualModel share _contextualGroups, so an alias must
     ''' be unique across those kinds too.
     ''' </summary>
-    Public Sub FillActionGroups()
+    Public Sub FillActionGroups(Optional ByVal rethrow As Boolean = False)
 
         Me._objectLst.Clear()
+        Me._modelNode = Nothing
         Me._actionGroups.Clear()
         Me._modelGroups.Clear()
         Me._modelGroups2.Clear()
@@ -250,6 +251,7 @@ Public Class RowNodeCompile
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & vbCrLf & tmpStringLine)
+            If rethrow Then Throw
         End Try
     End Sub
 
@@ -258,9 +260,9 @@ Public Class RowNodeCompile
         PrintInfo("开始编译")
         Me._configInfo = configInfo
         argEffMsg = ""
-        ' FillActionGroups shows its own exceptions in a message box and returns. Compilation then
-        ' proceeds with the maps filled up to the failing row.
-        Me.FillActionGroups()
+        ' FillActionGroups shows its own exceptions in a message box and then rethrows them, so
+        ' compilation stops there.
+        Me.FillActionGroups(True)
         ' FillConfigInfo, FillSceneModel and the scene device type/address lookups all need the
         ' model row.
         If Me._modelNode Is Nothing Then
@@ -281,8 +283,8 @@ Public Class RowNodeCompile
         Dim _lstData As New List(Of Byte())
         Dim _retBytes() As Byte
 
-        ' Frame order is config info, device-exists, device objects, scenes, voice commands; frame
-        ' numbers follow this order.
+        ' Frame order is config info, device-exists, device objects, scenes, voice commands, scene
+        ' records; frame numbers follow this order.
         Dim _configInfoData As List(Of Byte) = Me.FillConfigInfo
         _retBytes = _configInfoData.ToArray()
         _lstData = New List(Of Byte())
@@ -304,6 +306,7 @@ Public Class RowNodeCompile
         Dim _xiaobaoData As List(Of Byte()) = Me.FillXiaobaoData()
         _fullData.AddRange(_xiaobaoData.ToArray)
         Dim _sceneData As List(Of Byte()) = Me.FillSceneData()
+        _fullData.AddRange(_sceneData.ToArray)
 
         Dim datas As List(Of Byte()) = Me.FillDataFrames(_fullData)
 
@@ -1244,6 +1247,7 @@ Public Class RowNodeCompile
                     .Add(_deviceGroup.PROTOCOL_VER)
                     .Add(CByte(CInt(FindAttributeValueUnderModel(pNode, "设备存在", "重发次数"))))
                     .AddRange(waittimetemp)
+                    IP0add = New Byte(3) {}
                     If _deviceGroup.DEV_TYPE_DATA.Equals("42") Then
 
                         ' For device types 42 and 43 the IP takes the first 4 of the 64 bytes that
@@ -1781,11 +1785,11 @@ Public Class RowNodeCompile
 
             actionData.AddRange(cmdaction)
 
-            eventNodeLst.Add(node)
             Dim pData = Me.GetCompileDataUnderEventCondition(node)
             If pData.Count = 0 Then
                 Continue For
             End If
+            eventNodeLst.Add(node)
             ' Same field order as scene streams: pData(2) to pData(5) follow the child order
             ' conditions, exec-mode group, actions. With that order the scene number lands at byte
             ' 75, where GetComplieDataUnderDeviceObject reads it back.
@@ -2324,6 +2328,9 @@ Public Class RowNodeCompile
             End If
         Next
 
+        If Not String.IsNullOrEmpty(pNode.DeviceAlias) Then
+            groupStack.Remove(pNode.DeviceAlias)
+        End If
         Return sum
     End Function
 
