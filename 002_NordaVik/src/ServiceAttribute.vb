@@ -146,9 +146,9 @@ Public Class ServiceAttribute
 
             If SingleArray.Length > 0 Then
                 For index As Integer = 0 To Dic_1.Count - 1
-                    ' Matching is by substring, so the first list entry that contains the field
-                    ' text is taken.
-                    If Dic_1.Item(index).ToString.Contains(SingleArray(0)) Then
+                    ' Matching is on the address before the first colon, so the list entry whose
+                    ' address equals the field text is taken.
+                    If Dic_1.Item(index).ToString.Split(New Char() {":"})(0).Equals(SingleArray(0)) Then
                         val1 = Dic_1.Item(index)
                         Table_Grid1.Cell(Table_Grid1.Rows - 1, 4).Text = val1
                         Exit For
