@@ -114,8 +114,8 @@ Public Class TelrolixFtp
 
     Public Function FtpUpload(remotePath As String, loadPath As String) As FtpStatus
 
-        ' The .dat companion path is derived by replacing ".xml". Only the second upload's status
-        ' is returned.
+        ' The .dat companion path is derived by replacing ".xml". A failed first upload's status
+        ' is returned; otherwise the second upload's status is returned.
         Dim remotePath1 As String = remotePath.Replace(".xml", ".dat")
         Dim loadPath1 As String = loadPath.Replace(".xml", ".dat")
 
@@ -124,7 +124,8 @@ Public Class TelrolixFtp
             conn.EncryptionMode = FtpEncryptionMode.Auto
             conn.AutoConnect()
             Dim result = conn.UploadFile(loadPath, remotePath, createRemoteDir:=True)
-            result = conn.UploadFile(loadPath1, remotePath1, createRemoteDir:=True)
+            Dim result1 = conn.UploadFile(loadPath1, remotePath1, createRemoteDir:=True)
+            If result <> FtpStatus.Failed Then result = result1
             conn.Disconnect()
 
             Return result
@@ -153,7 +154,7 @@ Public Class TelrolixFtp
     ''' <summary>
     ''' The loop stops at the first failed entry and returns that status. An empty dictionary
     ''' returns Success without connecting for any transfer. With flag set, the .dat result replaces
-    ''' the .xml result, so only the .dat status decides.
+    ''' the .xml result unless the .xml download failed.
     ''' </summary>
     Public Function FtpDownload(FtpDownloadfile As Dictionary(Of String, String), Optional flag As Boolean = False, Optional existMode As FtpLocalExists = FtpLocalExists.Append) As FtpStatus
         Dim result = FtpStatus.Success
@@ -169,7 +170,8 @@ Public Class TelrolixFtp
                 '是否下载.dat文件
                 If flag Then
 
-                    result = conn.DownloadFile(item.Value.Replace(".xml", ".dat"), item.Key.Replace(".xml", ".dat"), existMode)
+                    Dim datResult = conn.DownloadFile(item.Value.Replace(".xml", ".dat"), item.Key.Replace(".xml", ".dat"), existMode)
+                    If result <> FtpStatus.Failed Then result = datResult
 
                 End If
                 If result = FtpStatus.Success Then
