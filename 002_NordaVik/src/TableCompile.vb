@@ -259,6 +259,7 @@ Public Class TableCompile
                 vlist.AddRange(ReSend)
 
 
+                ipArray = New Byte(3) {}
                 If (_group.DEV_TYPE_DATA.Equals("42")) Then
                     Dim strAddres = FindAttributeValueUnderModel(pNode, "设备存在", "中控IP地址")
                     ' Expects an IPv4 address. GetAddressBytes on IPv6 returns 16 bytes and would
@@ -481,7 +482,7 @@ Public Class TableCompile
 
             For Each group In dispGrounp.Nodes
                 GroupNum += 1
-                Dim AliasByteArray As Byte()
+                Dim AliasByteArray As Byte() = Nothing
                 If Not String.IsNullOrEmpty(group.Name) Then
                     AliasByteArray = AliasEncoding.GetBytes(group.Name)
                 End If
@@ -745,7 +746,7 @@ Public Class TableCompile
 
                     groupData.AddRange(aliasByte)  '32
                     ' Written as a single byte, so more than 255 entries throws OverflowException.
-                    Dim deviceCounts = CUShort(item.Value.Count - 2)
+                    Dim deviceCounts = CUShort(GroupConditionList.Count)
                     groupData.Add(deviceCounts)
                     For Each v In GroupConditionList
                         groupData.AddRange(v)
