@@ -206,7 +206,7 @@ Partial Public Class TableInteraction
         If _grd.ActiveCell.Row > 6 AndAlso _grd.ActiveCell.Col = 1 Then
             Dim devname As String = GetgrdRange(_grd.ActiveCell.Row, 1, tabRange.devname)
             ModifyingDeviceInformationGroup(devname)
-        ElseIf _grd.ActiveCell.Row = 1 AndAlso _grd.ActiveCell.Col > 8 Then
+        ElseIf _grd.ActiveCell.Row = 1 AndAlso _grd.ActiveCell.Col >= 8 Then
             Dim devname As String = GetgrdRange(_grd.ActiveCell.Row, _grd.ActiveCell.Col, tabRange.devname)
             ModifyingDeviceInformationGroup(devname)
         ElseIf _grd.ActiveCell.Row = 5 AndAlso _grd.ActiveCell.Col = 1 Then
@@ -265,7 +265,9 @@ Partial Public Class TableInteraction
         If Not IsNothing(ctabRange) Then
             fc = ctabRange.fc
             ' Searches header row 2 for the DO block, starting at this device's first column.
+            Dim devlc As Integer = ctabRange.lc
             ctabRange = GetCoLDevNametabRange("DO", 2, ctabRange.fc)
+            If Not IsNothing(ctabRange) AndAlso ctabRange.fc > devlc Then ctabRange = Nothing
 
         End If
         If Not IsNothing(ctabRange) Then
@@ -313,7 +315,7 @@ Partial Public Class TableInteraction
                 If Not FeedbackLampDic.ContainsKey(r.Value) Then FeedbackLampDic.Add(r.Value, "")
             Next
         End If
-        Dim EditDeviceDialog As New AddPeripherals
+        Using EditDeviceDialog As New AddPeripherals
         EditDeviceDialog.g_Devicemodel = Dic_Devicemodel
         EditDeviceDialog.g_grd = _grd
         EditDeviceDialog.g_Devintemp = GetDevLoopName("Temp")
@@ -365,6 +367,7 @@ Partial Public Class TableInteraction
             Next
 
         End If
+        End Using
     End Sub
     Private Sub Grid_CellChange(ByVal Sender As Object, ByVal e As FlexCell.Grid.CellChangeEventArgs)
         ' Stepint is shown with the error text to tell which branch failed: 1 data row, 3
@@ -500,8 +503,7 @@ Partial Public Class TableInteraction
                     ' device.
                     Dim nodetype = $"{Dvicerange.devname}*{_grd.Cell(4, e.Col).Text}*{Actrange.devname}"
                     Dim namestr = $"{Dvicerange.devname}_{_grd.Cell(5, e.Col).Text}"
-                    If String.IsNullOrEmpty(namestr) Then Exit Sub
-                    If ColumnAnothername.ContainsKey(namestr) Then
+                    If Not String.IsNullOrEmpty(_grd.Cell(5, e.Col).Text) AndAlso ColumnAnothername.ContainsKey(namestr) Then
                         MsgBox("该别名已存在！请重新命名！")
                         _grd.Cell(5, e.Col).Text = ""
                         Exit Sub
@@ -516,6 +518,7 @@ Partial Public Class TableInteraction
                                 Exit For
                             End If
                         Next
+                        If String.IsNullOrEmpty(_grd.Cell(5, e.Col).Text) Then Exit Sub
                         ColumnAnothername.Add(namestr, nodetype)
                     End If
                 End If
