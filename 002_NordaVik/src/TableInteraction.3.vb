@@ -228,7 +228,7 @@ Partial Public Class TableInteraction
                     End If
                 Case "485MUSIC"
 
-                Case "TEMP", "RS485_Curtain".ToUpper, "DRY_CURTAIN", "485FloorHeat".ToUpper, "485FreshAir".ToUpper, "INFRARED_FORWARD", "RELAY", "DO", "LIGHT", "CLED_FRESHAIR", "CLEDFLOORHEAT"
+                Case "TEMP", "RS485_Curtain".ToUpper, "CURTAIN", "DRY_CURTAIN", "485FloorHeat".ToUpper, "485FreshAir".ToUpper, "INFRARED_FORWARD", "RELAY", "DO", "LIGHT", "CLED_FRESHAIR", "CLEDFLOORHEAT"
                     ' String.Equals is case-sensitive here despite Option Compare Text, and "高级"
                     ' counts as a valid value.
                     For Each item As String In _dicConbox(devname.ToUpper)
@@ -432,6 +432,8 @@ Partial Public Class TableInteraction
                 End If
 
 
+                Dim _dev As DeviceModel = Nothing
+                If Dic_Devicemodel.ContainsKey(_devname) Then _dev = Dic_Devicemodel(_devname)
                 Dic_Devicemodel.Remove((_devname))  '删除在设备模型视图中的colunm
 
 
@@ -503,6 +505,7 @@ Partial Public Class TableInteraction
                     ' this device. A header spanning 8 to 10 is followed by a check at 11.
                     _colindex = _lc
                 Next
+                Unboundrelay(_dev)
 
 
             Else
@@ -608,6 +611,13 @@ Partial Public Class TableInteraction
 
                     End If
                 Next
+                ChangeTheServiceLineNumber()
+                For Each item As String In strList
+                    Dim strss = item.Trim.Split(vbLf)
+                    For Each sts In strss
+                        grdRemoveServerRow(sts)
+                    Next
+                Next
 
 
             End If
@@ -697,7 +707,7 @@ Partial Public Class TableInteraction
     ''' </summary>
     Private Sub DeleteTableClunm(startindex As Integer, endtindex As Integer)
         Dim sumNumber As Integer = endtindex - startindex + 1
-        Dim tablelist = New Dictionary(Of Integer, String)
+        Dim tablelist = New SortedDictionary(Of Integer, String)
         For _Rowindex As Integer = 7 To _grd.Rows - 1
             Dim tabletag As TableRowTag = Dic_ActionConfiguration(_Rowindex - 7)
             tablelist.Clear()
