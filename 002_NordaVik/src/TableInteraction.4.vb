@@ -219,7 +219,7 @@ Partial Public Class TableInteraction
                     Outputdata.AddRange(OutputTemp.ToArray)
 
                     OutputTemp = ParallelScenario(counnumberA, DeviceModuleDic, SwitchConfig)
-                    If Not IsNothing(OutputTemp) Then
+                    If Not IsNothing(OutputTemp) AndAlso OutputTemp.Count > 0 Then
                         DimmingData.Add(OutputTemp)
                     End If
                 Next
@@ -407,6 +407,7 @@ Partial Public Class TableInteraction
                 Exit For
             End If
         Next
+        If indeprow = 0 Then Return Nothing
         Dim hostname_ As String = GetgrdRange(indeprow, 1, tabRange.devname)
 
         ' First finds the host's columns in row 1 from column 8, then finds the DO columns in row
