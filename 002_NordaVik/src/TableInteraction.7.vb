@@ -220,9 +220,9 @@ Partial Public Class TableInteraction
                             Return Nothing
                     End Select
                 ElseIf actrdpart.Length > 2 Then
-                    strctrl = actrdpart(2)
+                    relayparam(0) = actrdpart(2)
                 Else
-                    strctrl = String.Empty
+                    Return Nothing
                 End If
                 retlist.Add(relayparam)
 
