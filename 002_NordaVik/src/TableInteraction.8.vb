@@ -195,6 +195,8 @@ Partial Public Class TableInteraction
                 pNumDeviceName += 1
                 If Not String.IsNullOrEmpty(subNode.Name) Then
                     pByteDeviceName = AliasEncoding.GetBytes(subNode.Name)
+                Else
+                    pByteDeviceName = New Byte(31) {}
                 End If
                 ' Every name takes exactly 32 bytes, padded with zeros or cut off, because the
                 ' receiver steps through names by that fixed size.
@@ -293,8 +295,8 @@ Partial Public Class TableInteraction
                 '重发时间
                 rcuTypemdList(TypeKey).AddRange(bod2)
 
-                ' bodipv4 is declared outside the loop, so a type other than "42" or "43" writes
-                ' whatever it last held: zeros until a 42 or 43 group has been built.
+                ' A type other than "42" or "43" writes zeros.
+                bodipv4 = New Byte(3) {}
                 If pOtherModelNode.DEV_TYPE_DATA.Equals("42") Then
                     Dim pnp = System.Net.IPAddress.Parse(FindAttributeValueUnderModel(pNode, "设备存在", "中控IP地址"))
                     bodipv4 = pnp.GetAddressBytes
