@@ -162,7 +162,7 @@ Partial Public Class TableInteraction
 
     Public Sub AddToTableDevMode(ByVal filepath As String)
         ' 添加外设
-        Dim frm As New AddPeripherals()
+        Using frm As New AddPeripherals()
         frm.Dirpath = filepath
         frm.g_grd = _grd
         frm.g_Devicemodel = Dic_Devicemodel
@@ -184,6 +184,7 @@ Partial Public Class TableInteraction
                 Grid_Click(Nothing, Nothing)
             End If
         End If
+        End Using
 
     End Sub
     Public Property Condictions As ConfigActionConcitons
@@ -434,7 +435,7 @@ Partial Public Class TableInteraction
         _grd.Range(1, Startid, 1, demoindex + ModuleFre.Nodes.Count - 1).Merge()
         _grd.Range(1, Startid, 1, demoindex + ModuleFre.Nodes.Count - 1).Locked = True
         _grd.Cell(1, Startid).Text = moduStr.Name
-        marge = _grd.Range(1, Startid, 5, Startid + ModuleFre.Nodes.Count - 1)
+        marge = _grd.Range(1, Startid, 5, demoindex + ModuleFre.Nodes.Count - 1)
         marge.Alignment = AlignmentEnum.CenterCenter
 
         Dim LoopIndex As Integer
