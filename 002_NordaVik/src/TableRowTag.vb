@@ -28,15 +28,15 @@ Public Class TableRowTag
     End Sub
 
     ''' <summary>
-    ''' The match is by substring, so an index of "12" also takes events whose DataValue is "1" or
-    ''' "2".
+    ''' The match is by whole value, so an index of "12" takes only events whose DataValue is
+    ''' "12".
     ''' </summary>
     Public Sub Set_G_Attributes(ByVal devtypeName As String, ByVal gDeviceObjectClasses As DeviceObjectClasses, ByVal index As String)
 
         For Each type As DeviceObjectType In gDeviceObjectClasses.DeviceClass
             If type.Name.Equals(devtypeName) Then
                 For Each evn As DeviceChildNodeEvent In type.Events
-                    If index.Contains(evn.DataValue) Then
+                    If index.Equals(evn.DataValue) Then
                         G_KeyType.Add(String.Format("{0} {1}", evn.DataValue, evn.Name))
                     End If
                 Next
