@@ -12,10 +12,12 @@ Public Class TableServer
         Invokecnt = 1
     End Sub
     ''' <summary>
-    ''' Always moves the row down by one, whatever row was added.
+    ''' Moves down only when the row is added at or above this server's row.
     ''' </summary>
     Public Sub AddRow(ByVal addrow As Integer)
-        ServerRow += 1
+        If ServerRow >= addrow Then
+            ServerRow += 1
+        End If
     End Sub
     ''' <summary>
     ''' Moves up only when the deleted row lies above this server's row.
