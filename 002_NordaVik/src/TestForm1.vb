@@ -165,7 +165,7 @@ Public Class TestForm1
             Case Is > ComboDropDownON.KeyDev ' 修改按键的长按短按
                 If e.Col = ComboDropDownCol.keyName And IsRelayflag Then
                     SetkeypadAnotherName(e.Row, e.Col)
-                ElseIf e.Col > ComboDropDownCol.music And IsRelayflag Then
+                ElseIf e.Col >= ComboDropDownCol.music And IsRelayflag Then
                     '并在开关字典中更新选中的内容
                     Dim Keyvalue As Integer = -1
                     Integer.TryParse(Grid1.Cell(e.Row, 2).Text, Keyvalue)
@@ -176,7 +176,7 @@ Public Class TestForm1
                     ' Keys are "module:keynumber". ShowSwitch and Analysismodel create one entry
                     ' per key row, and inner keys are grid column numbers.
                     Dim switchdic As Dictionary(Of Integer, String) = SwitchConfig(Strkey)
-                    If switchdic.ContainsKey(e.Col) And Not String.IsNullOrEmpty(Grid1.Cell(e.Row, e.Col).Text) Then
+                    If switchdic.ContainsKey(e.Col) Then
                         switchdic(e.Col) = Grid1.Cell(e.Row, e.Col).Text
                     Else
                         switchdic.Add(e.Col, Grid1.Cell(e.Row, e.Col).Text)
@@ -192,22 +192,24 @@ Public Class TestForm1
     ''' <param name="r"></param>
     ''' <param name="c"></param>
     Sub SetRELAYAnotherName(ByVal r As Integer, ByVal c As Integer)
-        ' num is a 1-based position across the RELAY nodes of all modules, in dictionary order;
-        ' column 5 gives 1. Each module's count is subtracted until the position falls inside one
-        ' module.
-        Dim num As Integer = c - 4
+        ' num is a 1-based position across the circuit columns of all modules, in dictionary order;
+        ' column 9 gives 1. Within a module the groups run DO, RELAY, Dimming, MUSIC as in
+        ' ShowRelay; each group's count is subtracted until the position falls inside one group.
+        Dim num As Integer = c - 8
         For Each kvp In DeviceModuleDic
-            For Each n In kvp.Value.Nodes
-                If n.Name.Equals("RELAY") Then
-                    If n.Nodes.Count < num Then
-                        num -= n.Nodes.Count
-                    Else
-                        n.Nodes(num - 1).Name = Grid1.Cell(r, c).Text
-                        Exit Sub
+            For Each gname In New String() {"DO", "RELAY", "Dimming", "MUSIC"}
+                For Each n In kvp.Value.Nodes
+                    If n.Name.Equals(gname) Then
+                        If n.Nodes.Count < num Then
+                            num -= n.Nodes.Count
+                        Else
+                            If gname.Equals("RELAY") Then n.Nodes(num - 1).Name = Grid1.Cell(r, c).Text
+                            Exit Sub
+                        End If
+                        ' Only the first node of each group name is considered.
+                        Exit For
                     End If
-                    ' Only the first RELAY node of each module is considered.
-                    Exit For
-                End If
+                Next
             Next
         Next
 
@@ -396,7 +398,7 @@ Public Class TestForm1
         End If
 
         Grid1.Range(3, demoindex, 3, demoindex + ModuleFre.Nodes.Count - 1).Locked = True
-        Grid1.Range(1, Startid, 4, Startid + ModuleFre.Nodes.Count - 1).Alignment = AlignmentEnum.LeftBottom
+        Grid1.Range(1, Startid, 4, demoindex + ModuleFre.Nodes.Count - 1).Alignment = AlignmentEnum.LeftBottom
         For index As Integer = 0 To ModuleFre.Nodes.Count - 1
             Grid1.Cell(3, demoindex + index).Text = (index + 1).ToString
             Console.WriteLine($"{ModuleFre.Name}_R:{ComboDropDownON.LightingCircuit1.ToString}_C:{Startid + index}_{(index + 1).ToString}")
@@ -616,13 +618,13 @@ Public Class TestForm1
         ' 9 - 3 = 6, the first key row.
         Dim m_MRow As Integer = ComboDropDownCol.max - 3
 
-        Dim m_Mcol As Integer = ComboDropDownCol.空改1
+        Dim m_Mcol As Integer = ComboDropDownCol.max
         DeviceModuleDic.Clear()
         SwitchConfig.Clear()
         DevModeInserfilag = 0
         ' Each pass loads one module. Analysismodel returns the row and column where the next
         ' module starts.
-        While m_MRow < Grid1.Rows - 1
+        While m_MRow < Grid1.Rows
 
             Dim devstr() As String = Grid1.Cell(m_MRow, 1).Text.Split(":")
             Dim filpath As String = DevModel & devstr(0) & ".xml"
@@ -634,6 +636,7 @@ Public Class TestForm1
                 ' Modules are keyed by their row 1 text, so the "file:n" keys come back as they
                 ' were saved.
                 DeviceModuleDic.Add(Grid1.Cell(m_MRow, 1).Text, tempmodel)
+                If tempmodel.Desc.DevInterface.Equals("RS485Polling") Then DevModeInserfilag += 1
             Else
                 ' The host row is named after its model, not "HostDevice". It is looked up in the
                 ' host model folder with "_" replaced by "-".
@@ -641,7 +644,7 @@ Public Class TestForm1
                 If (IO.File.Exists(filpath)) Then
                     Dim tempmodel As DeviceModel = LoadModelFromXml(filpath)
                     rowcol = Analysismodel(tempmodel, m_MRow, m_Mcol)
-                    DeviceModuleDic.Add(Grid1.Cell(m_MRow, 1).Text, tempmodel)
+                    DeviceModuleDic.Add("HostDevice", tempmodel)
 
                 Else
                     MsgBox($"加载失败！未找到文件{Grid1.Cell(m_MRow, 1).Text}.xml")
@@ -657,11 +660,18 @@ Public Class TestForm1
     End Sub
     Function Analysismodel(ByVal model As DeviceModel, ByVal row As Integer, ByVal col As Integer) As KeyValuePair(Of Integer, Integer)
         Dim parentstr As String = Grid1.Cell(row, 1).Text
+        ' Circuit columns run DO, RELAY, Dimming, MUSIC within a module, as laid out by ShowRelay.
+        Dim relaycol As Integer = col
+        Dim nextcol As Integer = col
+        For Each item In model.Nodes
+            If item.Name.Equals("DO") Then relaycol += item.Nodes.Count
+            If item.Name.Equals("DO") OrElse item.Name.Equals("RELAY") OrElse item.Name.Equals("Dimming") OrElse item.Name.Equals("MUSIC") Then nextcol += item.Nodes.Count
+        Next
         For Each item In model.Nodes
             If item.Name.Equals("RELAY") Then
                 For Each itemu In item.Nodes
-                    itemu.Name = Grid1.Cell(4, col).Text
-                    col += 1
+                    itemu.Name = Grid1.Cell(4, relaycol).Text
+                    relaycol += 1
                 Next
             End If
             If item.Name.Equals("DI") Then '按键信息
@@ -684,7 +694,7 @@ Public Class TestForm1
         Next
         ' Returns (next key row, next circuit column) as one pair.
         Dim rowcol As New Dictionary(Of Integer, Integer)
-        rowcol.Add(row, col)
+        rowcol.Add(row, nextcol)
         For Each item In rowcol
             Return item
         Next
@@ -789,7 +799,8 @@ Public Class TestForm1
 
         Dim dataFrames = tableObj.FillDataFrames(data)
 
-        Dim fileName As String = "C:\Users\Administrator\Desktop\Processform\test.dat"
+        Dim fileName As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "Processform", "test.dat")
+        Directory.CreateDirectory(Path.GetDirectoryName(fileName))
         ' Delete the old file first. FileMode.OpenOrCreate does not truncate, so a shorter output
         ' written over a longer old file would leave its trailing bytes in place.
         If File.Exists(fileName) Then
