@@ -88,7 +88,7 @@ Public Class TextChangedCommand
         ' edit.
         _model.SkipCellChange = True
         Dim node As RowNode = _model.FindRowNode(_row)
-        If node Is Nothing Then Exit Sub
+        If node Is Nothing Then _model.SkipCellChange = False : Exit Sub
         _model.LockGridAutoRedraw()
         ' The cell is written before the Select because column 1 reads its checkbox state back
         ' from the cell.
@@ -304,7 +304,7 @@ Public Class TextChangedCommand
     Public Overrides Sub Redo()
         _model.SkipCellChange = True
         Dim node As RowNode = _model.FindRowNode(_row)
-        If node Is Nothing Then Exit Sub
+        If node Is Nothing Then _model.SkipCellChange = False : Exit Sub
         _model.LockGridAutoRedraw()
         _grd.Cell(_row, _col).Text = _afterText
         _grd.Cell(_row, _col).BackColor = Color.White
