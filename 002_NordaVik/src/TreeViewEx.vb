@@ -32,7 +32,7 @@ Public Class TreeViewEx
     End Sub
 
     Public Sub PerformAfterCheck(e As TreeViewEventArgs)
-        OnAfterSelect(e)
+        OnAfterCheck(e)
     End Sub
 
     Public Sub PerformNodeMouseDoubleClick(e As TreeNodeMouseClickEventArgs)
