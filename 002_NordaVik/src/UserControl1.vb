@@ -134,7 +134,10 @@ Public Class UserControl1
                 fPath = ofd.FileName
                 ' The picture is inserted by way of the clipboard, so it replaces whatever the
                 ' clipboard held. False means the data is not kept after the program exits.
-                Dim _bitmap As Bitmap = New Bitmap(fPath)
+                Dim _bitmap As Bitmap
+                Using _file As New Bitmap(fPath)
+                    _bitmap = New Bitmap(_file)
+                End Using
                 Dim _dic As DataObject = New DataObject()
                 _dic.SetData(_bitmap)
                 Clipboard.SetDataObject(_dic, False)
@@ -189,7 +192,7 @@ Public Class UserControl1
             If start > (index + rowstr.Length) Then
                 Console.WriteLine("NOT行:1")
             Else
-                If ricstop < index Then
+                If Math.Max(ricstop, start) < index Then
                 Else
                     ProjectDescription_rictxt.Select(index, rowstr.Length)
                     Console.WriteLine(String.Format("index={0}, rowstr.Length={1}", index, rowstr.Length))
