@@ -54,9 +54,11 @@ Public Class pelretiaFtpServer
             Dim ftp = TelrolixFtp.CreateObject()
             ftp.FtpHost = FtpHost
 
-            ftp.FtpDownload(dirpath, filename, FtpLocalExists.Append)
+            ftp.FtpDownload(dirpath, filename, FtpLocalExists.Overwrite)
 
         Catch ex As Exception
+            _startFlag = 1
+            RaiseEvent updateIcon(1)
         End Try
 
     End Sub
@@ -247,7 +249,8 @@ Public Class pelretiaFtpServer
             Next
 
         Catch ex As Exception
-
+            _startFlag = 1
+            RaiseEvent updateIcon(1)
         End Try
 
         Return filerow_li
