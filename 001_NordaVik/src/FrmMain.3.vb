@@ -110,6 +110,9 @@ Partial Public Class FrmMain
                 If _TableInteraction.Save(fnm) Then
                     AddLog("保存文件成功")
                     g_Xml_FullName = fnm
+                Else
+                    MsgBox("保存文件失败！")
+                    Return
                 End If
                 AddLog("上传文件")
                 Dim result As FluentFTP.FtpStatus = TELROLIXModule.TelrolixFtp.CreateObject.FtpUploadPelretia(ftpfnm, fnm)

@@ -16,6 +16,7 @@ Partial Public Class FrmMain
 
     Private Sub TsBtnLoad_Click(sender As Object, e As EventArgs) Handles TsBtnLoad.Click
         Me.Cursor = Cursors.WaitCursor
+        Dim ruleCheckStopped As Boolean = False
 
         Try
             Dim _output_lvl As Integer, _error_lvl As Integer
@@ -25,6 +26,7 @@ Partial Public Class FrmMain
                 ' and are turned back on after the check below.
                 _grdModel.CreateErrHightTimer(False)
                 _grdModel._gIsEnableGobleRuleCheck = False
+                ruleCheckStopped = True
                 '当前文件已修改
                 If (_grdModel._isCellChanged) Then
                     Dim strPrompt As String
@@ -115,9 +117,16 @@ Partial Public Class FrmMain
             _grdModel.StartGobleRuleCheck(_output_lvl, _error_lvl)
             _grdModel.CreateErrHightTimer(True)
             _grdModel._gIsEnableGobleRuleCheck = True
+            ruleCheckStopped = False
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            MsgBox(ex.Message, MsgBoxStyle.Information, "打开文件错误")
+        Finally
+            If ruleCheckStopped Then
+                _grdModel.CreateErrHightTimer(True)
+                _grdModel._gIsEnableGobleRuleCheck = True
+            End If
         End Try
 
 
@@ -360,6 +369,8 @@ Partial Public Class FrmMain
                     Dim ftpPath As String = tmpPath + "\" + tmpXmlName
                     If _grdModel.Save(savePath) Then
                         g_Xml_FullName = savePath
+                    Else
+                        Exit Sub
                     End If
 
 
