@@ -1,7 +1,7 @@
 Imports NordaVik.GridModel
 
 ''' <summary>
-''' The room's device-event table (J7-J14) driven through FrmMain's buttons on the model files the
+''' The room's device-event table driven through FrmMain's buttons on the model files the
 ''' program syncs into its data folder.
 ''' </summary>
 Public Class EventTableTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' C-series tool jobs J26-J31 (search, direct mode, sweep, pick a host, write and bind, upgrade) run
+''' C-series tool jobs (search, direct mode, sweep, pick a host, write and bind, upgrade) run
 ''' through the tool in FrmMain's tab against RcuHost stand-ins on 127.0.26.x, the back-office
 ''' stand-in and the DhcpServer stand-in; and the tool's frame checks.
 ''' </summary>

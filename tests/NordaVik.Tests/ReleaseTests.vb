@@ -1,8 +1,8 @@
 Imports MySql.Data.MySqlClient
 
 ''' <summary>
-''' Issue 9: opening a released config (J4), sync download and version history (J5), project sync and
-''' model sync (J6), release to project (J15) and firmware release (J17), against the FTP server and
+''' Opening a released config, sync download and version history, project sync and model sync,
+''' release to project and firmware release, against the FTP server and
 ''' MariaDB on this machine. Each test gets its own room type RelTest (2901) under DemoHotel.
 ''' </summary>
 Public Class ReleaseTests

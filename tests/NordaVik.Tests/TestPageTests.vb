@@ -1,4 +1,4 @@
-' Test pages, R&D page and batch cloud data of the C-series tool (J32-J34), run from FrmMain's tab
+' Test pages, R&D page and batch cloud data of the C-series tool, run from FrmMain's tab
 ' "RCU 通讯" against RcuHost stand-ins started here (127.0.32.x) with state files of their own.
 Public Class TestPageTests
     Inherits ToolTests
@@ -26,7 +26,7 @@ Public Class TestPageTests
         Return HostValue(file, key)
     End Function
 
-    ' Binds (with "" unbinds, as the sample data has it) a room's MAC in the cloud stand-in, as J30 does.
+    ' Binds (with "" unbinds, as the sample data has it) a room's MAC in the cloud stand-in, as writing room info does.
     Private Sub BindCloudMac(room As String, mac As String)
         Using c As New Net.WebClient()
             c.Encoding = Text.Encoding.UTF8
