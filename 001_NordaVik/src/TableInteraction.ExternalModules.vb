@@ -132,6 +132,7 @@ Partial Public Class TableInteraction
                     .Add(node.PROTOCOL_VER)
                     .Add(CInt(FindAttributeValueUnderModel(pNode, "设备存在", "重发次数")))
                     .AddRange(devTimeout)
+                    centerIP = New Byte(3) {}
                     If node.DEV_TYPE_DATA.Equals("42") Then
                         Dim ct_ipaddress As IPAddress = IPAddress.Parse(FindAttributeValueUnderModel(pNode, "设备存在", "中控IP地址"))
                         centerIP = ct_ipaddress.GetAddressBytes()
@@ -139,9 +140,8 @@ Partial Public Class TableInteraction
                         Dim dom_ipaddress As IPAddress = IPAddress.Parse(FindAttributeValueUnderModel(pNode, "设备存在", "域控IP地址"))
                         centerIP = dom_ipaddress.GetAddressBytes()
                     End If
-                    ' centerIP is declared once per device and only reassigned for types "42" and
-                    ' "43", so it keeps its last value from one key to the next. An IPv4 address
-                    ' gives the 4 bytes this layout expects.
+                    ' centerIP is cleared for each key and set only for types "42" and "43". An
+                    ' IPv4 address gives the 4 bytes this layout expects.
                     .AddRange(centerIP)
                     .AddRange(bleName)
                 End With
