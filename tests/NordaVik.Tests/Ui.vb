@@ -101,9 +101,6 @@ Public Module Ui
     Private ReadOnly Property Host As Control
         Get
             If _host Is Nothing Then
-                ' The tool's receive loops hold pool threads (Session.Login ends each window's model-sync
-                ' loop); enough pool threads keep the FTP and socket callbacks from waiting.
-                ThreadPool.SetMinThreads(100, 100)
                 Dim ready As New ManualResetEvent(False)
                 Dim th As New Thread(Sub()
                                          _host = New Control()
