@@ -7,9 +7,9 @@ Partial Public Class FrmCSeriesConfig
     Inherits System.Windows.Forms.Form
     '设置设备信息
     Private Function SelectDevListData(dtTable As DataTable)
-        ' First header byte is Rows \ 2 + 1, so 5 rows gives 3. The second byte is this packet's
-        ' 1-based index, raised after each full pair.
-        Dim ListNum As Integer = dtTable.Rows.Count \ 2 + 1
+        ' First header byte is the packet count, (Rows + 1) \ 2, so 5 rows gives 3 and 4 rows 2.
+        ' The second byte is this packet's 1-based index, raised after each full pair.
+        Dim ListNum As Integer = (dtTable.Rows.Count + 1) \ 2
         Dim ListIndex As Integer = 1
         Dim devSetList As New List(Of Byte)
         devSetList.Add(ListNum)
@@ -38,12 +38,12 @@ Partial Public Class FrmCSeriesConfig
                 devSetList.Add(0)
             Next
             Dim devTypeNumber(15) As Byte
-            Dim devNum As Byte() = System.Text.Encoding.UTF8().GetBytes("DevTypeNumber")
-            Array.Copy(devNum, 0, devTypeNumber, 0, devNum.Length)
+            Dim devNum As Byte() = System.Text.Encoding.UTF8().GetBytes(row("DevTypeNumber"))
+            Array.Copy(devNum, 0, devTypeNumber, 0, Math.Min(devNum.Length, 16))
             devSetList.AddRange(devTypeNumber)
             Dim devName(15) As Byte
-            Dim devNameList As Byte() = System.Text.Encoding.UTF8().GetBytes("DevName")
-            Array.Copy(devNameList, 0, devName, 0, devNameList.Length)
+            Dim devNameList As Byte() = System.Text.Encoding.UTF8().GetBytes(row("DevName"))
+            Array.Copy(devNameList, 0, devName, 0, Math.Min(devNameList.Length, 16))
             devSetList.AddRange(devName)
             ' Remarks must encode to at most 138 UTF-8 bytes, or Array.Copy throws; shorter text
             ' is zero-padded to 138.
@@ -400,7 +400,7 @@ Partial Public Class FrmCSeriesConfig
         Dim commandType As Byte = &H9
         Dim data(0) As Byte
         If CheckBox5.Checked Then
-            data(0) = &H16
+            data(0) = &H10
         Else
             data(0) = &H0
         End If

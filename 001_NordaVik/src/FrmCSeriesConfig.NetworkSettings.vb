@@ -222,9 +222,8 @@ Partial Public Class FrmCSeriesConfig
         Dim _DHCP As Byte() = GetDHCPData()
         Dim _dhcpData As Byte() = GetDHCP(_DHCP)
 
-        ' This is built on every call, even when CheckBox33 is unchecked, so the four server texts
-        ' are always converted to bytes.
-        Dim _server As Byte() = GetServerData(server1, server2, server3, server4)
+        ' Built only when CheckBox33 is checked; the server texts are then validated numbers.
+        Dim _server As Byte() = If(Me.CheckBox33.Checked, GetServerData(server1, server2, server3, server4), Nothing)
 
         ' _count is the number of 4-byte-header blocks that follow it. DHCP flags alone make 1
         ' block, and the server block makes 2. Static IP adds IP, subnet, gateway and DNS, giving

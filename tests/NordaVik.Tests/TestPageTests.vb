@@ -309,6 +309,10 @@ Public Class TestPageTests
                    For i = 0 To boxes.Length - 1
                        Ui.Member(s.tool, boxes(i)).Text = values(i)
                    Next
+                   ' The server option is off, so its empty fields are not sent.
+                   For Each b In {"TextBox60", "TextBox59", "TextBox58", "TextBox35"}
+                       Ui.Member(s.tool, b).Text = ""
+                   Next
                    Ui.Click(s.tool, "Button22")
                    Replied(s.main, 1)
                    seen.AddRange(Ui.Messages)
