@@ -86,6 +86,12 @@ Public Class pelretiaFtpServer
                 ' Hashing reads every local file; a file that cannot be read is left out of the listing.
                 Dim SQLfileData As List(Of Dictionary(Of String, String)) = filetosqlfunction(pathList)
                 Dim FileMysqlRow As List(Of Dictionary(Of String, String)) = GetMysqlfiledata(_dbLoginStr)
+                If IsNothing(FileMysqlRow) Then
+                    _startFlag = 1
+                    num = 600
+                    RaiseEvent updateIcon(1)
+                    Continue While
+                End If
                 ' Proofreadfile also fills SyncNumber with the row indexes that FTPDownloadFile
                 ' needs, so SyncNumber is cleared only after the download.
                 Dim SyncFile As Dictionary(Of String, String) = Proofreadfile(SQLfileData, FileMysqlRow)
@@ -182,8 +188,8 @@ Public Class pelretiaFtpServer
     End Function
 
     ''' <summary>
-    ''' Each available row becomes a map from column name to string. Any error yields an empty list,
-    ''' which the sync pass treats as nothing to download.
+    ''' Each available row becomes a map from column name to string. Any error yields Nothing,
+    ''' which the sync pass reports as a failed pass.
     ''' </summary>
     Public Function GetMysqlfiledata(ByVal DbConnString As String) As List(Of Dictionary(Of String, String))
         Dim ResultList As New List(Of Dictionary(Of String, String))
@@ -202,7 +208,7 @@ Public Class pelretiaFtpServer
                 ResultList.Add(FileModelRow)
             Next
         Catch ex As Exception
-
+            Return Nothing
         End Try
         Return ResultList
     End Function

@@ -83,6 +83,12 @@ Public Class pelretiaFtpServer
                 Dim _FilePath_li As List(Of String) = Enumerationdirectory(_SyncLoadDirPath) '枚举本地所有文件
                 Dim _Filerow_li As List(Of Dictionary(Of String, String)) = filetosqlfunction(_FilePath_li) '转成Dictionary结构
                 Dim _DataBase_li As List(Of Dictionary(Of String, String)) = GetMysqlfiledata(_dbLoginStr)
+                If IsNothing(_DataBase_li) Then
+                    _startFlag = 1
+                    num = 600
+                    RaiseEvent updateIcon(1)
+                    Continue While
+                End If
                 Dim _Proofread_li As New Dictionary(Of String, String)
                 _Proofread_li = Proofreadfile(_Filerow_li, _DataBase_li) '校对文件
                 FTPDownloadFile(_Proofread_li, _DataBase_li)
@@ -193,9 +199,8 @@ Public Class pelretiaFtpServer
             Dim dt As DataTable
             Using SQLiteConn As New DbExecutor(DbExecutor.DbTypeEnum.Mysql, DbConnString)
                 SQLiteConn.Open()
-                ' Only rows with Available = '1' take part. If the query fails, an empty list
-                ' comes back, which the caller then reports as a completed sync with nothing to
-                ' download.
+                ' Only rows with Available = '1' take part. If the query fails, Nothing comes
+                ' back, which the caller reports as a failed sync.
                 dt = SQLiteConn.ExecuteDataTable(SQLiteConn.CmdHelper.SearchAll("tbl_model_file_data", "Available = '1'"), True)
                 SQLiteConn.Close()
             End Using
@@ -214,7 +219,7 @@ Public Class pelretiaFtpServer
             Next
 
         Catch ex As Exception
-
+            Return Nothing
         End Try
 
         Return filerow_li

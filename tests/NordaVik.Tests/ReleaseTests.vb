@@ -178,6 +178,14 @@ Public Class ReleaseTests
         Session.Close(main)
         Assert.Contains("RelTest/云端", rows)
         Assert.Contains("/本地", rows)
+        ' A pass whose database listing fails is reported as failed, not as done.
+        Dim sync As New pelretiaFtpServer(ModelDir, "Server=127.0.0.1;Port=1;Uid=nordavik;Pwd=nordavik;")
+        Dim states As New Concurrent.ConcurrentQueue(Of Integer)
+        AddHandler sync.updateIcon, Sub(flag) states.Enqueue(flag)
+        ThreadPool.QueueUserWorkItem(Sub() sync.PushBasket())
+        Assert.True(WaitFor(Function() states.Count >= 2))
+        sync.IsRuning = False
+        Assert.Equal({0, 1}, states.Take(2))
     End Sub
 
     <Fact>
