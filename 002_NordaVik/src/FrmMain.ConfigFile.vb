@@ -123,6 +123,7 @@ Partial Public Class FrmMain
             Me.Cursor = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.Information, "打开文件错误")
         Finally
+            Me.Cursor = Cursors.Default
             If ruleCheckStopped Then
                 _grdModel.CreateErrHightTimer(True)
                 _grdModel._gIsEnableGobleRuleCheck = True
@@ -684,8 +685,8 @@ Partial Public Class FrmMain
                     ' The .dat beside the current file goes with it under the new name. An old
                     ' target .dat is deleted first because File.Copy without overwrite throws if
                     ' the target exists. An empty g_Xml_FullName makes File.Exists false, so
-                    ' nothing is copied.
-                    If IO.File.Exists(g_Xml_FullName.Replace(".xml", ".dat")) Then
+                    ' nothing is copied, and so does saving under the current name.
+                    If IO.File.Exists(g_Xml_FullName.Replace(".xml", ".dat")) AndAlso strFileName <> g_Xml_FullName Then
                         If IO.File.Exists((strFileName.Replace(".xml", ".dat"))) Then
                             IO.File.Delete(strFileName.Replace(".xml", ".dat"))
                         End If

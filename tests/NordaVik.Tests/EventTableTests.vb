@@ -95,6 +95,19 @@ Public Class EventTableTests
                        Ui.Click(main, "tsb_SaveFile")
                    End Sub)
             Assert.Equal({"保存成功！" & xml}, Ui.Messages)
+            ' Save As onto the open file keeps the .dat beside it.
+            File.WriteAllText(xml.Replace(".xml", ".dat"), "dat")
+            ' The dialog's own overwrite prompt opens from its Save button, so the button is pressed from the dialog's loop.
+            Dim pressed = False
+            Ui.Run(Sub() Ui.Click(main, "TsBtnSaveAs"), Function(f)
+                                                            Dim owner = Ui.Member(f, "owner")
+                                                            If pressed OrElse Not TypeOf owner Is FileDialog Then Return DialogResult.None
+                                                            pressed = True
+                                                            DirectCast(Ui.Member(owner, "fileNameComboBox"), ComboBox).Text = xml
+                                                            f.BeginInvoke(Sub() DirectCast(Ui.Member(owner, "openSaveButton"), Button).PerformClick())
+                                                            Return DialogResult.None
+                                                        End Function, DialogResult.Yes)
+            Assert.Equal("dat", File.ReadAllText(xml.Replace(".xml", ".dat")))
 
             model = NewTable(main)
             Ui.Run(Sub() Ui.Click(main, "TsBtnLoad"), Pick(xml))
@@ -103,6 +116,12 @@ Public Class EventTableTests
             Dim xls = Path.Combine(_dir, "room.xls")
             Ui.Run(Sub() Ui.Click(main, "tsb_ExportToExcel"), Pick(xls))
             Assert.Contains("场景：迎宾", File.ReadAllText(xls))
+            ' A load cancelled at the save prompt gives the cursor back.
+            Ui.Run(Sub()
+                       Edit(model, Nodes(model, RowNode.RowTypeEnum.ContextualModel).Single(), 2, "迎宾2")
+                       Ui.Click(main, "TsBtnLoad")
+                   End Sub, messageResult:=DialogResult.Cancel)
+            Assert.Equal(Cursors.Default, main.Cursor)
         Finally
             Session.Close(main)
         End Try
