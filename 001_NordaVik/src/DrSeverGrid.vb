@@ -38,9 +38,10 @@ Public Class DrSeverGrid
 
     Public Function Save(ByVal OuputFullName As String) As Boolean
         Dim xws = New XmlWriterSettings()
-        ' The XML is first written under the name with ".pelretia" replaced by ".xml", then
-        ' renamed onto the target.
+        ' The XML is first written under the name with ".pelretia" replaced by ".xml" (or with
+        ' ".tmp" added when the name has no ".pelretia"), then renamed onto the target.
         Dim tmppath = OuputFullName.Replace(".pelretia", ".xml")
+        If tmppath.Equals(OuputFullName) Then tmppath &= ".tmp"
         Try
             With xws
                 .Indent = True
@@ -297,8 +298,7 @@ Public Class DrSeverGrid
                     Dim k As Integer = 0
 
                     ' Any failing row (bad JSON, or a non-numeric scene value in CInt) ends the
-                    ' loop. Later rows are skipped and only the counter is written to the console.
-                    ' The locking, alignment and scene-id steps below still run.
+                    ' load with an error that names the row, which reaches the caller.
                     Try
                         For Each item In elm.ChildNodes
 
@@ -400,6 +400,7 @@ Public Class DrSeverGrid
                         Next
                     Catch ex As Exception
                         Console.WriteLine(k)
+                        Throw New Exception(String.Format("LoadXml row {0}: {1}", k, ex.Message), ex)
                     End Try
                     For Each rown In rowHiply
                         Dic_Dgrid.Row(rown).Locked = True

@@ -85,9 +85,6 @@ Partial Public Class FrmMain
         ' Nothing is released unless the dialog returns OK.
         If releaseControl.ShowDialog = DialogResult.OK Then
 
-            _TableInteraction.TestReportingScenario(Account, _project.HotelCode, _project.RoomType(g_CurrentTreeNodeRoomTypeItemIndex).structRoomType_ID, tmpXmlName, _TableInteraction.ConfigInfo.CfgFileVersion)
-            _TableInteraction.UploadConfiguredDevicesList(_project.HotelCode, _project.RoomType(g_CurrentTreeNodeRoomTypeItemIndex).structRoomType_ID, DbConnString)
-
             Dim inputpw As String
             inputpw = releaseControl.ReleasePassword_txt.Text
             Dim NewNotes As String = releaseControl.ReleaseNotes_txt.Text
@@ -98,6 +95,8 @@ Partial Public Class FrmMain
                 MsgBox("发布密码错误")
                 Return
             End If
+            _TableInteraction.TestReportingScenario(Account, _project.HotelCode, _project.RoomType(g_CurrentTreeNodeRoomTypeItemIndex).structRoomType_ID, tmpXmlName, _TableInteraction.ConfigInfo.CfgFileVersion)
+            _TableInteraction.UploadConfiguredDevicesList(_project.HotelCode, _project.RoomType(g_CurrentTreeNodeRoomTypeItemIndex).structRoomType_ID, DbConnString)
             If CreateXmlPath() Then
                 ' The chosen firmware names are written to the room type before the save and
                 ' upload steps that follow.
@@ -189,7 +188,7 @@ Partial Public Class FrmMain
 
                 If sdg.ShowDialog() = DialogResult.OK Then
                     Sfn = sdg.FileName
-                    If System.IO.File.Exists(g_Xml_FullName.Replace(".pelretia", ".dat")) Then
+                    If System.IO.File.Exists(g_Xml_FullName.Replace(".pelretia", ".dat")) AndAlso Sfn <> g_Xml_FullName Then
                         If System.IO.File.Exists(Sfn.Replace(".pelretia", ".dat")) Then System.IO.File.Delete(Sfn.Replace(".pelretia", ".dat"))
                         System.IO.File.Copy(g_Xml_FullName.Replace(".pelretia", ".dat"), Sfn.Replace(".pelretia", ".dat"))
                     End If

@@ -843,7 +843,7 @@ Public Class TableCompile
                     Case Chr(-24080).ToString
                         bytearr(0) = &H1
                     Case Chr(-24075).ToString
-                        bytearr(0) = &H1
+                        bytearr(0) = &H2
                     Case Else
                         Return Nothing
                 End Select

@@ -351,6 +351,7 @@ Partial Public Class TableInteraction
 		Catch ex As Exception
 			If handlersRemoved Then grdAddHandler()
 			If gridLocked Then UnLockGridAutoRedraw()
+			MsgBox(String.Format("打开文件失败：{0}", ex.Message))
 			Return False
 		End Try
 

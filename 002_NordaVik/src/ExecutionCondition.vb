@@ -51,6 +51,7 @@ Public Class ExecutionCondition
     ''' </summary>
     Public SceneNumber As Dictionary(Of String, String)
     Private isloadok As Boolean = False
+    Private G_CardKey As Boolean = False
     Private Sub ExecutionCondition_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Created before the Init_ calls because setting Cob_KeyType.SelectedIndex raises
         ' Cob_KeyType_TextChanged, which already uses Dic_2 and SceneNumber.
@@ -198,7 +199,7 @@ Public Class ExecutionCondition
                     ' In the card-event layout, column 2 holds the parameter name used as the key.
                     ' Other layouts key by device code, converted to the label shown in column 1.
                     For Each data As KeyValuePair(Of String, String) In Me.G_celltag
-                        If Me.G_Row = 7 Then
+                        If Me.G_Row = 7 OrElse G_CardKey Then
                             If Me.chushen_Grid.Cell(c, 2).Text.Equals(data.Key) Then
                                 Me.chushen_Grid.Cell(c, 3).Text = data.Value
                             End If
@@ -381,10 +382,9 @@ Public Class ExecutionCondition
         Dim valdataarr = inputstr.Split(","c)
 
         If valdataarr.Length > 0 Then
-            ' Substring match: the first item whose text contains the input code anywhere is
-            ' selected.
+            ' The item whose code (its first word) equals the input code is selected.
             For i As Integer = 0 To Me.Cob_KeyType.Items.Count - 1
-                If Me.Cob_KeyType.Items.Item(i).ToString.Contains(valdataarr(0)) Then
+                If Me.Cob_KeyType.Items.Item(i).ToString.Split(" "c)(0).Equals(valdataarr(0)) Then
                     Me.Cob_KeyType.SelectedIndex = i
                     Exit For
                 End If
@@ -747,7 +747,8 @@ Public Class ExecutionCondition
     End Function
 
     Public Sub GetG_Result()
-        If isloadok = False Then Return
+        ' With no key type (an empty list, or no condition file) there is nothing to build.
+        If isloadok = False OrElse Me.Cob_KeyType.SelectedIndex < 0 Then Return
         Me.G_Result = String.Empty
 
         ' Combo items must read "<code> <label>"; the code is word 0 and the label is word 1.
@@ -769,13 +770,16 @@ Public Class ExecutionCondition
         Dim ModeType() = Me.ComboBox1.Text.Split(" ")
         ' True when G_celltag or SceneNumber is Nothing, or when no scene is selected.
         If Not (Not IsNothing(Me.G_celltag) AndAlso Not IsNothing(Me.SceneNumber)) OrElse String.IsNullOrEmpty(Me.ComboBox1.Text) Then
+            ' SetMasterMask reads the old link from CallRow, so it runs before CallRow goes.
+            SetMasterMask(Me.G_Row, Nothing)
             If Me.G_celltag.ContainsKey("CallRow") Then Me.G_celltag.Remove("CallRow")
-            SetMasterMask(Me.G_Row, ModeType(0))
         Else
             ' Only text offered by ComboBox1_DropDown counts as a link.
             If Me.SceneNumber.ContainsKey(Me.ComboBox1.Text) Then
                 ''清除行态设置
                 clearcelltext(Me.G_Row)
+                ''刷新并联掩码
+                SetMasterMask(Me.G_Row, ModeType(0))
                 ''刷新并联场景
                 If Me.G_celltag.ContainsKey("CallRow") Then
                     Me.G_celltag("CallRow") = ModeType(0)
@@ -783,20 +787,19 @@ Public Class ExecutionCondition
                     Me.G_celltag.Add("CallRow", ModeType(0))
                 End If
             End If
-            ''刷新并联掩码
-            SetMasterMask(Me.G_Row, ModeType(0))
         End If
     End Sub
 
     ''' <summary>
     ''' CallRowA, in a host row's column-6 tag (a JSON object of strings), lists comma-separated
     ''' scene numbers of the rows that follow it. This moves inrow's scene number from the row
-    ''' matching the stored CallRow to the row matching newcallrow.
+    ''' matching the stored CallRow (if any) to the row matching newcallrow (if any), so it runs
+    ''' before CallRow is changed.
     ''' </summary>
     Public Sub SetMasterMask(inrow As Integer, newcallrow As String)
         ''刷新并联掩码 Configction["CallRowA"]
-        If Me.G_celltag.ContainsKey("CallRow") Then
-            Dim oldcallrow As String = Me.G_celltag("CallRow")
+        If Me.G_celltag.ContainsKey("CallRow") OrElse Not IsNothing(newcallrow) Then
+            Dim oldcallrow As String = If(Me.G_celltag.ContainsKey("CallRow"), Me.G_celltag("CallRow"), Nothing)
             ''删除旧掩码
             For rowindex As Integer = 7 To Me.G_grid.Rows - 1
                 If Me.G_grid.Cell(rowindex, 3).Text.Equals(oldcallrow) Then
@@ -815,7 +818,7 @@ Public Class ExecutionCondition
                                 outbufstr = String.Format("{0}{1},", outbufstr, bitstr)
                             End If
                         Next
-                        If outbufstr.Length > 0 Then outbufstr.Substring(0, outbufstr.Length - 1)
+                        If outbufstr.Length > 0 Then outbufstr = outbufstr.Substring(0, outbufstr.Length - 1)
                         tagDic.Item("CallRowA") = outbufstr
                         Me.G_grid.Cell(rowindex, 6).Tag = JsonConvert.SerializeObject(tagDic)
                     End If
@@ -829,7 +832,7 @@ Public Class ExecutionCondition
                     If IsNothing(tagDic) Then tagDic = New Dictionary(Of String, String)
                     If Not IsNothing(tagDic) AndAlso tagDic.ContainsKey("CallRowA") Then
                         Console.WriteLine(tagDic("CallRowA"))
-                        tagDic.Item("CallRowA") = String.Format("{0}{1}", tagDic("CallRowA"), Me.G_grid.Cell(inrow, 3).Text)
+                        tagDic.Item("CallRowA") = String.Format("{0},{1}", tagDic("CallRowA"), Me.G_grid.Cell(inrow, 3).Text).TrimStart(","c)
                     Else
                         tagDic.Add("CallRowA", Me.G_grid.Cell(inrow, 3).Text)
                     End If
@@ -840,7 +843,7 @@ Public Class ExecutionCondition
     End Sub
     Public Sub GetG_celltag()
         If Me.SplitContainer4.Panel2Collapsed = False AndAlso Me.chushen_Grid.Rows > 0 Then
-            If Me.G_Row = 7 Then
+            If Me.G_Row = 7 OrElse G_CardKey Then
                 For c As Integer = 1 To Me.chushen_Grid.Rows - 1
                     ' Only the rows appended per value have an empty column 1, so the parameter
                     ' header row is skipped.
@@ -893,16 +896,17 @@ Public Class ExecutionCondition
         GetG_Result()
         ' Collapsed first; only the layouts that add rows open it again.
         Me.SplitContainer4.Panel2Collapsed = True
+        G_CardKey = False
         Select Case Me.Cob_KeyType.Text
             Case "1365 所有卡插入", "2730 所有卡拔入", "1 客人卡插入", "2 客人卡拔入", "4 服务员卡插入", "8 服务员卡拔入",
                  "256 经理卡插入", "512 经理卡拔入", "1024 工程卡插入", "2048 工程卡拔入", "4096 总管卡插入", "8192 总管卡拔入", "16384 高频卡插入", "32768 高频卡拔入"
-                ' G_Row is also the host-grid row index used by ComboBox1_DropDown, SetMasterMask
-                ' and the row locks. The value 7 additionally selects the card-event layout of
-                ' chushen_Grid, and nothing in this form sets it back.
-                G_Row = 7
+                ' A card key type selects the card-event layout of chushen_Grid, as row 7 does.
+                ' G_Row stays the edited host-grid row that ComboBox1_DropDown, SetMasterMask and
+                ' the row locks use.
+                G_CardKey = True
         End Select
         ''初始化
-        If G_Row = 7 Then
+        If G_Row = 7 OrElse G_CardKey Then
             initTablechushen_Grid1()
             ''检查赋值
             Setingchushen_Grid()
@@ -1023,7 +1027,7 @@ Public Class ExecutionCondition
     Private Sub chushen_Grid_ComboDropDown(Sender As Object, e As FlexCell.Grid.ComboDropDownEventArgs) Handles chushen_Grid.ComboDropDown
         If e.Row > 0 Then
             Me.chushen_Grid.ComboBox(e.Col).Items.Clear()
-            If Me.G_Row = 7 Then ''D 型按键
+            If Me.G_Row = 7 OrElse G_CardKey Then ''D 型按键
                 ' Fixed choices for the card-event layout.
                 Me.chushen_Grid.ComboBox(e.Col).Items.AddRange(New Object() {"5", "10", "20", "50", "80"})
             Else

@@ -980,17 +980,17 @@ Public Class TableCompile
             Case "RELAY"
                 Select Case straction
                     Case Chr(-24116).ToString()
-                        '关
+                        '开
                         result(0) = 1
                     Case Chr(-23592).ToString()
-                        '开
+                        '关
                         result(0) = 2
                     Case Chr(-24080).ToString()
                         '打开
                         result(0) = 1
                     Case Chr(-24075).ToString()
                         '关闭
-                        result(0) = 1
+                        result(0) = 2
                     Case Else
                         Return Nothing
                 End Select

@@ -234,6 +234,17 @@ Public Class LogicTableTests
             Assert.Equal("admin", Text.Encoding.ASCII.GetString(dat(0), 1, 5))
             Assert.Equal("DemoHotel", Text.Encoding.ASCII.GetString(dat(0), 44, 9))
             Assert.Contains(dat, Function(f) Contains(f, {1, 0, 1, 0, 1, 0, 0, 1}))
+            ' Relay marks: √ and ○ switch on (1), Ｘ and □ off (2).
+            Assert.Equal({1, 2, 1, 2}, {-24116, -23592, -24080, -24075}.Select(Function(c) CInt(New TableCompile().GetSymbolicAction("RELAY", Chr(c))(0))))
+            ' A name without ".pelretia" saves too; a file with a broken row is refused with its error, not opened in part.
+            Dim plain = Path.Combine(_dir, "room.cfg"), saved = False
+            Ui.Run(Sub() saved = Table(main).Save(plain))
+            Assert.True(saved AndAlso IO.File.Exists(plain))
+            Dim saveText = IO.File.ReadAllText(file)
+            IO.File.WriteAllText(file, saveText.Insert(saveText.IndexOf("DicRow=""{") + 9, "x"))
+            Ui.Run(Sub() Ui.Click(main, "ToolStripButton10"), Function(f) PickFile(f, file), DialogResult.No)
+            Assert.Contains(Ui.Messages, Function(m) m.StartsWith("打开文件失败：LoadXml row 1:"))
+            Assert.Equal("", CStr(Ui.Member(main, "g_Xml_FullName")))
         Finally
             Session.Close(main)
         End Try
@@ -393,6 +404,62 @@ Public Class LogicTableTests
         Assert.Equal({False, True}, accepted)
     End Sub
 
+    ' Opens the 执行条件 dialog on a row as the table does (double-click of column 6), runs steps in it, and on OK writes its tag and result back.
+    Private Shared Sub EditCondition(g As FlexCell.Grid, rows As List(Of TableRowTag), row As Integer, keys As String(), steps As Action(Of Form))
+        Dim fc As New ExecutionCondition With {.G_grid = g, .G_ActionConfiguration = rows, .G_Row = row, .G_ConfigActionConcitons = Conditions(), .G_input = g.Cell(row, 6).Text, .G_ModeDevType = keys,
+            .g_BasicClasses = NordaVik.XmlSerializer.DeserializeFormXml(Of DeviceObjectClasses)(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Model", "BaseModel", "LogicBase.xml")),
+            .G_celltag = If(Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, String))(g.Cell(row, 6).Tag), New Dictionary(Of String, String))}
+        ' Mono's ComboBox raises no TextChanged when its selection is set in code, as .NET's does, so the key type's is raised here.
+        Ui.Run(Sub()
+                   If fc.ShowDialog() <> DialogResult.OK Then Return
+                   g.Cell(row, 6).Tag = Newtonsoft.Json.JsonConvert.SerializeObject(fc.G_celltag)
+                   g.Cell(row, 6).Text = fc.G_Result
+               End Sub, Function(f) Once(f, Sub()
+                                                GetType(Control).GetMethod("OnTextChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Ui.Member(f, "Cob_KeyType"), {EventArgs.Empty})
+                                                steps(f)
+                                            End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub ExecutionConditionLinksRowsToAHostSceneAndMovesOrClearsTheLink()
+        ' Rows 7 to 10 of one key device, scenes 1 to 4, all with key code 1.
+        Dim g As FlexCell.Grid = Nothing
+        Dim rows = Enumerable.Range(0, 4).Select(Function(i) New TableRowTag With {.G_DevNodeName = "KEY", .G_DicRow = New Dictionary(Of Integer, String) From {{6, "1,1,0"}}}).ToList()
+        Ui.Run(Sub()
+                   g = New FlexCell.Grid With {.Rows = 11, .Cols = 8}
+                   For r = 7 To 10
+                       g.Cell(r, 3).Text = CStr(r - 6)
+                       g.Cell(r, 5).Text = "按键" & r
+                       g.Cell(r, 6).Text = "1,1,0"
+                   Next
+               End Sub)
+        Dim keys = {"1 按下", "2 松开"}
+        Dim link = Function(scene As String) New Action(Of Form)(Sub(f)
+                                                                      Dim combo = DirectCast(Ui.Member(f, "ComboBox1"), ComboBox)
+                                                                      combo.SelectedItem = combo.Items.Cast(Of String).First(Function(i) i.Split(" "c)(0) = scene)
+                                                                      Ui.Click(f, "Button1")
+                                                                  End Sub)
+        Dim callRowA = Function(r As Integer) Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, String))(g.Cell(r, 6).Tag)("CallRowA")
+        ' A card key type keeps the edited row (9) and picks the item whose code is 1, not 1365; no key type at all still opens.
+        Dim offered As String() = Nothing, keyType As String = Nothing
+        EditCondition(g, rows, 9, {"1365 所有卡插入", "1 客人卡插入"}, Sub(f)
+                                                                        offered = DirectCast(Ui.Member(f, "ComboBox1"), ComboBox).Items.Cast(Of String).ToArray()
+                                                                        keyType = DirectCast(Ui.Member(f, "Cob_KeyType"), ComboBox).Text
+                                                                        f.Close()
+                                                                    End Sub)
+        Assert.Equal("1 客人卡插入", keyType)
+        Assert.Equal({"", "1 按键7", "2 按键8", "4 按键10"}, offered)
+        EditCondition(g, rows, 9, {}, Sub(f) f.Close())
+        ' Rows 9 and 8 follow scene 1, then row 9 moves to scene 4 and row 8 leaves.
+        EditCondition(g, rows, 9, keys, link("1"))
+        EditCondition(g, rows, 8, keys, link("1"))
+        Assert.Equal("3,2", callRowA(7))
+        EditCondition(g, rows, 9, keys, link("4"))
+        Assert.Equal({"2", "3"}, {callRowA(7), callRowA(10)})
+        EditCondition(g, rows, 8, keys, link(""))
+        Assert.Equal("", callRowA(7))
+    End Sub
+
     <Fact>
     Public Sub ReleaseWithAWrongPasswordUploadsAndRecordsNothing()
         Dim main = NewTable("TestGroup", "TestHotel", "Single")
@@ -407,6 +474,7 @@ Public Class LogicTableTests
                        Return DialogResult.None
                    End Function)
             Assert.Equal("发布密码错误", Ui.Messages.Last())
+            Assert.Equal(0, Query(Conn, "SELECT * FROM tbl_configured_devlist WHERE RoomTypeID = '2003'").Rows.Count)
             Assert.False(Directory.Exists(FtpRoot & "/Data/Config/TestGroup/1002-TestHotel/") AndAlso Directory.GetFiles(FtpRoot & "/Data/Config/TestGroup/1002-TestHotel/", "*_Config-1002-TestHotel-Single-*").Any())
             Assert.Equal(0, Query(Conn, "SELECT * FROM tbl_profile_upload_logs WHERE RoomTypeID = 2003").Rows.Count)
             Assert.Equal(0, Query(Conn, "SELECT CFG_CURR_VER FROM tbl_room_type_list WHERE ROOM_TYPE_OLD_ID = 2003").Rows(0)(0))
