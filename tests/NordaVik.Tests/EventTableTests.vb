@@ -100,11 +100,9 @@ Public Class EventTableTests
             ' The dialog's own overwrite prompt opens from its Save button, so the button is pressed from the dialog's loop.
             Dim pressed = False
             Ui.Run(Sub() Ui.Click(main, "TsBtnSaveAs"), Function(f)
-                                                            Dim owner = Ui.Member(f, "owner")
-                                                            If pressed OrElse Not TypeOf owner Is FileDialog Then Return DialogResult.None
+                                                            If pressed OrElse Not TypeOf Ui.Member(f, "owner") Is FileDialog Then Return DialogResult.None
                                                             pressed = True
-                                                            DirectCast(Ui.Member(owner, "fileNameComboBox"), ComboBox).Text = xml
-                                                            f.BeginInvoke(Sub() DirectCast(Ui.Member(owner, "openSaveButton"), Button).PerformClick())
+                                                            f.BeginInvoke(Sub() Pick(xml)(f))
                                                             Return DialogResult.None
                                                         End Function, DialogResult.Yes)
             Assert.Equal("dat", File.ReadAllText(xml.Replace(".xml", ".dat")))
