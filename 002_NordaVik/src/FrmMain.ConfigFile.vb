@@ -467,6 +467,7 @@ Partial Public Class FrmMain
                 i.Add("BleKey", BleKey)
 
                 tmpdt = executor.ExecuteDataTable(executor.CmdHelper.Insert(tablename, i), True)
+                If IsNothing(tmpdt) Then Exit For
             Next
             executor.Close()
             If IsNothing(tmpdt) Then

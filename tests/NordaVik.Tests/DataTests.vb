@@ -74,6 +74,17 @@ Public Class DataTests
             Assert.Equal("3001:8101,3002:8102", rooms)
             Dim row = Query(Conn, "SELECT * FROM tbl_room_ble_devlist WHERE HotelID = '1001' AND RoomID = '3001'").Rows.Cast(Of DataRow).Single()
             Assert.Equal({"2001", "7", "3", "E9-03-00-00-D1-07-00-00-B9-0B-00-00-00-00-00-00"}, {CStr(row("RoomTypeID")), CStr(row("DeviceAdd")), CStr(row("BleType")), CStr(row("BleKey"))})
+            ' A second lamp after one whose name is too long for BleName: the first insert fails and the publish says so.
+            Ui.Run(Sub()
+                       Ui.ClickCell(grid, port, 3)
+                       Ui.Click(main, "TsBtnAddDev")
+                   End Sub, Function(f) PickFile(f, files(1)))
+            Dim model = DirectCast(Ui.Member(main, "_grdModel"), GridModel.DeviceEventModel)
+            Ui.Run(Sub()
+                       grid.Cell(model._rootNode.RowList.First(Function(n) n.RowType = RowNode.RowTypeEnum.ExternalModel).RowListIndex, 2).Text = New String("灯"c, 101)
+                       Ui.Click(main, "Toopbt_Devlist")
+                   End Sub)
+            Assert.Equal({"上传tbl_room_ble_devlistBLE设备列表失败,请重新发布"}, Ui.Messages)
         Finally
             Session.Close(main)
             Query(Conn, "DELETE FROM tbl_room_ble_devlist WHERE HotelID = '1001' AND RoomID = '3001'")
